@@ -1,0 +1,5 @@
+Public Class ScanResultsHashtable
+    Public Key As String
+    Public Value As String
+
+End Class

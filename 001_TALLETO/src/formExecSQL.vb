@@ -1,0 +1,39 @@
+Public Class formExecSQL
+
+    Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
+
+        Dim ret As MsgBoxResult
+
+        ret = MsgBox("SQL Befehl ausführen?", MsgBoxStyle.YesNo)
+
+        Try
+            If ret = MsgBoxResult.Yes Then
+                Dim strSQL As String
+                strSQL = txtSQL.Text
+                DataBase.Execute(strSQL)
+                LogEntry("Exec SQL command" + strSQL, LogTypes.LogTypInformation, "", "")
+                Me.Close()
+            End If
+        Catch ex As Exception
+            ReportException(ex, False)
+        End Try
+
+    End Sub
+
+    Private Sub btnClose_Click(sender As Object, e As EventArgs) Handles btnClose.Click
+
+        Me.Close()
+
+    End Sub
+
+    Private Sub formExecSQL_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Dim sQL As String
+        'System parameter
+        sQL = ReadParameter("EXECSQL")
+        If sQL <> "ON" Then
+            MsgBox("Bitte Paramter EXECSQL setzen")
+            Me.Close()
+        End If
+
+    End Sub
+End Class

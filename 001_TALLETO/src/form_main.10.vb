@@ -1,0 +1,442 @@
+Imports System.Runtime.InteropServices
+Imports System.Drawing.Printing
+Imports System.Runtime.CompilerServices
+Imports System.ServiceModel
+Imports System.Math
+Imports System.Runtime.CompilerServices.RuntimeHelpers
+
+Partial Public Class form_main
+    Inherits System.Windows.Forms.Form
+
+#Region "Cell Colouring"
+    Public Sub CreateColorTable()
+        Dim newStatusColorTable As Dictionary(Of String, Color)
+        newStatusColorTable = New Dictionary(Of String, Color)
+        Dim newColor As Color
+        Dim statuscolorvalue As String
+        Dim statusColors() As String
+        Try
+            Dim optionCol As String
+            For Each optionCol In StatusOptions
+
+                ' Expected format "R,G,B", e.g. "255,128,0". Parts beyond the third are ignored.
+                ' Entries with fewer parts, non-numeric parts or values outside 0-255 are skipped
+                ' by the inner Catch. A repeated option also lands there, because Add throws.
+                statuscolorvalue = ReadParameter("COLOR" & optionCol)
+                Try
+                    If Not IsNothing(statuscolorvalue) Then
+                        statusColors = Split(statuscolorvalue, ",", , CompareMethod.Binary)
+                        If statusColors.Count > 2 Then
+                            newColor = Color.FromArgb(CInt(statusColors(0)), CInt(statusColors(1)), CInt(statusColors(2)))
+                            newStatusColorTable.Add(optionCol, newColor)
+                        End If
+                    End If
+                Catch ex As Exception
+
+                End Try
+            Next
+            ' If no option produced a colour, the previous table stays in place.
+            If newStatusColorTable.Count > 0 Then
+                StatusColorTable = newStatusColorTable
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
+#End Region
+
+    Public Sub CreateEquipmentDGVHashtables()
+        ' Client-side cursor, so RecordCount holds the real count instead of -1.
+        DataBase.CursorLocation = ADODB.CursorLocationEnum.adUseClient
+
+        Dim reco As ADODB.Recordset
+        reco = DataBase.Execute("SELECT * from tbl_asset_config")
+
+        Me.DGVToEquiTbl.Clear()
+        Me.EquiTblToDGV.Clear()
+        If reco.RecordCount > 0 Then
+            reco.MoveFirst()
+            Do While Not reco.EOF
+                If Not IsDBNull(reco.Fields("equipmentfield").Value) Then
+                    If Not IsNothing(reco.Fields("equipmentfield").Value) Then
+                        ' Hashtable.Add throws on a duplicate key, so a repeated equipmentfield or
+                        ' field value aborts the load. Maps filled before that point stay partly
+                        ' filled.
+                        If Not String.Empty.Equals(reco.Fields("equipmentfield").Value) Then
+                            Me.EquiTblToDGV.Add(reco.Fields("equipmentfield").Value, reco.Fields("field").Value)
+                            Me.DGVToEquiTbl.Add(reco.Fields("field").Value, reco.Fields("equipmentfield").Value)
+                        End If
+                    End If
+                End If
+
+                reco.MoveNext()
+            Loop
+        End If
+    End Sub
+
+
+    Public Sub UpdateAssetFromEquipment(rowNr As Integer)
+        UpdateAssetFromEquipment(DataGridView1.Rows(rowNr))
+    End Sub
+
+    ''' <summary>
+    ''' Type-3 rows belong to the nearest type-1 or type-2 row above them. A type-3 row redirects to
+    ''' that row, and does nothing if none exists. The owner becomes "CHK" if any following type-3
+    ''' row has a status other than OK/OK2, otherwise "AOK". That includes an owner with no type-3
+    ''' rows. Owners already at OK, OK2, XXX or SND are left unchanged.
+    ''' </summary>
+    Public Sub UpdateAssetFromEquipment(row As DataGridViewRow)
+        Dim indexVar As Integer
+        indexVar = row.Index
+        If row.Cells(InformationColumnName).Value.startswith("3") Then
+            Do While indexVar >= 0 AndAlso DataGridView1.Rows(indexVar).Cells(InformationColumnName).Value.startswith("3")
+                indexVar = indexVar - 1
+            Loop
+
+            If indexVar > -1 Then
+                UpdateAssetFromEquipment(indexVar)
+            End If
+        Else
+            Dim newStatus As String = ""
+            Dim assetrow As DataGridViewRow
+            If New String() {"1", "2"}.Contains(row.Cells(InformationColumnName).Value.substring(0, 1)) Then
+                If Not New String() {"OK", "OK2", "XXX", "SND"}.Contains(row.Cells("TALLETO_STATUS").Value) Then
+                    Dim equipmentFiltered As Boolean = False
+                    indexVar = indexVar + 1
+                    While DataGridView1.RowCount > indexVar AndAlso DataGridView1.Rows(indexVar).Cells(InformationColumnName).Value.startswith("3")
+                        assetrow = DataGridView1.Rows(indexVar)
+                        Select Case assetrow.Cells("TALLETO_STATUS").Value
+
+                            Case "OK"
+                            Case "OK2"
+                            Case Else  'inc. filtered equipments
+                                equipmentFiltered = True
+                        End Select
+                        indexVar = indexVar + 1
+                    End While
+                    If equipmentFiltered Then
+                        newStatus = "CHK"
+                    Else
+                        newStatus = "AOK"
+                    End If
+                    row.Cells("TALLETO_STATUS").Value = newStatus
+
+                End If
+            End If
+
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' rowId + 1 must be an existing row, or Rows() throws. The row's status is set only if every
+    ''' following type-3 row has the same status as the first one. ROOM is copied only if all of
+    ''' those rows share one room.
+    ''' </summary>
+    Public Sub UpdateAssetFromEquis(rowId As Integer)
+        Dim newStatus As String
+        Dim eqirow As DataGridViewRow
+        Dim newroom As String
+        Dim sameRoom As Boolean
+        eqirow = DataGridView1.Rows(rowId)
+        sameRoom = True
+        Dim statusOK As Boolean = True
+        Dim eqirow2 As DataGridViewRow
+
+        eqirow2 = DataGridView1.Rows(rowId + 1)
+        If eqirow2.Cells(InformationColumnName).Value.StartsWith("3") Then
+            newStatus = eqirow2.Cells("TALLETO_STATUS").Value
+            newroom = eqirow2.Cells("ROOM").Value
+            Dim i As Integer
+            Dim row As DataGridViewRow
+            i = 2
+
+            ' search for an asset that does not belong to this equipment
+            While DataGridView1.RowCount <> rowId + i AndAlso DataGridView1.Rows(rowId + i).Cells(InformationColumnName).Value.Startswith("3")
+                row = DataGridView1.Rows(rowId + i)
+                i = i + 1
+                If Not newStatus = row.Cells("TALLETO_STATUS").Value Then
+                    statusOK = False
+                End If
+                If Not newroom = row.Cells("ROOM").Value Then
+                    sameRoom = False
+                End If
+            End While
+            If statusOK Then
+                SetStatus(eqirow, newStatus)
+            End If
+            If sameRoom Then
+                eqirow.Cells("ROOM").Value = newroom
+
+            End If
+        End If
+    End Sub
+
+    Public Function UpdateAssetFromEquipmentDB(Asset As String, Subnumber As String, Companycode As String) As String
+        Try
+            Dim assetReco As ADODB.Recordset
+            assetReco = DBexecute("SELECT * FROM tbl_asset WHERE ASSET = ? AND SUBNUMBER = ? AND COMPANYCODE = ?", New Object() {Asset, Subnumber, Companycode})
+            assetReco.MoveFirst()
+
+            Return UpdateAssetFromEquipmentDB(assetReco)
+        Catch ex As Exception
+            ' An empty result makes MoveFirst throw, which ends up here.
+            Return "0"
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Returns "1" only when the UPDATE was issued. It returns "0" on EOF, on error, when the
+    ''' status is OK/OK2/SND, or when the asset has no equipment rows. Unlike the grid version, XXX
+    ''' is not excluded here, and an asset without equipment is never set to "AOK".
+    ''' </summary>
+    Public Function UpdateAssetFromEquipmentDB(assetReco As ADODB.Recordset) As String
+        Try
+            UpdateAssetFromEquipmentDB = "0"
+            If Not assetReco.EOF Then
+                Dim newStatus As String = ""
+                If Not New String() {"OK", "OK2", "SND"}.Contains(assetReco.Fields("TALLETO_STATUS").Value) Then
+                    Dim equipmentFiltered As Boolean = False
+                    Dim eqreco As ADODB.Recordset
+                    eqreco = DBexecute("SELECT * FROM tbl_equipment WHERE ASSET = ? AND SUBNUMBER = ? AND COMPANYCODE = ?", New Object() {assetReco.Fields("ASSET").Value, assetReco.Fields("SUBNUMBER").Value, assetReco.Fields("COMPANYCODE").Value})
+                    If eqreco.RecordCount > 0 Then
+                        eqreco.MoveFirst()
+
+                        Do While Not eqreco.EOF
+                            Select Case eqreco.Fields("TALLETO_STATUS").Value
+
+                                Case "OK"
+                                Case "OK2"
+                                Case Else
+                                    equipmentFiltered = True
+                            End Select
+                            eqreco.MoveNext()
+
+                        Loop
+                        If equipmentFiltered Then
+                            newStatus = "CHK"
+                        Else
+                            newStatus = "AOK"
+                        End If
+                        DBexecute("UPDATE tbl_asset SET TALLETO_STATUS = ? WHERE ASSET = ? AND SUBNUMBER = ? AND COMPANYCODE = ?", New Object() {newStatus, assetReco.Fields("ASSET").Value, assetReco.Fields("SUBNUMBER").Value, assetReco.Fields("COMPANYCODE").Value})
+                        UpdateAssetFromEquipmentDB = "1"
+                    End If
+                End If
+            End If
+        Catch ex As Exception
+            Return "0"
+        End Try
+    End Function
+
+    Public Sub expandEquipments(expanded As Boolean)
+        Try
+            Dim row As DataGridViewRow
+            Dim rowIndex As Integer
+            ' Type 1 means expanded and type 2 means collapsed. Only the first character is
+            ' rewritten, and the rest of the string is kept.
+            If expanded Then
+                For rowIndex = 0 To DataGridView1.RowCount - 1
+                    row = DataGridView1.Rows(rowIndex)
+                    If row.Cells(InformationColumnName).Value.StartsWith("2") Then
+                        row.Cells(InformationColumnName).Value = "1" & row.Cells(InformationColumnName).Value.Substring(1)
+                        If InformationColumn(row, "equifiltered") = "0" And ShowEquipment Then
+                            If showImage Then
+                                row.Cells(ImageColumnName).Value = DGVImages(1)
+                            End If
+                        End If
+                    ElseIf row.Cells(InformationColumnName).Value.StartsWith("3") Then
+                        ' Filtered rows are not hidden here; they keep whatever visibility they
+                        ' had.
+                        If ShowEquipment AndAlso InformationColumn(row, "filtered") = "0" Then
+                            row.Visible = True
+                        End If
+                    End If
+                Next
+            Else
+                For rowIndex = 0 To DataGridView1.RowCount - 1
+                    row = DataGridView1.Rows(rowIndex)
+                    If row.Cells(InformationColumnName).Value.StartsWith("1") Then
+                        row.Cells(InformationColumnName).Value = "2" & row.Cells(InformationColumnName).Value.Substring(1)
+                        If InformationColumn(row, "equifiltered") = "0" And ShowEquipment Then
+                            If showImage Then
+                                row.Cells(ImageColumnName).Value = DGVImages(2)
+                            End If
+                        End If
+                    ElseIf row.Cells(InformationColumnName).Value.StartsWith("3") Then
+                        ' Collapsing hides every type-3 row, whatever its filter flag.
+                        row.Visible = False
+                    End If
+                Next
+            End If
+        Catch ex As Exception
+            ' An exception ends the loop, and rows already processed keep their changes.
+            ReportException(ex, False)
+        End Try
+    End Sub
+    Public Sub RefreshEquipmentVisibility()
+        Dim expanded As Boolean = True
+        Dim row As DataGridViewRow
+
+        ' Depends on type-3 rows directly following their owner. expanded starts True, so type-3
+        ' rows before any type-1 or type-2 row are treated as expanded. Type-0 rows leave the
+        ' state as it is.
+        For rowIndex As Integer = 0 To DataGridView1.RowCount - 1
+            row = DataGridView1.Rows(rowIndex)
+            Select Case InformationColumn(row, "type")
+
+                Case "1"
+                    expanded = True
+                Case "2"
+                    expanded = False
+                Case "3"
+                    If expanded AndAlso InformationColumn(row, "filtered") = "0" AndAlso ShowEquipment Then
+                        row.Visible = True
+                    Else
+                        row.Visible = False
+                    End If
+            End Select
+        Next
+
+    End Sub
+    Public Sub SetStatusColor(cell As DataGridViewCell)
+        Dim newstatus As String = CStr(cell.Value)
+        ' The flag is reset before the rebuild, so the next call does not rebuild again.
+        ' StatusColorTable must already exist, or ContainsKey throws.
+        If ColorsChanged Then
+            ColorsChanged = False
+            CreateColorTable()
+        End If
+        If StatusColorTable.ContainsKey(newstatus) Then
+            cell.Style.BackColor = StatusColorTable(newstatus)
+        Else
+            ' Statuses without a configured colour fall back to white.
+            cell.Style.BackColor = Color.White
+        End If
+
+    End Sub
+
+    Public Sub SetStatus(rowNr As Integer, status As String)
+        SetStatus(DataGridView1.Rows(rowNr), status)
+    End Sub
+
+    Public Sub SetStatus(ByVal row As DataGridViewRow, ByVal status As String)
+        SetStatus(row.Cells("TALLETO_STATUS"), status)
+    End Sub
+
+    ''' <summary>
+    ''' The cell must be a combo box cell.
+    ''' </summary>
+    Public Sub SetStatus(ByVal cell As DataGridViewComboBoxCell, ByVal status As String)
+        ' The combo cell's value must be one of its Items. Otherwise the grid raises a DataError,
+        ' so an unknown status is added first.
+        If Not cell.Items.Contains(status) Then
+            cell.Items.Add(status)
+        End If
+        Dim oldStatus As String = cell.Value
+
+        cell.Value = status
+
+        ' Ad-hoc values that are not in StatusOptions are dropped after use, so Items does not
+        ' keep growing.
+        If Not StatusOptions.Contains(oldStatus) Then
+            cell.Items.Remove(oldStatus)
+        End If
+
+    End Sub
+
+    'returns the asset type (Asset (3) or equipment (0,1,2)
+    Public Function AssetType(ByVal rowNr As Integer) As String
+        Return DataGridView1.Rows(rowNr).Cells(InformationColumnName).Value.Substring(0, 1)
+    End Function
+
+    Public Function AssetType(ByVal row As DataGridViewRow) As String
+        Return row.Cells(InformationColumnName).Value.ToString.Substring(0, 1)
+    End Function
+
+    'Reads values from informatin column
+    'Parameter: name should be one of these:
+    'type
+    'equifiltered
+    'filtered
+    'asset
+    'subnumber
+    'companycode
+    Public Function InformationColumn(ByVal rowNr As Integer, Optional ByVal name As String = "") As String
+        Try
+            Return InformationColumn(DataGridView1.Rows(rowNr), name)
+        Catch ex As Exception
+
+        End Try
+        Return ""
+    End Function
+
+    'Reads values from informatin column
+    'Parameter: name should be one of these:
+    'type
+    'equifiltered
+    'filtered
+    'asset
+    'subnumber
+    'companycode
+    Public Function InformationColumn(ByVal row As DataGridViewRow, Optional ByVal name As String = "") As String
+        Try
+            Dim columnValue As String
+            columnValue = CStr(row.Cells(InformationColumnName).Value)
+            If name.Equals(String.Empty) Then
+                name = "type"
+            End If
+            Dim type As String = CStr(columnValue.Substring(0, 1))
+
+            Select Case type
+                Case "0" 'Header
+                    Select Case name.ToLower
+                        Case "type"
+                            Return columnValue.Substring(0, 1)
+                        Case Else
+                            Exit Select
+                    End Select
+                Case "1" 'Equipment
+                    Select Case name.ToLower
+                        Case "type"
+                            Return columnValue.Substring(0, 1)
+                        Case "equifiltered"
+                            Return columnValue.Substring(1, 1)
+                        Case Else
+                            Exit Select
+                    End Select
+                Case "2" 'Equipment Filtered -> same like Equipment
+                    Select Case name.ToLower
+                        Case "type"
+                            Return columnValue.Substring(0, 1)
+                        Case "equifiltered"
+                            Return columnValue.Substring(1, 1)
+                        Case Else
+                            Exit Select
+                    End Select
+                Case "3" 'Asset
+                    Select Case name.ToLower
+                        Case "type"
+                            Return columnValue.Substring(0, 1)
+                        Case "filtered"
+                            Return columnValue.Substring(1, 1)
+                        Case "asset"
+                            Return columnValue.Substring(2, 12)
+                        Case "subnumber"
+                            Return columnValue.Substring(14, 4)
+                        Case "companycode"
+                            Return columnValue.Substring(18, 4)
+                        Case Else
+                            Exit Select
+                    End Select
+            End Select
+        Catch ex As Exception
+
+        End Try
+        Return ""
+    End Function
+
+
+    Private Sub Button1_Click_2(sender As Object, e As EventArgs)
+        ReadfromSAPintoTabMultiple("", False, Nothing, Nothing, Nothing)
+    End Sub
+
+End Class
