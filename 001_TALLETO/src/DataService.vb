@@ -182,7 +182,7 @@ Public Class DataService
     End Function
 
     Public Function ReadData(partnerName As String) As IList(Of Record) Implements IDataService.ReadData
-        Return ds.ReadData(partnerName)
+        Return ds.ReadData(partnerName, ConnectionString)
     End Function
 
     Public Function SetRunEntryEquipment(EquipmentId As Integer, pXML() As String) As String
@@ -190,7 +190,7 @@ Public Class DataService
     End Function
 
     Public Function WriteData(PartnerName As String, recordlist As IList(Of Record)) As IDictionary(Of Record, String) Implements IDataService.WriteData
-        Return ds.WriteData(PartnerName, recordlist)
+        Return ds.WriteData(PartnerName, recordlist, ConnectionString)
     End Function
 
 End Class

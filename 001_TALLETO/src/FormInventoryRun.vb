@@ -26,7 +26,7 @@ Public Class FormInventoryRun
     End Sub
     Private Sub btnNew_Click(sender As Object, e As EventArgs) Handles btnNew.Click
         Dim f As FormInventoryRunAlter = New FormInventoryRunAlter()
-        f.ShowDialog(-1)
+        f.ShowDialog(New HashSet(Of Integer))
         ' Reloaded after the dialog closes so a newly created run shows in the grid.
         LoadData()
     End Sub

@@ -19,7 +19,7 @@ Public Class FormSavePassword
             sb.Append("UPDATE connsap SET ")
             If CheckBoxPcVerschlüsselung.Checked Then
                 sb.Append(" sappassword = ?,")
-                passwordString = Encryption.AES_Encrypt(TextBoxPasswort.Text, PCID)
+                passwordString = Encryption.AES_Encrypt(TextBoxPasswort.Text, SelfHostedWcf.Lizenz.PCID)
             Else
                 sb.Append(" sappassword = ?,")
                 passwordString = Encryption.AES_Encrypt(TextBoxPasswort.Text, "<ENCRYPTION_KEY>")

@@ -122,6 +122,15 @@ Module LocalSettings
         SaveSettings()
     End Sub
 
+    ''' <summary>
+    ''' How the NCo route is chosen: by the parameter USENCO, always, or never.
+    ''' </summary>
+    Public Enum UseNcoEnumType As Integer
+        PerFunction = 0
+        AlwayseUse = 1
+        Nein = 2
+    End Enum
+
     Public Enum Properties As Integer
         CurrentLanguagePack = 0
         Response = 1

@@ -311,7 +311,7 @@ Partial Module MainModule
 
 #End Region
 
-    Public Sub LogEntry(ByVal text As String, ByVal type As LogTypes, Optional ByVal sobject As String = "", Optional ByVal stechnical As String = "")
+    Public Sub LogEntry(ByVal text As String, Optional ByVal type As LogTypes = LogTypes.LogTypInformation, Optional ByVal sobject As String = "", Optional ByVal stechnical As String = "")
         Dim params As Object()
         Dim query As String
         Try
@@ -432,7 +432,19 @@ Partial Module MainModule
 
 #Region "HELP"
     Public Sub OpenHelp(ByVal FormString As String)
-
+        ' The form's own page in the help folder beside the program, else the general page.
+        Dim page As String = Path.Combine(Application.StartupPath, "help", FormString & ".html")
+        If Not File.Exists(page) Then page = Path.Combine(Application.StartupPath, "help", "index.html")
+        Try
+            Process.Start(page)
+        Catch ex As System.ComponentModel.Win32Exception
+            ' Mono opens no document itself: the desktop's opener (xdg-open) shows the page.
+            Try
+                Process.Start("xdg-open", """" & page & """")
+            Catch ex2 As Exception
+                MsgBox(ex2.Message & vbNewLine & page)
+            End Try
+        End Try
     End Sub
 #End Region
 
@@ -1013,6 +1025,10 @@ Partial Module MainModule
         Sub Resolve(ByVal hwnd As IntPtr, ByVal fFlags As Integer)
         Sub SetPath(<MarshalAs(UnmanagedType.LPWStr)> ByVal pszFile As String)
     End Interface
+
+    <ComImport(), Guid("00021401-0000-0000-C000-000000000046")>
+    Friend Class ShellLink
+    End Class
 #End Region
 
 End Module

@@ -103,10 +103,10 @@ Module NCoModule
                     Dim rs1 As ADODB.Recordset = DataBase.Execute("select * from connsap")                                        'Connection parameters for the locker database form the connsap table
                     rs1.MoveFirst()
                     Dim pass As String
-                    ' When column pc is "1" the key is Lizenz.PCID, otherwise the fixed key. The
+                    ' When column pc is "1" the key is SelfHostedWcf.Lizenz.PCID, otherwise the fixed key. The
                     ' stored password must have been encrypted with the same key choice.
                     If rs1.Fields("pc").Value = "1" Then
-                        pass = Encryption.AES_Decrypt(rs1.Fields("sappassword").Value.ToString, Lizenz.PCID)
+                        pass = Encryption.AES_Decrypt(rs1.Fields("sappassword").Value.ToString, SelfHostedWcf.Lizenz.PCID)
                     Else
                         pass = Encryption.AES_Decrypt(rs1.Fields("sappassword").Value.ToString, "<SAP_PASSWORD_KEY>")
                     End If
@@ -163,7 +163,7 @@ Module NCoModule
                 ' Same key choice as in the other login routines. The stored row must have been
                 ' written with it.
                 If rs1.Fields("pc").Value = "1" Then
-                    pass = Encryption.AES_Decrypt(rs1.Fields("sappassword").Value.ToString, Lizenz.PCID)
+                    pass = Encryption.AES_Decrypt(rs1.Fields("sappassword").Value.ToString, SelfHostedWcf.Lizenz.PCID)
                 Else
                     pass = Encryption.AES_Decrypt(rs1.Fields("sappassword").Value.ToString, "<SAP_PASSWORD_KEY>")
                 End If
@@ -242,7 +242,7 @@ Module NCoModule
                 rs1.MoveFirst()
                 Dim pass As String
                 If rs1.Fields("pc").Value = "1" Then
-                    pass = Encryption.AES_Decrypt(rs1.Fields("sappassword").Value.ToString, Lizenz.PCID)
+                    pass = Encryption.AES_Decrypt(rs1.Fields("sappassword").Value.ToString, SelfHostedWcf.Lizenz.PCID)
                 Else
                     pass = Encryption.AES_Decrypt(rs1.Fields("sappassword").Value.ToString, "<SAP_PASSWORD_KEY>")
                 End If

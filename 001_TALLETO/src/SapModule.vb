@@ -50,7 +50,7 @@ Public Class SapModule
                     ' When pc is "1" the saved password is decrypted with PCID, otherwise with a
                     ' fixed key. The key has to match the one used when the value was stored.
                     If rs.Fields("pc").Value = "1" Then
-                        SapPW = AES_Decrypt(rs.Fields("sappassword").Value.ToString, PCID)
+                        SapPW = AES_Decrypt(rs.Fields("sappassword").Value.ToString, SelfHostedWcf.Lizenz.PCID)
                     Else
                         SapPW = AES_Decrypt(rs.Fields("sappassword").Value.ToString, "test123")
                     End If

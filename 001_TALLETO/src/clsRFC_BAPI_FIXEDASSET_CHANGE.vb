@@ -1,3 +1,5 @@
+Imports SelfHostedWcf
+
 Public Class clsRFC_BAPI_FIXEDASSET_CHANGE                     'Anlage ändern
 
 #Region "Constructor"

@@ -4,7 +4,7 @@ Public Class formConfigList
     Dim dataAdapter As Odbc.OdbcDataAdapter
     Dim conn As Odbc.OdbcConnection
     Dim OledbAdapter As OleDb.OleDbDataAdapter
-    Dim OledbConn As New OleDb.OleDbConnection
+    Dim OledbConn As OleDb.OleDbConnection
 
     Private Sub formConfigList_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
@@ -22,7 +22,7 @@ Public Class formConfigList
                 dataAdapter.Fill(Talleto_dataDataSet, "tbl_asset_config")
 
             Else
-                OledbConn.ConnectionString = LocalSettings.ConnectionString
+                OledbConn = New OleDb.OleDbConnection(LocalSettings.ConnectionString)
                 'AccessDB
                 OledbConn.Open()
                 OledbAdapter = New OleDb.OleDbDataAdapter("SELECT * FROM tbl_asset_config ORDER BY pos", OledbConn)

@@ -7,9 +7,12 @@ Public Class formParameter
     Dim dataAdapter As System.Data.Odbc.OdbcDataAdapter
     Dim conn As System.Data.Odbc.OdbcConnection
     Dim OledbAdapter As System.Data.OleDb.OleDbDataAdapter
-    Dim OledbConn As New System.Data.OleDb.OleDbConnection()
+    Dim OledbConn As System.Data.OleDb.OleDbConnection
 
     Private Sub formParameter_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Under Mono the grid shows no rows filled in while its new-row line is pending, so that line
+        ' is off during the fill.
+        DataGridView1.AllowUserToAddRows = False
         Try
             If DataBaseIsMSSQL() = True Then
                 conn = New System.Data.Odbc.OdbcConnection
@@ -21,7 +24,7 @@ Public Class formParameter
                 dataAdapter.FillSchema(Talleto_dataDataSet, SchemaType.Source, "station_parameter")
                 dataAdapter.Fill(Talleto_dataDataSet, "station_parameter")
             Else
-                OledbConn.ConnectionString = LocalSettings.ConnectionString
+                OledbConn = New System.Data.OleDb.OleDbConnection(LocalSettings.ConnectionString)
                 OledbConn.Open()
                 OledbAdapter = New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM station_parameter ORDER BY ID ASC", OledbConn)
                 'dataAdapter.FillSchema(...) retrieves schema information about the table and loads it into the specified DataTable.
@@ -32,6 +35,7 @@ Public Class formParameter
         Catch ex As Exception
             ReportException(ex, False)
         End Try
+        DataGridView1.AllowUserToAddRows = True
         Try
             ' Column 0 is ID, so the newest rows appear first.
             DataGridView1.Sort(DataGridView1.Columns(0), System.ComponentModel.ListSortDirection.Descending)

@@ -12,11 +12,11 @@ Public Class form_SAP_read_setting
         ' These texts must match the items added in Load. Any other text, including "Parameter
         ' USENCO", maps to Parameter.
         If ComboBoxUseNco.Text = "Ja" Then
-            LocalSettings.UseNcoEnum = LocalSettings.UseNcoEnumeration.Ja
+            LocalSettings.UseNcoEnum = LocalSettings.UseNcoEnumType.AlwayseUse
         ElseIf ComboBoxUseNco.Text = "Nein" Then
-            LocalSettings.UseNcoEnum = LocalSettings.UseNcoEnumeration.Nein
+            LocalSettings.UseNcoEnum = LocalSettings.UseNcoEnumType.Nein
         Else
-            LocalSettings.UseNcoEnum = LocalSettings.UseNcoEnumeration.Parameter
+            LocalSettings.UseNcoEnum = LocalSettings.UseNcoEnumType.PerFunction
         End If
         SetUseNco()
         LocalSettings.Save()
@@ -31,9 +31,9 @@ Public Class form_SAP_read_setting
         ' Items are rebuilt on every load. A disabled combo still shows the stored choice.
         ComboBoxUseNco.Items.AddRange(New Object() {"Parameter USENCO", "Ja", "Nein"})
         ComboBoxUseNco.Enabled = LocalSettings.ShowNcoOption
-        If LocalSettings.UseNcoEnum = LocalSettings.UseNcoEnumeration.Parameter Then
+        If LocalSettings.UseNcoEnum = LocalSettings.UseNcoEnumType.PerFunction Then
             ComboBoxUseNco.Text = "Parameter USENCO"
-        ElseIf LocalSettings.UseNcoEnum = LocalSettings.UseNcoEnumeration.Ja Then
+        ElseIf LocalSettings.UseNcoEnum = LocalSettings.UseNcoEnumType.AlwayseUse Then
             ComboBoxUseNco.Text = "Ja"
         Else
             ComboBoxUseNco.Text = "Nein"

@@ -439,4 +439,234 @@ Partial Public Class form_main
         ReadfromSAPintoTabMultiple("", False, Nothing, Nothing, Nothing)
     End Sub
 
+#Region "Grid: equipment rows, filter, events"
+    ''' <summary>
+    ''' Puts the rows of tbl_equipment under their asset rows. An equipment row's SINFORMATION is "3",
+    ''' its filtered flag, then asset, subnumber and company code padded to 12, 4 and 4 characters; its
+    ''' asset row becomes "10" (expanded, equipment not filtered). Colours the status cells.
+    ''' </summary>
+    Public Sub WriteEquipmentToDGV()
+        Try
+            CreateEquipmentDGVHashtables()
+            If StatusColorTable.Count = 0 Then CreateColorTable()
+            Dim equipments As New Dictionary(Of String, List(Of DataGridViewRow))
+            Dim rs As ADODB.Recordset = DBexecute("SELECT * FROM tbl_equipment ORDER BY EQUIPMENT")
+            Do While DataGridView1.Columns.Contains(InformationColumnName) AndAlso Not rs.EOF
+                Dim row As New DataGridViewRow
+                row.CreateCells(DataGridView1)
+                For Each col As DataGridViewColumn In DataGridView1.Columns
+                    Dim value As Object = Nothing
+                    If DGVToEquiTbl.ContainsKey(col.Name) Then value = rs.Fields(DGVToEquiTbl(col.Name)).Value
+                    If TypeOf value Is Date Then value = If(CDate(value).Year > 1900, CDate(value).ToString(DateFormatString), " ")
+                    If IsDBNull(value) OrElse IsNothing(value) Then value = If(TypeOf col Is DataGridViewImageColumn, DGVImages(3), If(TypeOf col Is DataGridViewCheckBoxColumn, CObj(False), " "))
+                    row.Cells(col.Index).Value = value
+                Next
+                Dim key As String = AssetKey(rs.Fields("ASSET").Value, rs.Fields("SUBNUMBER").Value, rs.Fields("COMPANYCODE").Value)
+                row.Cells(DataGridView1.Columns(InformationColumnName).Index).Value = "30" & key
+                If Not equipments.ContainsKey(key) Then equipments.Add(key, New List(Of DataGridViewRow))
+                equipments(key).Add(row)
+                rs.MoveNext()
+            Loop
+            PlaceEquipmentRows(equipments)
+            For Each row As DataGridViewRow In DataGridView1.Rows
+                SetStatusColor(row.Cells("TALLETO_STATUS"))
+            Next
+        Catch ex As Exception
+            ReportException(ex, False)
+        End Try
+    End Sub
+
+    Private Function AssetKey(asset As Object, subnumber As Object, companycode As Object) As String
+        Return Convert.ToString(asset).Trim.PadRight(12) & Convert.ToString(subnumber).Trim.PadRight(4) & Convert.ToString(companycode).Trim.PadRight(4)
+    End Function
+
+    ''' <summary>
+    ''' Rebuilds the row order: every asset row in its current order, each followed by its equipment
+    ''' rows from equipments (keyed by AssetKey). Equipment without an asset row is left out.
+    ''' </summary>
+    Private Sub PlaceEquipmentRows(equipments As Dictionary(Of String, List(Of DataGridViewRow)))
+        Dim ordered As New List(Of DataGridViewRow)
+        For Each row As DataGridViewRow In DataGridView1.Rows
+            If AssetType(row) = "3" Then Continue For
+            ordered.Add(row)
+            Dim key As String = AssetKey(row.Cells("ASSET").Value, row.Cells("SUBNUMBER").Value, row.Cells("COMPANYCODE").Value)
+            If equipments.ContainsKey(key) Then
+                If AssetType(row) = "0" Then SetOwnerState(row, "1", "0")
+                ordered.AddRange(equipments(key))
+                equipments.Remove(key)
+            End If
+        Next
+        DataGridView1.Rows.Clear()
+        DataGridView1.Rows.AddRange(ordered.ToArray)
+    End Sub
+
+    ''' <summary>
+    ''' Sets an asset row with equipment to type "1" (expanded) or "2" (collapsed) and equifiltered
+    ''' "0" or "1", with the matching image; the grey one when no equipment can be shown.
+    ''' </summary>
+    Private Sub SetOwnerState(row As DataGridViewRow, type As String, equifiltered As String)
+        row.Cells(InformationColumnName).Value = type & equifiltered
+        If showImage Then row.Cells(ImageColumnName).Value = If(equifiltered = "0" AndAlso ShowEquipment, DGVImages(CInt(type)), DGVImages(4))
+    End Sub
+
+    ''' <summary>
+    ''' Hides the asset rows that fail the filter. An equipment row gets the filtered flag when it or
+    ''' its asset fails; criteria on columns that tbl_asset_config maps to no equipment field are
+    ''' left to the asset. An asset whose equipment rows all fail gets equifiltered "1".
+    ''' </summary>
+    Public Sub ApplyFilter(ByVal filter As FilterOptions)
+        currentFilter = filter
+        assetsShown = 0 : assetsTotal = 0 : equipmentsShown = 0 : equipmentsTotal = 0
+        Dim owner As DataGridViewRow = Nothing
+        Dim ownerShown As Boolean = False
+        For Each row As DataGridViewRow In DataGridView1.Rows
+            Dim info As String = CStr(row.Cells(InformationColumnName).Value)
+            If info.StartsWith("3") Then
+                Dim shown As Boolean = ownerShown AndAlso RowPassesFilter(row, filter, True)
+                row.Cells(InformationColumnName).Value = "3" & If(shown, "0", "1") & info.Substring(2)
+                equipmentsTotal += 1
+                If shown Then
+                    SetOwnerState(owner, InformationColumn(owner, "type"), "0")
+                    If ShowEquipment Then equipmentsShown += 1
+                End If
+            Else
+                ownerShown = RowPassesFilter(row, filter, False)
+                row.Visible = ownerShown
+                If Not info.StartsWith("0") Then SetOwnerState(row, info.Substring(0, 1), "1")
+                owner = row
+                assetsTotal += 1
+                If ownerShown Then assetsShown += 1
+            End If
+        Next
+        RefreshEquipmentVisibility()
+        NbrListVisible = assetsShown
+        LabelAssetsShown.Text = assetsShown & "/" & assetsTotal & " Anlagen"
+        LabelEquipmentsShown.Text = equipmentsShown & "/" & equipmentsTotal & " Equipments angezeigt"
+    End Sub
+
+    ''' <summary>
+    ''' Blank values match the empty string of the filter lists; a blank or unreadable date counts as
+    ''' Date.MinValue. "vor" and "nach" exclude the day itself.
+    ''' </summary>
+    Private Function RowPassesFilter(row As DataGridViewRow, filter As FilterOptions, equipment As Boolean) As Boolean
+        If Not (PassesList(row, "TALLETO_STATUS", filter.filterStatus, filter.status, equipment) AndAlso PassesList(row, "ASSETCLASS", filter.filterClass, filter.class_, equipment) AndAlso
+                PassesList(row, "ROOM", filter.filterRoom, filter.room, equipment) AndAlso PassesList(row, "COSTCENTER", filter.filterCostcenter, filter.costcenter, equipment) AndAlso
+                PassesList(row, "INVENTORY_RUN_ID", filter.filterInventoryId, filter.inventoryId, equipment)) Then Return False
+        If equipment AndAlso Not DGVToEquiTbl.ContainsKey("XDATE") Then Return True
+        Dim rowDate As Date = ParseDate(CellText(row, "XDATE"))
+        Return Not (filter.filterDateBefore AndAlso rowDate >= filter.dateBefore.Date) AndAlso Not (filter.filterDateAfter AndAlso rowDate <= filter.dateAfter.Date)
+    End Function
+
+    Private Function PassesList(row As DataGridViewRow, column As String, active As Boolean, values As List(Of String), equipment As Boolean) As Boolean
+        If Not active OrElse IsNothing(values) OrElse (equipment AndAlso Not DGVToEquiTbl.ContainsKey(column)) Then Return True
+        Return values.Contains(CellText(row, column))
+    End Function
+
+    Private Function CellText(row As DataGridViewRow, column As String) As String
+        If Not DataGridView1.Columns.Contains(column) Then Return ""
+        Return Convert.ToString(row.Cells(column).Value).Trim
+    End Function
+
+    ''' <summary>
+    ''' The image column opens or closes an asset's equipment rows; a checkbox click is committed at
+    ''' once instead of when the cell is left.
+    ''' </summary>
+    Private Sub DataGridView1_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick
+        If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Exit Sub
+        Dim row As DataGridViewRow = DataGridView1.Rows(e.RowIndex)
+        If TypeOf DataGridView1.Columns(e.ColumnIndex) Is DataGridViewCheckBoxColumn Then
+            DataGridView1.CommitEdit(DataGridViewDataErrorContexts.Commit)
+        ElseIf DataGridView1.Columns(e.ColumnIndex).Name = ImageColumnName AndAlso (AssetType(row) = "1" OrElse AssetType(row) = "2") Then
+            SetOwnerState(row, If(AssetType(row) = "1", "2", "1"), InformationColumn(row, "equifiltered"))
+            RefreshEquipmentVisibility()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' A value missing from a combo cell's list (e.g. a status not in StatusOptions) is added to that
+    ''' cell's list, as SetStatus does, instead of stopping the grid.
+    ''' </summary>
+    Private Sub DataGridView1_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles DataGridView1.DataError
+        e.ThrowException = False
+        If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Exit Sub
+        Dim cell As DataGridViewComboBoxCell = TryCast(DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex), DataGridViewComboBoxCell)
+        If cell IsNot Nothing AndAlso cell.Value IsNot Nothing AndAlso Not cell.Items.Contains(cell.Value) Then cell.Items.Add(cell.Value)
+    End Sub
+
+    ''' <summary>
+    ''' After a sort, each asset's equipment rows are moved back under it.
+    ''' </summary>
+    Private Sub DataGridView1_Sorted(sender As Object, e As EventArgs) Handles DataGridView1.Sorted
+        Dim equipments As New Dictionary(Of String, List(Of DataGridViewRow))
+        For Each row As DataGridViewRow In DataGridView1.Rows
+            If AssetType(row) <> "3" Then Continue For
+            Dim key As String = CStr(row.Cells(InformationColumnName).Value).Substring(2)
+            If Not equipments.ContainsKey(key) Then equipments.Add(key, New List(Of DataGridViewRow))
+            equipments(key).Add(row)
+        Next
+        PlaceEquipmentRows(equipments)
+    End Sub
+
+    ''' <summary>
+    ''' Marks the visible rows whose INCLUDE_IN_LIST is set ("X", as SAP sends it).
+    ''' </summary>
+    Private Sub btnInvKz_Click(sender As Object, e As EventArgs) Handles btnInvKz.Click
+        For Each row As DataGridViewRow In DataGridView1.Rows
+            If row.Visible AndAlso CellText(row, "INCLUDE_IN_LIST") = "X" Then row.Cells(CheckBoxColumnName).Value = True
+        Next
+    End Sub
+
+    Private Sub SelektierteSätzeLöschenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SelektierteSätzeLöschenToolStripMenuItem.Click
+        DeleteRows(True)
+    End Sub
+
+    Private Sub NichtselektierteLöschenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NichtselektierteLöschenToolStripMenuItem.Click
+        DeleteRows(False)
+    End Sub
+
+    ''' <summary>
+    ''' Sets status XXX on the visible rows whose mark equals marked, and on the equipment rows of such
+    ''' an asset, then saves: the save deletes XXX rows and reloads the grid.
+    ''' </summary>
+    Private Sub DeleteRows(marked As Boolean)
+        Dim assetDeleted As Boolean = False
+        For Each row As DataGridViewRow In DataGridView1.Rows
+            If AssetType(row) <> "3" Then assetDeleted = False
+            If assetDeleted OrElse (row.Visible AndAlso CBool(row.Cells(CheckBoxColumnName).Value) = marked) Then
+                SetStatus(row, "XXX")
+                assetDeleted = assetDeleted OrElse AssetType(row) <> "3"
+            End If
+        Next
+        Button3_Click(Me, EventArgs.Empty)
+    End Sub
+
+    Private Sub AlleSätzeDirektLöschenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AlleSätzeDirektLöschenToolStripMenuItem.Click
+        If MsgBox("Alle Anlagen und Equipments löschen?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) <> MsgBoxResult.Yes Then Exit Sub
+        DBexecute("DELETE FROM tbl_asset")
+        DBexecute("DELETE FROM tbl_equipment")
+        ClearandReadFromDB()
+    End Sub
+
+    ''' <summary>
+    ''' Writes the shown columns (images left out) of the visible rows as CSV with ';' and a header
+    ''' row, UTF-8 with BOM so that Excel reads umlauts.
+    ''' </summary>
+    Private Sub btnExcel_Click(sender As Object, e As EventArgs) Handles btnExcel.Click
+        Using dialog As New SaveFileDialog With {.Filter = "CSV (Excel)|*.csv", .DefaultExt = "csv"}
+            If dialog.ShowDialog() <> DialogResult.OK Then Exit Sub
+            Dim columns = DataGridView1.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible AndAlso Not TypeOf c Is DataGridViewImageColumn).OrderBy(Function(c) c.DisplayIndex).ToList
+            Dim lines As New List(Of String) From {String.Join(";", columns.Select(Function(c) CsvField(c.HeaderText)))}
+            For Each row As DataGridViewRow In DataGridView1.Rows
+                If row.Visible Then lines.Add(String.Join(";", columns.Select(Function(c) CsvField(Convert.ToString(row.Cells(c.Index).Value).Trim))))
+            Next
+            System.IO.File.WriteAllLines(dialog.FileName, lines, System.Text.Encoding.UTF8)
+        End Using
+    End Sub
+
+    Private Function CsvField(text As String) As String
+        If text.IndexOfAny({";"c, """"c, ControlChars.Cr, ControlChars.Lf}) < 0 Then Return text
+        Return """" & text.Replace("""", """""") & """"
+    End Function
+#End Region
+
 End Class

@@ -172,7 +172,7 @@ Partial Public Class form_main
             LogEntry("Read Assets from SAP", LogTypes.LogTypInformation, "", "")
             Try
 
-                Dim Ergebnis As New ADODB.Recordset
+                Dim Ergebnis As Dictionary(Of String, Dictionary(Of String, String))
                 Dim anzahl As String
                 Dim AssetGetList As clsRFC_BAPI_FIXEDASSET_GETLIST
                 If COMPANYCODE = "" Then
@@ -196,10 +196,8 @@ Partial Public Class form_main
 
                     dataSetListtemp.Clear()
 
-                    ' MoveFirst on an empty ADO recordset raises an error, so it runs only when
-                    ' rows exist.
-                    If Ergebnis.RecordCount > 0 Then
-                        Ergebnis.MoveFirst()
+                    ' The merge runs only when rows exist.
+                    If Ergebnis.Count > 0 Then
                         UpdateAssetTableFromDictionary(Ergebnis, COMPANYCODE)
 
 
@@ -460,7 +458,11 @@ Partial Public Class form_main
         If Lizenz.TestLicense Then
 
             MsgBox("Die Test-Version wird beendet.")
-            System.Diagnostics.Process.Start("http://vendor.example")
+            ' Without a browser (Mono: always) the page stays closed and the program still ends.
+            Try
+                System.Diagnostics.Process.Start("http://vendor.example")
+            Catch ex As Win32Exception
+            End Try
         End If
 
     End Sub

@@ -1,3 +1,4 @@
+Imports SelfHostedWcf
 Imports System.Management
 Imports TALLETO.MainModule
 

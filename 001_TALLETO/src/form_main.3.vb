@@ -400,9 +400,9 @@ Partial Public Class form_main
             ' A connection string from the command line takes precedence over the one in
             ' settings.xml.
             If String.IsNullOrEmpty(CommandlineODBC) Then
-                ConnectionString = LocalSettings.ConnectionString
+                MainModule.ConnectionString = LocalSettings.ConnectionString
             Else
-                ConnectionString = CommandlineODBC
+                MainModule.ConnectionString = CommandlineODBC
             End If
 
         Catch ex As Exception
@@ -411,15 +411,15 @@ Partial Public Class form_main
 
         Try
             DataBase.CursorLocation = ADODB.CursorLocationEnum.adUseClient
-            DataBase.Open(ConnectionString)
+            DataBase.Open(MainModule.ConnectionString)
         Catch ex As Exception
 
             MsgBox(ex.Message)
             MsgBox("Error when connecting to database. Please restart TALLETO.")
             Dim myFormDBSettings As New formDBSettings
             myFormDBSettings.ShowDialog()
-            ConnectionString = LocalSettings.ConnectionString
-            If ConnectionString <> "" Then
+            MainModule.ConnectionString = LocalSettings.ConnectionString
+            If MainModule.ConnectionString <> "" Then
                 End
             End If
         End Try
@@ -432,6 +432,13 @@ Partial Public Class form_main
         Lizenz.CheckOffline(Lizenz.LicenseMode.company)
 
     End Sub
+
+    ''' <summary>
+    ''' The connection string of the default Access database beside the program.
+    ''' </summary>
+    Public Function getDefaultMDBpath() As String
+        Return "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & System.IO.Path.Combine(Application.StartupPath, "talleto_data.mdb")
+    End Function
 #End Region
     Dim testanzahl As Integer = 30
     Dim EquiTestAnzahl As Integer = 5

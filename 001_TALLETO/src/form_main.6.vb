@@ -320,4 +320,34 @@ Partial Public Class form_main
         goodbye()
     End Sub
 
+    Private Sub ParameterToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ParameterToolStripMenuItem1.Click
+        Dim dlg As New formParameter
+        dlg.ShowDialog()
+    End Sub
+
+    Private Sub ListAnzeigeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ListAnzeigeToolStripMenuItem.Click
+        Dim dlg As New formConfigList
+        dlg.ShowDialog()
+        ClearandReadFromDB()
+    End Sub
+
+    Private Sub ConnectorToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ConnectorToolStripMenuItem.Click
+        Dim dlg As New formt4sconfig
+        dlg.ShowDialog()
+    End Sub
+
+    Private Sub SQLStatementToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SQLStatementToolStripMenuItem.Click
+        Dim dlg As New formExecSQL
+        dlg.ShowDialog()
+    End Sub
+
+    Private Sub LogToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LogToolStripMenuItem.Click
+        Dim dlg As New FormLog
+        dlg.ShowDialog()
+    End Sub
+
+    Private Sub HilfeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles HilfeToolStripMenuItem.Click
+        OpenHelp(Me.Name)
+    End Sub
+
 End Class

@@ -22,7 +22,10 @@ Partial Public Class form_main
 			LogEntry("No License", LogTypes.LogTypAlarm)
 			MsgBox("Das Produkt ist nicht lizenziert und wird beendet.")
 			' This opens the licensing page in the default browser just before the process ends.
-			System.Diagnostics.Process.Start("http://licensing.example/u")
+			Try
+				System.Diagnostics.Process.Start("http://licensing.example/u")
+			Catch ex As Exception
+			End Try
 			End
 		End If
 
@@ -150,7 +153,7 @@ Partial Public Class form_main
 		equipmentsTotal = 0
 		assetsTotal = 0
 		Dim myTimer As DateTime = DateTime.Now
-		FillDataGridViewfromDB(DataGridView1)
+		Dataset.FillDataGridViewfromDB(DataGridView1)
 		WriteEquipmentToDGV()
 
         ' Rebuilt rows start visible, so the current filter has to be applied again after every
@@ -328,7 +331,11 @@ Partial Public Class form_main
             ' HttpGetEnabled publishes the service metadata by HTTP GET, which needs an HTTP base
             ' address.
             Dim smb As New ServiceMetadataBehavior() With {.HttpGetEnabled = True}
-            smb.MetadataExporter.PolicyVersion = PolicyVersion.Policy15
+            ' Mono lacks PolicyVersion: the exporter keeps its default there.
+            Try
+                SetPolicyVersion15(smb)
+            Catch ex As MissingMethodException
+            End Try
             soapServer.Description.Behaviors.Add(smb)
             ' Opening an HTTP listener can need a URL reservation or admin rights. That is why the
             ' failure message mentions admin authorization, though it is shown for any exception.
@@ -339,6 +346,14 @@ Partial Public Class form_main
         Catch ex As Exception
             MsgBox("Start SOAP Server failed. Admin authorization is needed" & vbCr & "Ex: " & ex.Message())
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Apart from startSOAP, so that Mono's MissingMethodException, raised when this is compiled, is
+    ''' caught there.
+    ''' </summary>
+    Private Sub SetPolicyVersion15(smb As ServiceMetadataBehavior)
+        smb.MetadataExporter.PolicyVersion = PolicyVersion.Policy15
     End Sub
     Private Sub ButtonFilter_Click(sender As Object, e As EventArgs) Handles ButtonFilter.Click
         Dim filter As New FormFilter

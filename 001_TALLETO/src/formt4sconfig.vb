@@ -6,9 +6,12 @@ Public Class formt4sconfig
     Private dataAdapter As OdbcDataAdapter
     Private conn As OdbcConnection
     Private OledbAdapter As OleDbDataAdapter
-    Private OledbConn As New OleDbConnection
+    Private OledbConn As OleDbConnection
 
     Private Sub formParameter_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Under Mono the grid shows no rows filled in while its new-row line is pending, so that line
+        ' is off during the fill.
+        DataGridView1.AllowUserToAddRows = False
         Try
             If DataBaseIsMSSQL() Then
                 conn = New OdbcConnection()
@@ -20,7 +23,7 @@ Public Class formt4sconfig
                 dataAdapter.FillSchema(Talleto_dataDataSet, SchemaType.Source, "t4s_config")
                 dataAdapter.Fill(Talleto_dataDataSet, "t4s_config")
             Else
-                OledbConn.ConnectionString = LocalSettings.ConnectionString
+                OledbConn = New OleDbConnection(LocalSettings.ConnectionString)
                 OledbConn.Open()
                 OledbAdapter = New OleDbDataAdapter("SELECT * FROM t4s_config ORDER BY xkey", OledbConn)
                 OledbAdapter.FillSchema(Talleto_dataDataSet, SchemaType.Source, "t4s_config")
@@ -29,6 +32,7 @@ Public Class formt4sconfig
         Catch ex As System.Exception
             ReportException(ex, False)
         End Try
+        DataGridView1.AllowUserToAddRows = True
 
     End Sub
 

@@ -1,6 +1,101 @@
+Option Strict Off
+Option Explicit On
+
+'''<summary>
+'''Represents a strongly typed in-memory cache of data.
+'''</summary>
 Partial Public Class talleto_dataDataSet
     Inherits Global.System.Data.DataSet
     
+    Private tableconnsap As connsapDataTable
+    
+    Private tabletbl_asset As tbl_assetDataTable
+    
+    Private tablestation_parameter As station_parameterDataTable
+    
+    Private tabletbl_asset_config As tbl_asset_configDataTable
+    
+    Private tablet4s_config As t4s_configDataTable
+    
+    <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+    Public Sub New()
+        MyBase.New
+        Me.BeginInit
+        Me.InitClass
+        Me.EndInit
+    End Sub
+    
+    <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+    Public Overrides Function Clone() As Global.System.Data.DataSet
+        Dim cln As talleto_dataDataSet = CType(MyBase.Clone,talleto_dataDataSet)
+        cln.InitVars
+        Return cln
+    End Function
+    
+    <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+    Protected Overrides Function GetSchemaSerializable() As Global.System.Xml.Schema.XmlSchema
+        Dim stream As Global.System.IO.MemoryStream = New Global.System.IO.MemoryStream()
+        Me.WriteXmlSchema(New Global.System.Xml.XmlTextWriter(stream, Nothing))
+        stream.Position = 0
+        Return Global.System.Xml.Schema.XmlSchema.Read(New Global.System.Xml.XmlTextReader(stream), Nothing)
+    End Function
+    
+    <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+    Friend Sub InitVars()
+        Me.tableconnsap = CType(MyBase.Tables("connsap"),connsapDataTable)
+        If (Not (Me.tableconnsap) Is Nothing) Then
+            Me.tableconnsap.InitVars
+        End If
+        Me.tabletbl_asset = CType(MyBase.Tables("tbl_asset"),tbl_assetDataTable)
+        If (Not (Me.tabletbl_asset) Is Nothing) Then
+            Me.tabletbl_asset.InitVars
+        End If
+        Me.tablestation_parameter = CType(MyBase.Tables("station_parameter"),station_parameterDataTable)
+        If (Not (Me.tablestation_parameter) Is Nothing) Then
+            Me.tablestation_parameter.InitVars
+        End If
+        Me.tabletbl_asset_config = CType(MyBase.Tables("tbl_asset_config"),tbl_asset_configDataTable)
+        Me.tablet4s_config = CType(MyBase.Tables("t4s_config"),t4s_configDataTable)
+    End Sub
+    
+    <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+    Private Sub InitClass()
+        Me.DataSetName = "talleto_dataDataSet"
+        Me.Prefix = ""
+        Me.Namespace = "http://tempuri.org/talleto_dataDataSet.xsd"
+        Me.EnforceConstraints = true
+        Me.tableconnsap = New connsapDataTable()
+        MyBase.Tables.Add(Me.tableconnsap)
+        Me.tabletbl_asset = New tbl_assetDataTable()
+        MyBase.Tables.Add(Me.tabletbl_asset)
+        Me.tablestation_parameter = New station_parameterDataTable()
+        MyBase.Tables.Add(Me.tablestation_parameter)
+        Me.tabletbl_asset_config = New tbl_asset_configDataTable()
+        MyBase.Tables.Add(Me.tabletbl_asset_config)
+        Me.tablet4s_config = New t4s_configDataTable()
+        MyBase.Tables.Add(Me.tablet4s_config)
+    End Sub
+    
+    <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+    Public Delegate Sub connsapRowChangeEventHandler(ByVal sender As Object, ByVal e As connsapRowChangeEvent)
+    
+    <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+    Public Delegate Sub tbl_assetRowChangeEventHandler(ByVal sender As Object, ByVal e As tbl_assetRowChangeEvent)
+    
+    <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+    Public Delegate Sub station_parameterRowChangeEventHandler(ByVal sender As Object, ByVal e As station_parameterRowChangeEvent)
+    
+    <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+    Public Delegate Sub t4s_configRowChangeEventHandler(ByVal sender As Object, ByVal e As t4s_configRowChangeEvent)
+    
+    '''<summary>
+    '''Represents the strongly named DataTable class.
+    '''</summary>
     Partial Public Class connsapDataTable
         Inherits Global.System.Data.TypedTableBase(Of connsapRow)
         
@@ -45,6 +140,196 @@ Partial Public Class talleto_dataDataSet
         Private columnlanguage As Global.System.Data.DataColumn
         
         Private columnpc As Global.System.Data.DataColumn
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public Sub New()
+            MyBase.New
+            Me.TableName = "connsap"
+            Me.BeginInit
+            Me.InitClass
+            Me.EndInit
+        End Sub
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property idColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnid
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property clientColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnclient
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property applicationserverColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnapplicationserver
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property destinationColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columndestination
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property gwColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columngw
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property gwsColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columngws
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property groupnameColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columngroupname
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property groupselColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columngroupsel
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property hostColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnhost
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property langColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnlang
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property messageColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnmessage
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property sappasswordColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnsappassword
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property routColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnrout
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property sysColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnsys
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property sysidColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnsysid
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property sysnumColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnsysnum
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property suserColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnsuser
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property logColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnlog
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property displayColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columndisplay
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property languageColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnlanguage
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public ReadOnly Property pcColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnpc
+            End Get
+        End Property
+        
+        <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public Event connsapRowChanging As connsapRowChangeEventHandler
+        
+        <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public Event connsapRowChanged As connsapRowChangeEventHandler
+        
+        <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public Event connsapRowDeleting As connsapRowChangeEventHandler
+        
+        <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public Event connsapRowDeleted As connsapRowChangeEventHandler
         
         <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
@@ -540,3 +825,243 @@ Partial Public Class talleto_dataDataSet
     End Class
     
 End Class
+
+Namespace talleto_dataDataSetTableAdapters
+    
+    '''<summary>
+    '''Opens the program's database for the table adapters when they first save, not when a form
+    '''creates them: System.Data.Odbc when DataBaseIsMSSQL() (ADO provider MSDASQL), otherwise
+    '''System.Data.OleDb (Access). Both bind the ? parameters of the commands by position.
+    '''</summary>
+    Friend NotInheritable Class TableAdapterConnection
+        
+        Private Sub New()
+            MyBase.New
+        End Sub
+        
+        Friend Shared Function CreateConnection() As Global.System.Data.Common.DbConnection
+            If DataBaseIsMSSQL() Then
+                Return New Global.System.Data.Odbc.OdbcConnection(StripProvider(LocalSettings.ConnectionString))
+            End If
+            Return New Global.System.Data.OleDb.OleDbConnection(LocalSettings.ConnectionString)
+        End Function
+        
+        Friend Shared Function CreateDataAdapter() As Global.System.Data.Common.DbDataAdapter
+            If DataBaseIsMSSQL() Then
+                Return New Global.System.Data.Odbc.OdbcDataAdapter()
+            End If
+            Return New Global.System.Data.OleDb.OleDbDataAdapter()
+        End Function
+        
+        Friend Shared Function CreateCommand(ByVal connection As Global.System.Data.Common.DbConnection, ByVal commandText As String) As Global.System.Data.Common.DbCommand
+            Dim command As Global.System.Data.Common.DbCommand = connection.CreateCommand
+            command.CommandText = commandText
+            command.CommandType = Global.System.Data.CommandType.Text
+            Return command
+        End Function
+        
+        Friend Shared Sub AddParameter(ByVal command As Global.System.Data.Common.DbCommand, ByVal sourceColumn As String, ByVal type As Global.System.Data.DbType, ByVal version As Global.System.Data.DataRowVersion)
+            Dim parameter As Global.System.Data.Common.DbParameter = command.CreateParameter
+            If (version = Global.System.Data.DataRowVersion.Original) Then
+                parameter.ParameterName = "Original_" & sourceColumn
+            Else
+                parameter.ParameterName = sourceColumn
+            End If
+            parameter.DbType = type
+            parameter.IsNullable = true
+            parameter.SourceColumn = sourceColumn
+            parameter.SourceVersion = version
+            command.Parameters.Add(parameter)
+        End Sub
+        
+        '''<summary>
+        '''ODBC knows no "Provider=" keyword, and the ADO connection string starts with "Provider=MSDASQL;".
+        '''</summary>
+        Private Shared Function StripProvider(ByVal connectionString As String) As String
+            Dim trimmed As String = connectionString.TrimStart
+            If trimmed.StartsWith("Provider=", Global.System.StringComparison.OrdinalIgnoreCase) Then
+                Dim separator As Integer = trimmed.IndexOf(";"c)
+                If (separator < 0) Then
+                    Return ""
+                End If
+                Return trimmed.Substring(separator + 1)
+            End If
+            Return connectionString
+        End Function
+    End Class
+    
+    '''<summary>
+    '''Saves tbl_asset_config for formConfigList.
+    '''</summary>
+    <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0"),  _
+     Global.System.ComponentModel.DesignerCategoryAttribute("code"),  _
+     Global.System.ComponentModel.ToolboxItem(true)>  _
+    Partial Public Class tbl_asset_configTableAdapter
+        Inherits Global.System.ComponentModel.Component
+        
+        Private _adapter As Global.System.Data.Common.DbDataAdapter
+        
+        Private _clearBeforeFill As Boolean
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public Sub New()
+            MyBase.New
+            Me.ClearBeforeFill = true
+        End Sub
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Private ReadOnly Property Adapter() As Global.System.Data.Common.DbDataAdapter
+            Get
+                If (Me._adapter Is Nothing) Then
+                    Me.InitAdapter
+                End If
+                Return Me._adapter
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public Property ClearBeforeFill() As Boolean
+            Get
+                Return Me._clearBeforeFill
+            End Get
+            Set
+                Me._clearBeforeFill = value
+            End Set
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Private Sub InitAdapter()
+            Dim connection As Global.System.Data.Common.DbConnection = TableAdapterConnection.CreateConnection
+            Me._adapter = TableAdapterConnection.CreateDataAdapter
+            Me._adapter.DeleteCommand = TableAdapterConnection.CreateCommand(connection, "DELETE FROM tbl_asset_config WHERE pos = ?")
+            TableAdapterConnection.AddParameter(Me._adapter.DeleteCommand, "pos", Global.System.Data.DbType.Int32, Global.System.Data.DataRowVersion.Original)
+            Me._adapter.InsertCommand = TableAdapterConnection.CreateCommand(connection, "INSERT INTO tbl_asset_config (pos, field, display, htext, fwidth, readonly, displayonscanner, equipmentfield) VALUES (?, ?, ?, ?, ?, ?, ?, ?)")
+            TableAdapterConnection.AddParameter(Me._adapter.InsertCommand, "pos", Global.System.Data.DbType.Int32, Global.System.Data.DataRowVersion.Current)
+            TableAdapterConnection.AddParameter(Me._adapter.InsertCommand, "field", Global.System.Data.DbType.String, Global.System.Data.DataRowVersion.Current)
+            TableAdapterConnection.AddParameter(Me._adapter.InsertCommand, "display", Global.System.Data.DbType.Boolean, Global.System.Data.DataRowVersion.Current)
+            TableAdapterConnection.AddParameter(Me._adapter.InsertCommand, "htext", Global.System.Data.DbType.String, Global.System.Data.DataRowVersion.Current)
+            TableAdapterConnection.AddParameter(Me._adapter.InsertCommand, "fwidth", Global.System.Data.DbType.Int32, Global.System.Data.DataRowVersion.Current)
+            TableAdapterConnection.AddParameter(Me._adapter.InsertCommand, "readonly", Global.System.Data.DbType.Boolean, Global.System.Data.DataRowVersion.Current)
+            TableAdapterConnection.AddParameter(Me._adapter.InsertCommand, "displayonscanner", Global.System.Data.DbType.Boolean, Global.System.Data.DataRowVersion.Current)
+            TableAdapterConnection.AddParameter(Me._adapter.InsertCommand, "equipmentfield", Global.System.Data.DbType.String, Global.System.Data.DataRowVersion.Current)
+            Me._adapter.UpdateCommand = TableAdapterConnection.CreateCommand(connection, "UPDATE tbl_asset_config SET pos = ?, field = ?, display = ?, htext = ?, fwidth = ?, readonly = ?, displayonscanner = ?, equipmentfield = ? WHERE pos = ?")
+            TableAdapterConnection.AddParameter(Me._adapter.UpdateCommand, "pos", Global.System.Data.DbType.Int32, Global.System.Data.DataRowVersion.Current)
+            TableAdapterConnection.AddParameter(Me._adapter.UpdateCommand, "field", Global.System.Data.DbType.String, Global.System.Data.DataRowVersion.Current)
+            TableAdapterConnection.AddParameter(Me._adapter.UpdateCommand, "display", Global.System.Data.DbType.Boolean, Global.System.Data.DataRowVersion.Current)
+            TableAdapterConnection.AddParameter(Me._adapter.UpdateCommand, "htext", Global.System.Data.DbType.String, Global.System.Data.DataRowVersion.Current)
+            TableAdapterConnection.AddParameter(Me._adapter.UpdateCommand, "fwidth", Global.System.Data.DbType.Int32, Global.System.Data.DataRowVersion.Current)
+            TableAdapterConnection.AddParameter(Me._adapter.UpdateCommand, "readonly", Global.System.Data.DbType.Boolean, Global.System.Data.DataRowVersion.Current)
+            TableAdapterConnection.AddParameter(Me._adapter.UpdateCommand, "displayonscanner", Global.System.Data.DbType.Boolean, Global.System.Data.DataRowVersion.Current)
+            TableAdapterConnection.AddParameter(Me._adapter.UpdateCommand, "equipmentfield", Global.System.Data.DbType.String, Global.System.Data.DataRowVersion.Current)
+            TableAdapterConnection.AddParameter(Me._adapter.UpdateCommand, "pos", Global.System.Data.DbType.Int32, Global.System.Data.DataRowVersion.Original)
+        End Sub
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public Overridable Overloads Function Update(ByVal dataSet As talleto_dataDataSet) As Integer
+            Return Me.Adapter.Update(dataSet, "tbl_asset_config")
+        End Function
+    End Class
+    
+    '''<summary>
+    '''Carries the designer setting of formParameter, which reads and saves through its own adapters.
+    '''</summary>
+    <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0"),  _
+     Global.System.ComponentModel.DesignerCategoryAttribute("code"),  _
+     Global.System.ComponentModel.ToolboxItem(true)>  _
+    Partial Public Class station_parameterTableAdapter
+        Inherits Global.System.ComponentModel.Component
+        
+        Private _clearBeforeFill As Boolean
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public Sub New()
+            MyBase.New
+            Me.ClearBeforeFill = true
+        End Sub
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public Property ClearBeforeFill() As Boolean
+            Get
+                Return Me._clearBeforeFill
+            End Get
+            Set
+                Me._clearBeforeFill = value
+            End Set
+        End Property
+    End Class
+    
+    '''<summary>
+    '''Saves t4s_config for formt4sconfig.
+    '''</summary>
+    <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0"),  _
+     Global.System.ComponentModel.DesignerCategoryAttribute("code"),  _
+     Global.System.ComponentModel.ToolboxItem(true)>  _
+    Partial Public Class t4s_configTableAdapter
+        Inherits Global.System.ComponentModel.Component
+        
+        Private _adapter As Global.System.Data.Common.DbDataAdapter
+        
+        Private _clearBeforeFill As Boolean
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public Sub New()
+            MyBase.New
+            Me.ClearBeforeFill = true
+        End Sub
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Private ReadOnly Property Adapter() As Global.System.Data.Common.DbDataAdapter
+            Get
+                If (Me._adapter Is Nothing) Then
+                    Me.InitAdapter
+                End If
+                Return Me._adapter
+            End Get
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public Property ClearBeforeFill() As Boolean
+            Get
+                Return Me._clearBeforeFill
+            End Get
+            Set
+                Me._clearBeforeFill = value
+            End Set
+        End Property
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Private Sub InitAdapter()
+            Dim connection As Global.System.Data.Common.DbConnection = TableAdapterConnection.CreateConnection
+            Me._adapter = TableAdapterConnection.CreateDataAdapter
+            Me._adapter.DeleteCommand = TableAdapterConnection.CreateCommand(connection, "DELETE FROM t4s_config WHERE xkey = ?")
+            TableAdapterConnection.AddParameter(Me._adapter.DeleteCommand, "xkey", Global.System.Data.DbType.String, Global.System.Data.DataRowVersion.Original)
+            Me._adapter.InsertCommand = TableAdapterConnection.CreateCommand(connection, "INSERT INTO t4s_config (xkey, xvalue, rem) VALUES (?, ?, ?)")
+            TableAdapterConnection.AddParameter(Me._adapter.InsertCommand, "xkey", Global.System.Data.DbType.String, Global.System.Data.DataRowVersion.Current)
+            TableAdapterConnection.AddParameter(Me._adapter.InsertCommand, "xvalue", Global.System.Data.DbType.String, Global.System.Data.DataRowVersion.Current)
+            TableAdapterConnection.AddParameter(Me._adapter.InsertCommand, "rem", Global.System.Data.DbType.String, Global.System.Data.DataRowVersion.Current)
+            Me._adapter.UpdateCommand = TableAdapterConnection.CreateCommand(connection, "UPDATE t4s_config SET xkey = ?, xvalue = ?, rem = ? WHERE xkey = ?")
+            TableAdapterConnection.AddParameter(Me._adapter.UpdateCommand, "xkey", Global.System.Data.DbType.String, Global.System.Data.DataRowVersion.Current)
+            TableAdapterConnection.AddParameter(Me._adapter.UpdateCommand, "xvalue", Global.System.Data.DbType.String, Global.System.Data.DataRowVersion.Current)
+            TableAdapterConnection.AddParameter(Me._adapter.UpdateCommand, "rem", Global.System.Data.DbType.String, Global.System.Data.DataRowVersion.Current)
+            TableAdapterConnection.AddParameter(Me._adapter.UpdateCommand, "xkey", Global.System.Data.DbType.String, Global.System.Data.DataRowVersion.Original)
+        End Sub
+        
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
+        Public Overridable Overloads Function Update(ByVal dataSet As talleto_dataDataSet) As Integer
+            Return Me.Adapter.Update(dataSet, "t4s_config")
+        End Function
+    End Class
+    
+End Namespace

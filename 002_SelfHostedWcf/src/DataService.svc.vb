@@ -296,16 +296,18 @@ Public Class DataService : Implements IDataService
 
     Function ReadData(ByVal Sstation As String, ByVal connectionString As String) As System.Collections.Generic.IList(Of Record)
         Dim r As System.Collections.Generic.List(Of Record) = New System.Collections.Generic.List(Of Record)
-        Dim Selection As String = "SELECT * FROM t4spbuffer WHERE sstatus IN ('I','C') AND sstation=@PartnerName"
+        Dim Selection As String = "SELECT * FROM t4spbuffer WHERE sstatus IN ('I','C') AND sstation=?"
+        Dim factory As Common.DbProviderFactory = BufferProvider(connectionString)
 
         ClassLog.LogDisplay("Read from " & Sstation)
         Try
-            Using sqlConnection = New OleDb.OleDbConnection(connectionString)
-                Dim csm As OleDb.OleDbCommand = New OleDb.OleDbCommand(Selection)
+            Using sqlConnection = factory.CreateConnection()
+                sqlConnection.ConnectionString = connectionString
+                Dim csm As Object = sqlConnection.CreateCommand()
+                csm.CommandText = Selection
                 csm.Parameters.AddWithValue("PartnerName", Sstation)
-                csm.Connection = sqlConnection
                 sqlConnection.Open()
-                Dim reader As OleDb.OleDbDataReader = csm.ExecuteReader()
+                Dim reader As Common.DbDataReader = csm.ExecuteReader()
                 Dim rr As Record
                 While reader.Read()
                     rr = New Record
@@ -324,10 +326,11 @@ Public Class DataService : Implements IDataService
         End Try
 
         Dim SelectionString As String = "SELECT * FROM t4spbuffer where sstation = ?"
-        Dim AccessConn As New OleDb.OleDbConnection(connectionString)
+        Dim AccessConn As Common.DbConnection = factory.CreateConnection()
+        AccessConn.ConnectionString = connectionString
         Dim ds As DataSet = New DataSet()
-        Dim da As System.Data.OleDb.OleDbDataAdapter
-        Dim cb As System.Data.OleDb.OleDbCommandBuilder
+        Dim da As Object
+        Dim cb As Common.DbCommandBuilder
         Dim dr As DataRow
 
         Try
@@ -337,9 +340,12 @@ Public Class DataService : Implements IDataService
                 ' The adapter is rebuilt and the station's rows are refilled for every Record.
                 ' AddWithKey gives the table its primary key so Find can locate the row by
                 ' snummer.
-                da = New System.Data.OleDb.OleDbDataAdapter(SelectionString, AccessConn)
+                da = factory.CreateDataAdapter()
+                da.SelectCommand = AccessConn.CreateCommand()
+                da.SelectCommand.CommandText = SelectionString
                 da.SelectCommand.Parameters.AddWithValue("sstation", If(Sstation, ""))
-                cb = New System.Data.OleDb.OleDbCommandBuilder(da)
+                cb = factory.CreateCommandBuilder()
+                cb.DataAdapter = da
                 da.MissingSchemaAction = MissingSchemaAction.AddWithKey
                 da.Fill(ds, "t4spbuffer")
                 dr = ds.Tables("t4spbuffer").Rows.Find(rm.snummer.ToString)
@@ -348,8 +354,8 @@ Public Class DataService : Implements IDataService
             Next
             If (AccessConn.State = ConnectionState.Open) Then AccessConn.Close()
 
-        Catch exception As OleDb.OleDbException
-            ' Only OLE DB errors are caught here. The method then returns Nothing instead of the
+        Catch exception As Common.DbException
+            ' Only database errors are caught here. The method then returns Nothing instead of the
             ' list, although some rows may already be marked "D".
             ClassLog.LogDisplay(exception.Message.ToString(), ClassLog.LogTypes.LogTypeError)
             r = Nothing
@@ -368,9 +374,14 @@ Public Class DataService : Implements IDataService
         Dim dd As System.Collections.Generic.IDictionary(Of Record, String)
         Dim Errorresult As System.Collections.Generic.Dictionary(Of Record, String) = New System.Collections.Generic.Dictionary(Of Record, String)
         Dim SelectionString = "SELECT * FROM t4spbuffer where sstation = ?"
-        Dim da As System.Data.OleDb.OleDbDataAdapter = New System.Data.OleDb.OleDbDataAdapter(SelectionString, connectionString)
+        Dim factory As Common.DbProviderFactory = BufferProvider(connectionString)
+        Dim da As Object = factory.CreateDataAdapter()
+        da.SelectCommand = factory.CreateConnection().CreateCommand()
+        da.SelectCommand.Connection.ConnectionString = connectionString
+        da.SelectCommand.CommandText = SelectionString
         da.SelectCommand.Parameters.AddWithValue("sstation", If(Sstation, ""))
-        Dim cb As System.Data.OleDb.OleDbCommandBuilder = New System.Data.OleDb.OleDbCommandBuilder(da)
+        Dim cb As Common.DbCommandBuilder = factory.CreateCommandBuilder()
+        cb.DataAdapter = da
         ' Bracket quoting lets the generated UPDATE use column names that are reserved words.
         cb.QuotePrefix = "["
         cb.QuoteSuffix = "]"
@@ -481,6 +492,16 @@ Public Class DataService : Implements IDataService
             Return Errorresult
         End Try
         Return dd
+    End Function
+
+    ''' <summary>
+    ''' The ADO.NET provider of t4spbuffer for ReadData and WriteData: ODBC where the database's ADO
+    ''' provider is MSDASQL, as the program's forms choose; OleDb (Access) otherwise.
+    ''' </summary>
+    Private Function BufferProvider(connectionString As String) As Common.DbProviderFactory
+        DBLayer.open_connection(connectionString)
+        BufferProvider = If(DBLayer.isMSSQL(), Odbc.OdbcFactory.Instance, CType(OleDb.OleDbFactory.Instance, Common.DbProviderFactory))
+        DBLayer.close_connection()
     End Function
 
     ''' <summary>
@@ -664,7 +685,7 @@ Public Class DataService : Implements IDataService
                 End If
 
                 If ok Then
-                    Dim newF As SAP.Middleware.Connector.IRfcFunction = ServerNcoModule.NCoDest.Repository.CreateFunction("Z_FI_ASSET_LABEL_PRINT_RFC")
+                    Dim newF As Global.SAP.Middleware.Connector.IRfcFunction = ServerNcoModule.NCoDest.Repository.CreateFunction("Z_FI_ASSET_LABEL_PRINT_RFC")
                     ' Inactive parameters are not sent, so the function module applies its own
                     ' defaults for them. The function object is reused for every asset, and the
                     ' four values below are overwritten each time.
@@ -703,7 +724,7 @@ Public Class DataService : Implements IDataService
                                 newF.SetValue("I_ANLN2", assetReco.Fields("SUBNUMBER").Value)
                                 newF.SetValue("I_PDEST", SCANNER_PRINTER)
                                 newF.Invoke(ServerNcoModule.NCoDest)
-                                Dim PR_RETURN As SAP.Middleware.Connector.IRfcStructure = newF.GetStructure("RETURN")
+                                Dim PR_RETURN As Global.SAP.Middleware.Connector.IRfcStructure = newF.GetStructure("RETURN")
                                 If ServerNcoModule.SapReturnIsError(PR_RETURN) Then
                                     ClassLog.LogDisplay(PR_RETURN.GetString("MESSAGE"), ClassLog.LogTypes.LogTypeError)
                                     returnCode = "0"
@@ -838,7 +859,7 @@ Public Class DataService : Implements IDataService
                         ok = ServerNcoModule.CreateNCoDest(True)
                     End If
                     If ok Then
-                        Dim newF As SAP.Middleware.Connector.IRfcFunction = ServerNcoModule.NCoDest.Repository.CreateFunction("Z_FI_ASSET_LABEL_PRINT_RFC")
+                        Dim newF As Global.SAP.Middleware.Connector.IRfcFunction = ServerNcoModule.NCoDest.Repository.CreateFunction("Z_FI_ASSET_LABEL_PRINT_RFC")
                         newF.SetParameterActive("I_PIMMED", False)
                         newF.SetParameterActive("I_PNEWID", False)
                         newF.SetParameterActive("I_PFINAL", False)
@@ -855,7 +876,7 @@ Public Class DataService : Implements IDataService
                         newF.SetValue("I_ANLN2", assetReco.Fields("SUBNUMBER").Value)
                         newF.SetValue("I_PDEST", SCANNER_PRINTER)
                         newF.Invoke(ServerNcoModule.NCoDest)
-                        Dim PR_RETURN As SAP.Middleware.Connector.IRfcStructure = newF.GetStructure("RETURN")
+                        Dim PR_RETURN As Global.SAP.Middleware.Connector.IRfcStructure = newF.GetStructure("RETURN")
                         If ServerNcoModule.SapReturnIsError(PR_RETURN) Then
                             ClassLog.LogDisplay(PR_RETURN.GetString("MESSAGE"), ClassLog.LogTypes.LogTypeError)
                             returnCode = "0"
@@ -941,7 +962,7 @@ Public Class DataService : Implements IDataService
                 End If
 
                 If ok Then
-                    Dim newF As SAP.Middleware.Connector.IRfcFunction = ServerNcoModule.NCoDest.Repository.CreateFunction("Z_FI_ASSET_LABEL_PRINT_RFC")
+                    Dim newF As Global.SAP.Middleware.Connector.IRfcFunction = ServerNcoModule.NCoDest.Repository.CreateFunction("Z_FI_ASSET_LABEL_PRINT_RFC")
                     newF.SetParameterActive("I_PIMMED", False)
                     newF.SetParameterActive("I_PNEWID", False)
                     newF.SetParameterActive("I_PFINAL", False)
@@ -958,7 +979,7 @@ Public Class DataService : Implements IDataService
                     newF.SetValue("I_ANLN2", iSUBNUMBER)
                     newF.SetValue("I_PDEST", SCANNER_PRINTER)
                     newF.Invoke(ServerNcoModule.NCoDest)
-                    Dim PR_RETURN As SAP.Middleware.Connector.IRfcStructure = newF.GetStructure("RETURN")
+                    Dim PR_RETURN As Global.SAP.Middleware.Connector.IRfcStructure = newF.GetStructure("RETURN")
                     If ServerNcoModule.SapReturnIsError(PR_RETURN) Then
                         ClassLog.LogDisplay(PR_RETURN.GetString("MESSAGE"), ClassLog.LogTypes.LogTypeError)
                         returnCode = "0"
@@ -1417,7 +1438,7 @@ Public Class DataService : Implements IDataService
         Try
             Dim mylist As New List(Of String)
             DBLayer.open_connection(connectionstring)
-            Dim assetReco As ADODB.Recordset = DBLayer.execute_Query("SELECT * FROM tbl_equi WHERE ASSET = ? AND SUBNUMBER = ? AND COMPANYCODE = ?", New Object() {Asset, subnumber, CompanyCode})
+            Dim assetReco As ADODB.Recordset = DBLayer.execute_Query("SELECT * FROM tbl_equipment WHERE ASSET = ? AND SUBNUMBER = ? AND COMPANYCODE = ?", New Object() {Asset, subnumber, CompanyCode})
             If assetReco.RecordCount > 0 Then
                 assetReco.MoveFirst()
             End If
@@ -1720,7 +1741,7 @@ Public Class DataService : Implements IDataService
                 Else
                     Dim sql As String = "INSERT INTO tbl_equipment (EQUIPMENT,COMPANYCODE,ASSET,SUBNUMBER,[TEXT],XDATE,TALLETO_STATUS,LATITUDE,LONGITUDE,ALTITUDE,SCANNER_NAME) VALUES(?,?,?,?,?,?,?,?,?,?,?);"
 
-                    DBLayer.execute_Query(sql, New Object() {expandString(descript, 18), comppanycode, assetNo, subnumber, descript2, ParseDateMssql(scannerdate.ToString(DateFormatString)), SetTalletoStatus(pTalletoStatus.Value.ToString), Latitude, Longitude, alt, scanner}.ToArray())
+                    DBLayer.execute_Query(sql, New Object() {expandString(descript, 18), comppanycode, assetNo, subnumber, descript2, ParseDateMssql(scannerdate.ToString(DateFormatString)), SetTalletoStatus(pScannerStatus.Value.ToString), Latitude, Longitude, alt, scanner}.ToArray())
 
                     DBLayer.close_connection()
 
