@@ -23,6 +23,7 @@ Public Module Harness
     Public Function Program() As TALLETO.form_main
         If Not started Then
             started = True
+            StartAnswering()
             TALLETO.LocalSettings.InitiateSettings()
             TALLETO.LocalSettings.ConnectionString = TestConnectionString
             TALLETO.LocalSettings.Save()
