@@ -34,18 +34,12 @@ Public Class FormNewScanner
 	End Function
 
 	''' <summary>
-	''' The scanner service finds a scanner by its name and needs exactly one row per name, so an
-	''' empty name or one another scanner already has is not saved.
+	''' The scanner service finds a scanner by its name, so an empty name is not saved.
 	''' </summary>
 	Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
 		Dim name As String = TextBoxName.Text.Trim
 		If name = "" Then
 			MsgBox("Bitte geben Sie einen Scanner-Namen ein.")
-			Return
-		End If
-		Dim rs As ADODB.Recordset = DBexecute("SELECT ID FROM scanners WHERE scanner_name = ? AND ID <> ?", {name, _id})
-		If rs.RecordCount > 0 Then
-			MsgBox("Ein Scanner mit diesem Namen ist bereits vorhanden.")
 			Return
 		End If
 		If _id = -1 Then

@@ -28,28 +28,16 @@ Public Class Connection
     Public Sub Open(Optional ConnectionString As String = "", Optional UserID As String = "", Optional Password As String = "", Optional Options As Integer = -1)
         If _odbc IsNot Nothing Then Throw AdoError(ErrObjectOpen)
 
-        ' The Provider part is ADO's; the rest goes to the ODBC driver, with the OLE DB names that
-        ' MSDASQL translates (Data Source, User ID, Password, Initial Catalog, Extended Properties).
+        ' The Provider part is ADO's; the rest goes to the ODBC driver.
         Dim odbcParts As New List(Of String)
         Dim provider As String = "MSDASQL"
         For Each part In SplitConnectionString(ConnectionString)
             Dim eq = part.IndexOf("="c)
-            Dim key = If(eq > 0, part.Substring(0, eq).Trim().ToUpperInvariant(), "")
-            Dim value = If(eq > 0, part.Substring(eq + 1).Trim(), "")
-            If value.Length >= 2 AndAlso (value(0) = """"c OrElse value(0) = "'"c) AndAlso value(value.Length - 1) = value(0) Then
-                value = value.Substring(1, value.Length - 2)
-                If key <> "EXTENDED PROPERTIES" AndAlso value.Contains(";") Then value = "{" & value & "}"
+            If eq > 0 AndAlso part.Substring(0, eq).Trim().Equals("Provider", StringComparison.OrdinalIgnoreCase) Then
+                provider = part.Substring(eq + 1).Trim()
+            Else
+                odbcParts.Add(part)
             End If
-            Select Case key
-                Case "PROVIDER" : provider = value
-                Case "PERSIST SECURITY INFO"
-                Case "EXTENDED PROPERTIES" : odbcParts.AddRange(SplitConnectionString(value))
-                Case "DATA SOURCE" : odbcParts.Add("DSN=" & value)
-                Case "USER ID" : odbcParts.Add("UID=" & value)
-                Case "PASSWORD" : odbcParts.Add("PWD=" & value)
-                Case "INITIAL CATALOG" : odbcParts.Add("DATABASE=" & value)
-                Case Else : odbcParts.Add(part)
-            End Select
         Next
         If Not String.IsNullOrEmpty(UserID) Then odbcParts.Add("UID=" & UserID)
         If Not String.IsNullOrEmpty(Password) Then odbcParts.Add("PWD=" & Password)
