@@ -608,11 +608,18 @@ Partial Public Class form_main
     End Sub
 
     ''' <summary>
-    ''' Marks the visible rows whose INCLUDE_IN_LIST is set ("X", as SAP sends it).
+    ''' Marks the visible asset rows whose INCLUDE_IN_LIST is set ("X", as SAP sends it) in tbl_asset;
+    ''' the grid need not show that column.
     ''' </summary>
     Private Sub btnInvKz_Click(sender As Object, e As EventArgs) Handles btnInvKz.Click
+        Dim ids As New List(Of String)
+        Dim rs As ADODB.Recordset = DBexecute("SELECT ID FROM tbl_asset WHERE INCLUDE_IN_LIST = ?", "X")
+        Do While Not rs.EOF
+            ids.Add(Convert.ToString(rs.Fields("ID").Value))
+            rs.MoveNext()
+        Loop
         For Each row As DataGridViewRow In DataGridView1.Rows
-            If row.Visible AndAlso CellText(row, "INCLUDE_IN_LIST") = "X" Then row.Cells(CheckBoxColumnName).Value = True
+            If row.Visible AndAlso AssetType(row) <> "3" AndAlso ids.Contains(CellText(row, "ID")) Then row.Cells(CheckBoxColumnName).Value = True
         Next
     End Sub
 
