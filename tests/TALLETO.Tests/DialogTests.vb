@@ -38,16 +38,8 @@ Public Class DialogTests
         Answer("formExecSQL", Sub(f)
                                   Dim dlg = DirectCast(f, TALLETO.formExecSQL)
                                   dlg.txtSQL.Text = "INSERT INTO scanners (scanner_name, comment) VALUES ('S1', '')"
-                                  ' Mono fires no timer again inside its own tick, so a timer of this
-                                  ' action's own says Yes to the question that Exec asks.
-                                  Using yes As New Timer With {.Interval = 100, .Enabled = True}
-                                      AddHandler yes.Tick, Sub()
-                                                               For Each box In Application.OpenForms.OfType(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList()
-                                                                   box.DialogResult = DialogResult.Yes
-                                                               Next
-                                                           End Sub
-                                      dlg.btnOK.PerformClick()
-                                  End Using
+                                  AnswerMsgBox(DialogResult.Yes)
+                                  dlg.btnOK.PerformClick()
                               End Sub)
         main.SQLStatementToolStripMenuItem.PerformClick()
         Assert.Equal(1, Sql("SELECT * FROM scanners WHERE scanner_name = 'S1'").Rows.Count)

@@ -86,27 +86,38 @@ Public Module Harness
         End If
     End Sub
 
+    ''' <summary>
+    ''' Answers one open modal dialog. The answer runs after the tick, so a dialog that it opens is
+    ''' answered in turn.
+    ''' </summary>
     Private Sub answerTimer_Tick(sender As Object, e As EventArgs) Handles answerTimer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If Not f.Modal OrElse Not f.Visible Then Continue For
+            If Not f.Modal OrElse Not f.Visible OrElse answering.Contains(f) Then Continue For
             Dim text = f.GetType.Name & ": " & f.Text
             Dim msg = f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             If msg IsNot Nothing Then text &= ": " & CStr(msg.GetValue(f))
             Seen.Add(text)
             Console.WriteLine("dialog " & text)
             Dim i = answers.FindIndex(Function(a) a.Key = f.GetType.Name)
+            Dim action As Action(Of Form) = Nothing
             If i >= 0 Then
-                Dim a = answers(i).Value
+                action = answers(i).Value
                 answers.RemoveAt(i)
-                a(f)
             End If
-            If f.Visible AndAlso f.Modal Then
-                If f.DialogResult = DialogResult.None Then f.DialogResult = DialogResult.Cancel
-                f.Close()
-            End If
+            answering.Add(f)
+            f.BeginInvoke(New MethodInvoker(
+                Sub()
+                    If action IsNot Nothing Then action(f)
+                    If f.Visible AndAlso f.Modal Then
+                        If f.DialogResult = DialogResult.None Then f.DialogResult = DialogResult.Cancel
+                        f.Close()
+                    End If
+                    answering.Remove(f)
+                End Sub))
             Exit For
         Next
     End Sub
+    Private ReadOnly answering As New HashSet(Of Form)
 
     ''' <summary>
     ''' Runs as the program, started with the given arguments, answering every dialog with its
