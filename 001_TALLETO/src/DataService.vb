@@ -71,7 +71,7 @@ End Interface
 Public Class DataService
     Implements IDataService
 
-    Private ConnectionString As String = LocalSettings.ConnectionString
+    Private ConnectionString As String = MainModule.ConnectionString
     Private ds As New SelfHostedWcf.DataService
 
     Public Sub New()

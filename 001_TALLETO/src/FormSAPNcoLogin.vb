@@ -44,23 +44,23 @@ Public Class FormSAPNcoLogin
             If CheckBoxSave.Checked Then
                 MsgBox("Verbinden erfolgreich, bitte bestätigen Sie das Passwort zum speichern.")
 
-                FormSavePassword.ShowDialog(TextBoxPasswort.Text)
-
-                Dim SQL As String = "Select * from connsap where host = ? and lang = ? and sysnum = ? and suser = ? and client = ?"
+                Dim SQL As String = "Select * from connsap where applicationserver = ? and lang = ? and sysnum = ? and suser = ? and client = ?"
 
                 Dim conn = DBexecute(SQL, Me.TextBoxHost.Text, Me.TextBoxSprache.Text, Me.TextBoxSysnum.Text, _
                                      Me.TextBoxBenutzer.Text, Me.TextBoxMandant.Text)
 
                 If conn.RecordCount = 0 Then
-                    SQL = "INSERT INTO connsap (host, lang, sysnum, suser, client) VALUES (?, ?, ?, ?, ?) "
+                    SQL = "INSERT INTO connsap (applicationserver, lang, sysnum, suser, client) VALUES (?, ?, ?, ?, ?) "
                     DBexecute(SQL, Me.TextBoxHost.Text, Me.TextBoxSprache.Text, Me.TextBoxSysnum.Text, _
                                          Me.TextBoxBenutzer.Text, Me.TextBoxMandant.Text)
                 Else
-                    SQL = "UPDATE connsap SET host = ?, lang = ?, sysnum = ?, suser = ?, client = ?"
+                    SQL = "UPDATE connsap SET applicationserver = ?, lang = ?, sysnum = ?, suser = ?, client = ?"
                     DBexecute(SQL, Me.TextBoxHost.Text, Me.TextBoxSprache.Text, Me.TextBoxSysnum.Text, _
                                          Me.TextBoxBenutzer.Text, Me.TextBoxMandant.Text)
 
                 End If
+
+                FormSavePassword.ShowDialog(TextBoxPasswort.Text)
             Else
                 MsgBox("Verbinden erfolgreich")
             End If
@@ -88,7 +88,7 @@ Public Class FormSAPNcoLogin
             Me.TextBoxMandant.Text = conn.Fields("client").Value
             Me.TextBoxSprache.Text = conn.Fields("lang").Value
             Me.TextBoxBenutzer.Text = conn.Fields("suser").Value
-            Me.TextBoxHost.Text = conn.Fields("host").Value
+            Me.TextBoxHost.Text = conn.Fields("applicationserver").Value
             Me.TextBoxSysnum.Text = conn.Fields("sysnum").Value
             ' The password is never prefilled and must be typed each time.
             Me.TextBoxPasswort.Text = String.Empty

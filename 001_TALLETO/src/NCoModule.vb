@@ -28,7 +28,7 @@ Module NCoModule
             UseNco = False
         End If
     End Sub
-    Private Sub PrintFromGridView(ByVal AssetDataGridView As DataGridView)
+    Public Sub PrintFromGridView(ByVal AssetDataGridView As DataGridView)
         Dim SapOk As Boolean = True
         Try
             Dim p As RfcDestination = RfcDestinationManager.GetDestination(NCoDestParameter)
@@ -45,7 +45,7 @@ Module NCoModule
         End If
         ' Fetched again because CreateDestination may just have filled the parameters.
         Dim destination As RfcDestination = RfcDestinationManager.GetDestination(NCoDestParameter)  'Connection zu Destination holen
-        Dim func As IRfcFunction = destination.Repository.CreateFunction("Z_FI_ASSET_LABEL_PRINT") 'Funktionsbaustein holen
+        Dim func As IRfcFunction = destination.Repository.CreateFunction("Z_FI_ASSET_LABEL_PRINT_RFC") 'Funktionsbaustein holen
         Dim return1 As IRfcStructure = func.GetStructure("RETURN")   'From the SAP System. The Funktion return is only interessant for the error handling.
         Dim Printer As String = ""
         Dim LabelPrint As Integer = 0
@@ -72,8 +72,8 @@ Module NCoModule
                     ' func is created once and reused. Every row sets all four imports before
                     ' Invoke, so no value carries over from the previous row.
                     func.SetValue("I_BUKRS", row.Cells("COMPANYCODE").Value) 'Give SAP the value that it needs (Like parameters)
-                    func.SetValue("IANLN1", row.Cells("ASSET").Value)
-                    func.SetValue("IANLN2", row.Cells("SUBNUMBER").Value)
+                    func.SetValue("I_ANLN1", row.Cells("ASSET").Value)
+                    func.SetValue("I_ANLN2", row.Cells("SUBNUMBER").Value)
                     func.SetValue("I_PDEST", Printer)   'Depeninding on the scanner printer parameter has to be set -> the printer has to be an SAP printer
                     func.Invoke(destination)           'Invoke function
                     If SapReturnIsError(return1.GetString("TYPE")) Then  'Check if there was an error with the function    (If the Printer is not an SAP printer error will be thrown 10IP -> has to be changed on SAP system)

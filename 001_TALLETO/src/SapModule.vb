@@ -137,7 +137,8 @@ Public Class SapModule
             Dim myParameters = New List(Of Object)()
             Dim sql As StringBuilder = New StringBuilder
             ' The UPDATE has no WHERE, so every row of connsap gets these values. Connect reads
-            ' back only the first row.
+            ' back only the first row; an empty connsap gets that row first.
+            If DataBase.Execute("SELECT * FROM connsap").RecordCount = 0 Then DBexecute("INSERT INTO connsap (pc) VALUES (?)", False)
             sql.Append("UPDATE connsap SET ")
             ' The parameters are positional. Each Add must follow its matching Append, or values
             ' land in the wrong columns.

@@ -336,4 +336,21 @@ Partial Public Class form_main
         End Try
     End Sub
 
+    Private Sub btnLabel_Click(sender As Object, e As EventArgs) Handles btnLabel.Click
+        If UseNco Then
+            PrintFromGridView(DataGridView1)
+            Exit Sub
+        End If
+        If Not server.IsConnected Then SAP_Login(False, False)
+        Dim labelPrint As New clsFI_ASSET_LABEL_PRINT_RFC
+        Dim printed As Integer = 0
+        For Each row As DataGridViewRow In DataGridView1.Rows
+            If CBool(row.Cells("CHECKBOX").Value) Then
+                Dim ret = labelPrint.SetPrintParams(row.Cells("COMPANYCODE").Value, row.Cells("ASSET").Value, row.Cells("SUBNUMBER").Value, "", ReadParameter("PRINTER"))
+                If ret IsNot Nothing AndAlso Not ret.isError Then printed += 1
+            End If
+        Next
+        MsgBox(printed & " Label gedruckt an " & ReadParameter("PRINTER"))
+    End Sub
+
 End Class

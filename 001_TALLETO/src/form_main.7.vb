@@ -112,6 +112,7 @@ Partial Public Class form_main
 
 
 	Private Sub SchreibenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SchreibenToolStripMenuItem.Click
+		btnWriteSAP_Click(sender, e)
 	End Sub
 
 	Private Sub btnMarkAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMarkAll.Click
@@ -310,10 +311,11 @@ Partial Public Class form_main
             Dim ws_uri As New Uri(soap_IPAddress)
 
             ' The service reads its connection string from the registry. It is aligned with the
-            ' local settings before the host starts, and the change is logged.
-            If SelfHostedWcf.MRegistry.AccessDatabaseString <> LocalSettings.ConnectionString Then
-                LogEntry("Registry entry access was changed to: " & LocalSettings.ConnectionString & " from: " & SelfHostedWcf.MRegistry.AccessDatabaseString, LogTypes.LogTypWarning)
-                SelfHostedWcf.MRegistry.AccessDatabaseString = LocalSettings.ConnectionString
+            ' program's open database (-o wins over settings.xml) before the host starts, and the
+            ' change is logged.
+            If SelfHostedWcf.MRegistry.AccessDatabaseString <> MainModule.ConnectionString Then
+                LogEntry("Registry entry access was changed to: " & MainModule.ConnectionString & " from: " & SelfHostedWcf.MRegistry.AccessDatabaseString, LogTypes.LogTypWarning)
+                SelfHostedWcf.MRegistry.AccessDatabaseString = MainModule.ConnectionString
             End If
             ' The default of 1 applies only when the lookup succeeds. A failed query or a
             ' non-numeric value raises an error and sets level 5.

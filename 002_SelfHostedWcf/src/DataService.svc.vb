@@ -743,6 +743,8 @@ Public Class DataService : Implements IDataService
                 End If
             Else
                 Dim ocl As clsFI_ASSET_LABEL_PRINT_RFC = New clsFI_ASSET_LABEL_PRINT_RFC
+                ' Its SAP logon reads connsap through DBLayer and closes the shared connection.
+                DBLayer.open_connection(connectionString)
                 For i As Integer = 0 To assetId.Count - 1
                     Dim assetReco As ADODB.Recordset = DBLayer.execute_Query("select * from tbl_asset where ID = ?", New Object() {assetId(i)})
                     If assetReco.RecordCount = 1 Then

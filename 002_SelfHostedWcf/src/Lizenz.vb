@@ -23,7 +23,7 @@ Public Module Lizenz
 
             Return String.Empty
         Catch ex As Exception
-            Return My.User.Name
+            Return Environment.UserName
         End Try
     End Function
 

@@ -92,7 +92,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("127.0.0.1")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:6525/DataService")>  _
         Public Property IPADDRESS() As String
             Get
                 Return CType(Me("IPADDRESS"),String)
