@@ -46,18 +46,9 @@ Public Class SapNcoTests
                                                     Dim s = DirectCast(f, TALLETO.FormSavePassword)
                                                     s.TextBoxPasswort.Text = password
                                                     s.CheckBoxPcVerschlüsselung.Checked = True
-                                                    ClickClosingMessageBoxes(s.ButtonSpeichern)
+                                                    s.ButtonSpeichern.PerformClick()
                                                 End Sub)
         main.LoginToolStripMenuItem.PerformClick()
-    End Sub
-
-    ''' <summary>Clicks a button inside an answer, closing the message boxes it opens: the answering timer does not tick again meanwhile.</summary>
-    Private Shared Sub ClickClosingMessageBoxes(button As Button)
-        Using t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(m) m.GetType.Name = "MessageBoxForm").ToList().ForEach(Sub(m) m.Close())
-            t.Start()
-            button.PerformClick()
-        End Using
     End Sub
 
     ''' <summary>Loads the grid from the database and marks the rows of the given assets.</summary>
