@@ -10,10 +10,10 @@ if [ -z "$TALLETO_TEST_ODBC" ]; then
 fi
 export TALLETO_TEST_ODBC MONO_IOMAP=all XDG_CONFIG_HOME=$(mktemp -d)
 bin=tests/TALLETO.Tests/bin/Release/net48
-runner=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
+runner=$(ls -d "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 xml=$(mktemp)
 set +e
-xvfb-run -a -s '-screen 0 1280x1024x24 -nolisten tcp' mono "$runner" "$bin/TALLETO.Tests.exe" -parallel none -noshadow -xml "$xml" "$@"
+timeout 2400 xvfb-run -a -s '-screen 0 1280x1024x24 -nolisten tcp' mono "$runner" "$bin/TALLETO.Tests.exe" -parallel none -noshadow -xml "$xml" "$@"
 rc=$?
 set -e
 python3 - "$xml" <<'PY'
