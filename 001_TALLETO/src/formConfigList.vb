@@ -11,7 +11,7 @@ Public Class formConfigList
             If DataBaseIsMSSQL() Then
                 'MSSQL
                 conn = New Odbc.OdbcConnection
-                conn.ConnectionString = LocalSettings.ConnectionString
+                conn.ConnectionString = MainModule.ConnectionString
 
                 conn.Open()
                 ' ORDER BY pos keeps the grid in display order.
@@ -22,7 +22,7 @@ Public Class formConfigList
                 dataAdapter.Fill(Talleto_dataDataSet, "tbl_asset_config")
 
             Else
-                OledbConn = New OleDb.OleDbConnection(LocalSettings.ConnectionString)
+                OledbConn = New OleDb.OleDbConnection(MainModule.ConnectionString)
                 'AccessDB
                 OledbConn.Open()
                 OledbAdapter = New OleDb.OleDbDataAdapter("SELECT * FROM tbl_asset_config ORDER BY pos", OledbConn)

@@ -16,6 +16,7 @@ Public Class formDBSettings
 
         Try
             DataBase.Open(LocalSettings.ConnectionString)
+            MainModule.ConnectionString = LocalSettings.ConnectionString
             Try
                 form_main.CreateColorTable()
             Catch ex As Exception

@@ -16,7 +16,7 @@ Public Class formParameter
         Try
             If DataBaseIsMSSQL() = True Then
                 conn = New System.Data.Odbc.OdbcConnection
-                conn.ConnectionString = LocalSettings.ConnectionString
+                conn.ConnectionString = MainModule.ConnectionString
                 conn.Open()
                 dataAdapter = New System.Data.Odbc.OdbcDataAdapter("SELECT * FROM station_parameter ORDER BY ID ASC", conn)
                 'dataAdapter.FillSchema(...) retrieves schema information about the table and loads it into the specified DataTable.
@@ -24,7 +24,7 @@ Public Class formParameter
                 dataAdapter.FillSchema(Talleto_dataDataSet, SchemaType.Source, "station_parameter")
                 dataAdapter.Fill(Talleto_dataDataSet, "station_parameter")
             Else
-                OledbConn = New System.Data.OleDb.OleDbConnection(LocalSettings.ConnectionString)
+                OledbConn = New System.Data.OleDb.OleDbConnection(MainModule.ConnectionString)
                 OledbConn.Open()
                 OledbAdapter = New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM station_parameter ORDER BY ID ASC", OledbConn)
                 'dataAdapter.FillSchema(...) retrieves schema information about the table and loads it into the specified DataTable.

@@ -15,7 +15,7 @@ Public Class formt4sconfig
         Try
             If DataBaseIsMSSQL() Then
                 conn = New OdbcConnection()
-                conn.ConnectionString = LocalSettings.ConnectionString()
+                conn.ConnectionString = MainModule.ConnectionString
                 conn.Open()
                 dataAdapter = New OdbcDataAdapter("SELECT * FROM t4s_config", conn)
                 ' FillSchema loads the primary key from the source table; without it
@@ -23,7 +23,7 @@ Public Class formt4sconfig
                 dataAdapter.FillSchema(Talleto_dataDataSet, SchemaType.Source, "t4s_config")
                 dataAdapter.Fill(Talleto_dataDataSet, "t4s_config")
             Else
-                OledbConn = New OleDbConnection(LocalSettings.ConnectionString)
+                OledbConn = New OleDbConnection(MainModule.ConnectionString)
                 OledbConn.Open()
                 OledbAdapter = New OleDbDataAdapter("SELECT * FROM t4s_config ORDER BY xkey", OledbConn)
                 OledbAdapter.FillSchema(Talleto_dataDataSet, SchemaType.Source, "t4s_config")

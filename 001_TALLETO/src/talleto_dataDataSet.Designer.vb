@@ -841,9 +841,9 @@ Namespace talleto_dataDataSetTableAdapters
         
         Friend Shared Function CreateConnection() As Global.System.Data.Common.DbConnection
             If DataBaseIsMSSQL() Then
-                Return New Global.System.Data.Odbc.OdbcConnection(StripProvider(LocalSettings.ConnectionString))
+                Return New Global.System.Data.Odbc.OdbcConnection(StripProvider(MainModule.ConnectionString))
             End If
-            Return New Global.System.Data.OleDb.OleDbConnection(LocalSettings.ConnectionString)
+            Return New Global.System.Data.OleDb.OleDbConnection(MainModule.ConnectionString)
         End Function
         
         Friend Shared Function CreateDataAdapter() As Global.System.Data.Common.DbDataAdapter

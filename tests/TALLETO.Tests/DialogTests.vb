@@ -9,24 +9,51 @@ Public Class DialogTests
         Sql("INSERT INTO station_parameter (station, xparameter, xvalue) VALUES ('$$TALLETO', ?, ?)", name, value)
     End Sub
 
+    ''' <summary>Changes the first row's column in the dialog's table, if it shows one, then clicks its save button.</summary>
+    Private Shared Sub EditAndSave(f As Form, table As String, column As String, value As String, saveButton As String)
+        Dim data = DirectCast(f.GetType.GetField("_Talleto_dataDataSet", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance).GetValue(f), System.Data.DataSet)
+        If data.Tables(table).Rows.Count = 0 Then Return
+        data.Tables(table).Rows(0)(column) = value
+        CType(f.Controls.Find(saveButton, True)(0), Button).PerformClick()
+    End Sub
+
     <Fact>
-    Public Sub ExpertMenusShowTheirTablesAndListAnzeigeReloadsTheGrid()
+    Public Sub ExpertMenusShowAndSaveTheOpenDatabaseAndListAnzeigeReloadsTheGrid()
         Dim main = Program()
         ClearData()
         SetParameter("WELCOME", "x")
         Sql("DELETE FROM t4s_config WHERE xkey = 'DIALOGTEST'")
         Sql("INSERT INTO t4s_config (xkey, xvalue, rem) VALUES ('DIALOGTEST', '1', '')")
+        Dim oldText = Sql("SELECT htext FROM tbl_asset_config ORDER BY pos").Rows(0)(0)
         Dim shown As New Dictionary(Of String, Integer)
         For Each name In {"formParameter", "formConfigList", "formt4sconfig"}
-            Answer(name, Sub(f) shown(f.GetType.Name) = CType(f.Controls.Find("DataGridView1", True)(0), DataGridView).Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
+            Answer(name, Sub(f)
+                             shown(f.GetType.Name) = CType(f.Controls.Find("DataGridView1", True)(0), DataGridView).Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow)
+                             Select Case f.GetType.Name
+                                 Case "formParameter" : EditAndSave(f, "station_parameter", "xvalue", "y", "Button1")
+                                 Case "formConfigList" : EditAndSave(f, "tbl_asset_config", "htext", "Neu", "btnSave")
+                                 Case Else : EditAndSave(f, "t4s_config", "xvalue", "2", "Button1")
+                             End Select
+                         End Sub)
         Next
         main.DataGridView1.Columns.Clear()
-        main.ParameterToolStripMenuItem1.PerformClick()
-        main.ListAnzeigeToolStripMenuItem.PerformClick()
-        main.ConnectorToolStripMenuItem.PerformClick()
+        ' settings.xml names another database than the one the program opened (as with -o).
+        TALLETO.LocalSettings.ConnectionString = main.getDefaultMDBpath()
+        Try
+            main.ParameterToolStripMenuItem1.PerformClick()
+            main.ListAnzeigeToolStripMenuItem.PerformClick()
+            main.ConnectorToolStripMenuItem.PerformClick()
+        Finally
+            TALLETO.LocalSettings.ConnectionString = TestConnectionString
+        End Try
+        Dim newText = Sql("SELECT htext FROM tbl_asset_config ORDER BY pos").Rows(0)(0)
+        Sql("UPDATE tbl_asset_config SET htext = ? WHERE htext = 'Neu'", oldText)
         Assert.Equal(1, shown("formParameter"))
         Assert.Equal(Sql("SELECT * FROM tbl_asset_config").Rows.Count, shown("formConfigList"))
         Assert.Equal(Sql("SELECT * FROM t4s_config").Rows.Count, shown("formt4sconfig"))
+        Assert.Equal("y", Sql("SELECT xvalue FROM station_parameter").Rows(0)(0))
+        Assert.Equal("Neu", newText)
+        Assert.Equal(1, Sql("SELECT * FROM t4s_config WHERE xvalue = '2'").Rows.Count)
         Assert.NotEmpty(main.DataGridView1.Columns)
     End Sub
 
@@ -80,7 +107,12 @@ Public Class DialogTests
         TALLETO.LocalSettings.ConnectionString = ""
         dlg.CheckBoxLoadfromDB.Checked = Not oldLoad
         TALLETO.DataBase.Close()
+        TALLETO.MainModule.ConnectionString = main.getDefaultMDBpath()
         dlg.btnOK.PerformClick()
+        Dim t4sRows = -1
+        Answer("formt4sconfig", Sub(f) t4sRows = CType(f.Controls.Find("DataGridView1", True)(0), DataGridView).Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
+        main.ConnectorToolStripMenuItem.PerformClick()
+        TALLETO.MainModule.ConnectionString = TestConnectionString
         Dim newLoad = TALLETO.My.Settings.DB_load
         TALLETO.My.Settings.DB_load = oldLoad
         TALLETO.My.Settings.Save()
@@ -89,6 +121,7 @@ Public Class DialogTests
         Assert.Equal(TestConnectionString, TALLETO.LocalSettings.ConnectionString)
         Assert.False(dlg.Visible)
         Assert.Equal(1, TALLETO.DataBase.Execute("SELECT 1").RecordCount)
+        Assert.Equal(Sql("SELECT * FROM t4s_config").Rows.Count, t4sRows)
     End Sub
 
     <Fact>
