@@ -515,6 +515,7 @@ Friend Class FormFilter
         CheckBoxRoom.Checked = False
         CheckBoxDateAfter.Checked = False
         CheckBoxDateBefore.Checked = False
+        CheckBoxInventoryId.Checked = False
 
         ' Changes only the checkbox. form_main.ShowEquipment is set only when OK is pressed.
         CheckBoxShowEquipment.Checked = True
@@ -529,11 +530,14 @@ Friend Class FormFilter
         ComboBoxRoom.Items.AddRange(roomOptions.ToArray)
         ComboBoxClass.Items.Clear()
         ComboBoxClass.Items.AddRange(classOptions.ToArray)
+        ComboBoxInventoryId.Items.Clear()
+        ComboBoxInventoryId.Items.AddRange(InventoryIdOptions.ToArray)
 
         ListBoxStatus.Items.Clear()
         ListBoxClass.Items.Clear()
         ListBoxCostcenter.Items.Clear()
         ListBoxRoom.Items.Clear()
+        ListBoxInventoryId.Items.Clear()
 
         ' Both pickers go back to today. Their boxes are already unchecked above, so the dates are
         ' ignored until checked again.

@@ -108,7 +108,7 @@ Module NCoModule
                     If rs1.Fields("pc").Value = "1" Then
                         pass = Encryption.AES_Decrypt(rs1.Fields("sappassword").Value.ToString, SelfHostedWcf.Lizenz.PCID)
                     Else
-                        pass = Encryption.AES_Decrypt(rs1.Fields("sappassword").Value.ToString, "<SAP_PASSWORD_KEY>")
+                        pass = Encryption.AES_Decrypt(rs1.Fields("sappassword").Value.ToString, "<ENCRYPTION_KEY>")
                     End If
                     If IsNothing(rs1.Fields("suser")) Or IsNothing(pass) Or IsNothing(rs1.Fields("client")) Or IsNothing(rs1.Fields("sysnum")) Or IsNothing(rs1.Fields("applicationserver")) Or IsNothing(rs1.Fields("lang")) Then
                         Throw New System.Exception("Login Information Missing")    'Check that all the info is present<-exceptionhandling to abort the login
@@ -165,7 +165,7 @@ Module NCoModule
                 If rs1.Fields("pc").Value = "1" Then
                     pass = Encryption.AES_Decrypt(rs1.Fields("sappassword").Value.ToString, SelfHostedWcf.Lizenz.PCID)
                 Else
-                    pass = Encryption.AES_Decrypt(rs1.Fields("sappassword").Value.ToString, "<SAP_PASSWORD_KEY>")
+                    pass = Encryption.AES_Decrypt(rs1.Fields("sappassword").Value.ToString, "<ENCRYPTION_KEY>")
                 End If
                 If IsNothing(rs1.Fields("suser")) Or IsNothing(pass) Or IsNothing(rs1.Fields("client")) Or IsNothing(rs1.Fields("sysnum")) Or IsNothing(rs1.Fields("applicationserver")) Or IsNothing(rs1.Fields("lang")) Then
                     Throw New System.Exception("Login Information Missing")
@@ -244,7 +244,7 @@ Module NCoModule
                 If rs1.Fields("pc").Value = "1" Then
                     pass = Encryption.AES_Decrypt(rs1.Fields("sappassword").Value.ToString, SelfHostedWcf.Lizenz.PCID)
                 Else
-                    pass = Encryption.AES_Decrypt(rs1.Fields("sappassword").Value.ToString, "<SAP_PASSWORD_KEY>")
+                    pass = Encryption.AES_Decrypt(rs1.Fields("sappassword").Value.ToString, "<ENCRYPTION_KEY>")
                 End If
                 If IsNothing(rs1.Fields("suser")) Or IsNothing(pass) Or IsNothing(rs1.Fields("client")) Or IsNothing(rs1.Fields("sysnum")) Or IsNothing(rs1.Fields("applicationserver")) Or IsNothing(rs1.Fields("lang")) Then
                     Throw New System.Exception("Login Information Missing")

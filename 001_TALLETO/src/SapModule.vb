@@ -52,7 +52,7 @@ Public Class SapModule
                     If rs.Fields("pc").Value = "1" Then
                         SapPW = AES_Decrypt(rs.Fields("sappassword").Value.ToString, SelfHostedWcf.Lizenz.PCID)
                     Else
-                        SapPW = AES_Decrypt(rs.Fields("sappassword").Value.ToString, "test123")
+                        SapPW = AES_Decrypt(rs.Fields("sappassword").Value.ToString, "<ENCRYPTION_KEY>")
                     End If
                     If IsNothing(rs.Fields("suser")) Or IsNothing(SapPW) Or IsNothing(rs.Fields("client")) Or IsNothing(rs.Fields("sysnum")) Or IsNothing(rs.Fields("applicationserver")) Or IsNothing(rs.Fields("lang")) Then
                         Throw New Exception("Login Information Missing")

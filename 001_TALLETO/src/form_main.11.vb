@@ -347,7 +347,11 @@ Partial Public Class form_main
         For Each row As DataGridViewRow In DataGridView1.Rows
             If CBool(row.Cells("CHECKBOX").Value) Then
                 Dim ret = labelPrint.SetPrintParams(row.Cells("COMPANYCODE").Value, row.Cells("ASSET").Value, row.Cells("SUBNUMBER").Value, "", ReadParameter("PRINTER"))
-                If ret IsNot Nothing AndAlso Not ret.isError Then printed += 1
+                If ret IsNot Nothing AndAlso ret.isError Then
+                    MsgBox(ret.RMESSAGE)
+                ElseIf ret IsNot Nothing Then
+                    printed += 1
+                End If
             End If
         Next
         MsgBox(printed & " Label gedruckt an " & ReadParameter("PRINTER"))

@@ -49,6 +49,7 @@ Partial Public Class form_main
             Dim iValue As String = ""
             Dim NeedUpdate As Boolean = False
             While Not recset.EOF
+                NeedUpdate = False
 
                 iValue = recset.Fields("EQUIPMENT").Value
 

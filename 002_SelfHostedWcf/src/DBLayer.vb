@@ -86,6 +86,12 @@ Public Class DBLayer
                 ' Reset on each pass so that one string's length does not carry over to the next
                 ' parameter.
                 param_length = 25  'inizialize to short string
+                ' Nothing or an empty string becomes a single space so the declared size is at least 1.
+                ' The caller's array element is overwritten too, so the caller sees " "
+                ' afterwards.
+                If IsNothing(params(c)) Or String.Empty.Equals(params(c)) Then
+                    params(c) = " "
+                End If
                 ' Types are matched exactly, so Long, Decimal, Single and every other type fall
                 ' through to the string branch.
                 If GetType(System.DateTime) = params(c).GetType Then
@@ -99,12 +105,6 @@ Public Class DBLayer
                 Else
                     'we assume strings
                     adoParamType = DataTypeEnum.adVarChar
-                    ' An empty string becomes a single space so the declared size is at least 1.
-                    ' The caller's array element is overwritten too, so the caller sees " "
-                    ' afterwards.
-                    If IsNothing(params(c)) Or String.Empty.Equals(params(c)) Then
-                        params(c) = " "
-                    End If
                     'https://msdn.microsoft.com/it-it/library/windows/desktop/ms722636(v=vs.85).aspx
                     param_length = params(c).length
                 End If
@@ -270,6 +270,9 @@ Public Class DBLayer
             Dim param_length As Integer = 25
             For c As Integer = 0 To (params.Count() - 1)
                 param_length = 25  'inizialize to short string
+                If IsNothing(params(c)) Or String.Empty.Equals(params(c)) Then
+                    params(c) = " "
+                End If
                 If GetType(System.DateTime) = params(c).GetType Then
                     adoParamType = DataTypeEnum.adDBTimeStamp
                 ElseIf GetType(Boolean) = params(c).GetType Then
@@ -281,9 +284,6 @@ Public Class DBLayer
                 Else
                     'we assume strings
                     adoParamType = DataTypeEnum.adVarChar
-                    If IsNothing(params(c)) Or String.Empty.Equals(params(c)) Then
-                        params(c) = " "
-                    End If
                     'https://msdn.microsoft.com/it-it/library/windows/desktop/ms722636(v=vs.85).aspx
                     param_length = params(c).length
                 End If
@@ -360,6 +360,9 @@ Public Class DBLayer
             Dim param_length As Integer = 25
             For c As Integer = 0 To (params.Count() - 1)
                 param_length = 25  'inizialize to short string
+                If IsNothing(params(c)) Or String.Empty.Equals(params(c)) Then
+                    params(c) = " "
+                End If
                 If GetType(System.DateTime) = params(c).GetType Then
                     adoParamType = DataTypeEnum.adDBTimeStamp
                 ElseIf GetType(Boolean) = params(c).GetType Then
@@ -371,9 +374,6 @@ Public Class DBLayer
                 Else
                     'we assume strings
                     adoParamType = DataTypeEnum.adVarChar
-                    If IsNothing(params(c)) Or String.Empty.Equals(params(c)) Then
-                        params(c) = " "
-                    End If
                     'https://msdn.microsoft.com/it-it/library/windows/desktop/ms722636(v=vs.85).aspx
                     param_length = params(c).length
                 End If

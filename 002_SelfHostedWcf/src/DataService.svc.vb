@@ -766,6 +766,7 @@ Public Class DataService : Implements IDataService
                             If b.isError Then
                                 anyError = True
                                 errorsa += 1
+                                returnCode = "0"
                                 ClassLog.LogDisplay(b.ErrorText, ClassLog.LogTypes.LogTypeError)
                             End If
                         End If

@@ -33,7 +33,7 @@ Public Class Sap
                     If tb.Fields("pc").Value = "1" Then
                         sapPassword = Encryption.AES_Decrypt(tb.Fields("sappassword").Value.ToString(), Lizenz.PCID)
                     Else
-                        sapPassword = Encryption.AES_Decrypt(tb.Fields("sappassword").Value.ToString(), "test123")
+                        sapPassword = Encryption.AES_Decrypt(tb.Fields("sappassword").Value.ToString(), "<ENCRYPTION_KEY>")
                     End If
                     If IsNothing(tb.Fields("suser")) = True Or IsNothing(sapPassword) = True Or IsNothing(tb.Fields("client")) = True Or IsNothing(tb.Fields("sysnum")) = True Or IsNothing(tb.Fields("applicationserver")) = True Or IsNothing(tb.Fields("lang")) = True Then
                         Throw New Exception("Login Information Missing")

@@ -28,7 +28,7 @@ Module ServerNcoModule
                     If sap.Fields("pc").Value = "1" Then
                         ss = Encryption.AES_Decrypt(sap.Fields("sappassword").Value.ToString, Lizenz.PCID)
                     Else
-                        ss = Encryption.AES_Decrypt(sap.Fields("sappassword").Value.ToString, "<ENCRYPTION_KEY_PLACEHOLDER>")
+                        ss = Encryption.AES_Decrypt(sap.Fields("sappassword").Value.ToString, "<ENCRYPTION_KEY>")
                     End If
 
                     If IsNothing(sap.Fields("suser")) _
@@ -92,7 +92,7 @@ Module ServerNcoModule
                     If sap.Fields("pc").Value = "1" Then
                         ss = Encryption.AES_Decrypt(sap.Fields("sappassword").Value.ToString, Lizenz.PCID)
                     Else
-                        ss = Encryption.AES_Decrypt(sap.Fields("sappassword").Value.ToString, "<ENCRYPTION_KEY_PLACEHOLDER>")
+                        ss = Encryption.AES_Decrypt(sap.Fields("sappassword").Value.ToString, "<ENCRYPTION_KEY>")
                     End If
 
                     If IsNothing(sap.Fields("suser")) _
@@ -165,7 +165,7 @@ Module ServerNcoModule
             If sap.Fields("pc").Value = "1" Then
                 ss = Encryption.AES_Decrypt(sap.Fields("sappassword").Value.ToString, Lizenz.PCID)
             Else
-                ss = Encryption.AES_Decrypt(sap.Fields("sappassword").Value.ToString, "<ENCRYPTION_KEY_PLACEHOLDER>")
+                ss = Encryption.AES_Decrypt(sap.Fields("sappassword").Value.ToString, "<ENCRYPTION_KEY>")
             End If
 
             If IsNothing(sap.Fields("suser")) _

@@ -76,6 +76,20 @@ Public Class GridTests
     End Sub
 
     <Fact>
+    Public Sub FilterResetAlsoDropsTheInventoryRunFilter()
+        Sql("UPDATE tbl_asset SET INVENTORY_RUN_ID = 7 WHERE ASSET = '000000100001'")
+        Click("btnLoad_Click")
+        main.ApplyFilter(New TALLETO.FilterOptions With {.filterInventoryId = True, .inventoryId = New List(Of String) From {"7"}})
+        Answer("FormFilter", Sub(f)
+                                 Dim filter = DirectCast(f, TALLETO.FormFilter)
+                                 filter.ButtonReset.PerformClick()
+                                 filter.DoneButton.PerformClick()
+                             End Sub)
+        Click("ButtonFilter_Click")
+        Assert.Equal({"+Anlage 1", "+E1", "+E2", "+Anlage 2", "+Anlage 3"}, Shown())
+    End Sub
+
+    <Fact>
     Public Sub ImageClickClosesAndOpensTheEquipmentRows()
         Click("btnLoad_Click")
         Dim e As New DataGridViewCellEventArgs(grid.Columns("IMAGE").Index, Row("Anlage 1").Index)
@@ -116,6 +130,17 @@ Public Class GridTests
         Assert.Equal({"R9", "R2", "R1"}, Sql("SELECT ROOM FROM tbl_asset ORDER BY ASSET").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
         Assert.Equal({"R1", "R7", "R1"}, Sql("SELECT ROOM FROM tbl_equipment ORDER BY EQUIPMENT").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
         Assert.Equal("R9", Row("Anlage 1").Cells("ROOM").Value)
+    End Sub
+
+    <Fact>
+    Public Sub SaveKeepsTheStoredDateOfEquipmentWhoseDateWasEmptied()
+        Click("btnLoad_Click")
+        Row("E1").Cells("CHECKBOX").Value = True
+        Row("E1").Cells("XDATE").Value = New Date(2025, 1, 5).ToString(TALLETO.MainModule.DateFormatString)
+        Row("E2").Cells("CHECKBOX").Value = True
+        Row("E2").Cells("XDATE").Value = ""
+        Click("Button3_Click")
+        Assert.Equal({New Date(2025, 1, 5), New Date(2024, 3, 15)}, Sql("SELECT XDATE FROM tbl_equipment WHERE EQUIPMENT IN ('E1', 'E2') ORDER BY EQUIPMENT").Rows.Cast(Of DataRow).Select(Function(r) CDate(r(0)).Date).ToArray())
     End Sub
 
     <Fact>

@@ -74,7 +74,7 @@ Public Class SapGuiTests
     End Sub
 
     <Fact>
-    Public Sub DruckenPrintsTheMarkedAssetsLabel()
+    Public Sub DruckenPrintsTheMarkedAssetsLabelAndShowsSapsRefusal()
         Dim file = SapSystem(Notebook)
         Sql("INSERT INTO station_parameter (station, xparameter, xvalue) VALUES ('$$TALLETO', ?, ?)", "PRINTER", "LP01")
         Sql("INSERT INTO tbl_asset (ASSET, SUBNUMBER, COMPANYCODE, XDATE) VALUES (?, ?, ?, ?)", "000000001000", "0000", "1000", New Date(2024, 1, 1))
@@ -86,6 +86,10 @@ Public Class SapGuiTests
         Assert.EndsWith("1 Label gedruckt an LP01", Seen.Last())
         Dim spool = Path.ChangeExtension(file, Nothing) & ".spool.txt"
         Assert.Contains(vbTab & "LP01" & vbTab & "1000" & vbTab & "000000001000" & vbTab, IO.File.ReadAllText(spool))
+        Sql("UPDATE station_parameter SET xvalue = ? WHERE xparameter = ?", "DRUCKER99", "PRINTER")
+        click("btnLabel_Click")
+        Assert.Contains(Seen, Function(s) s.EndsWith("Output device DRUCKER99 is not known"))
+        Assert.EndsWith("0 Label gedruckt an DRUCKER99", Seen.Last())
     End Sub
 
 End Class

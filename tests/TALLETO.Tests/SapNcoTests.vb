@@ -34,7 +34,7 @@ Public Class SapNcoTests
     End Function
 
     ''' <summary>Menu SAP > Login with the given password, answering the logon dialog (and, with save, the password dialog).</summary>
-    Private Sub Login(password As String, Optional save As Boolean = False)
+    Private Sub Login(password As String, Optional save As Boolean = False, Optional pcKey As Boolean = False)
         Answer("FormSAPNcoLogin", Sub(f)
                                       Dim l = DirectCast(f, TALLETO.FormSAPNcoLogin)
                                       l.TextBoxHost.Text = "sap.example" : l.TextBoxSysnum.Text = "00" : l.TextBoxMandant.Text = "100"
@@ -45,7 +45,7 @@ Public Class SapNcoTests
         If save Then Answer("FormSavePassword", Sub(f)
                                                     Dim s = DirectCast(f, TALLETO.FormSavePassword)
                                                     s.TextBoxPasswort.Text = password
-                                                    s.CheckBoxPcVerschlüsselung.Checked = True
+                                                    s.CheckBoxPcVerschlüsselung.Checked = pcKey
                                                     s.ButtonSpeichern.PerformClick()
                                                 End Sub)
         main.LoginToolStripMenuItem.PerformClick()
@@ -66,7 +66,7 @@ Public Class SapNcoTests
     <Fact>
     Public Sub LoginSavesWhatTheSilentLoginReads()
         StandIn("")
-        Login("secret", save:=True)
+        Login("secret", save:=True, pcKey:=True)
         Dim row = Sql("SELECT applicationserver FROM connsap").Rows
         Assert.Equal(1, row.Count)
         Assert.Equal("sap.example", row(0)("applicationserver"))
@@ -137,12 +137,13 @@ Public Class SapNcoTests
     End Sub
 
     <Fact>
-    Public Sub DruckenPrintsTheMarkedRowsOnThePrinter()
+    Public Sub DruckenInANewStartLogsOnWithTheSavedLoginAndPrintsTheMarkedRows()
         StandIn(Asset("000000001000") & Asset("000000001001"))
         AddAsset("000000001000")
         AddAsset("000000001001")
         Sql("INSERT INTO station_parameter (station, xparameter, xvalue) VALUES ('$$TALLETO', 'PRINTER', 'LP01')")
-        Login("secret")
+        Login("secret", save:=True)
+        TALLETO.NCoModule.NCoDestParameter = New SAP.Middleware.Connector.RfcConfigParameters
         LoadAndMark("000000001001")
         main.GetType.GetMethod("btnLabel_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {main.btnLabel, EventArgs.Empty})
         Dim spool = File.ReadAllLines(Path.ChangeExtension(data, ".spool.txt"))

@@ -107,25 +107,39 @@ Public Class WebServiceTests
         Assert.Equal("OK", Sql("SELECT TALLETO_STATUS FROM tbl_equipment WHERE EQUIPMENT = ?", "10000009".PadRight(18)).Rows(0)(0))
         Assert.Equal("1", Service().checkRunFinished(run))
         Assert.Equal(1, CInt(Sql("SELECT finished FROM inventory_run").Rows(0)(0)))
+        ' An asset not yet in tbl_asset, sent without DESCRIPT2 and position, is added.
+        Assert.Equal("1", Service().SetRunEntry2(-1, Scan("TYPE", "ASSET", "ASSET", "000000002000", "SUBNUMBER", "0000", "COMPANYCODE", "1000",
+                                                         "DESCRIPT", "Neu", "QUANTITY", "1", "SCANNER_STATUS", "S", "TALLETO_STATUS", "NEW", "XDATE", today, "SCANNER_NAME", "MDE1")))
+        Assert.Equal("Neu", Sql("SELECT DESCRIPT FROM tbl_asset WHERE ASSET = ?", "000000002000").Rows(0)(0))
     End Sub
 
     <Fact>
-    Public Sub Print_ReachesTheSapStandIn_ByNCoAndByTheControl()
+    Public Sub Print_ReachesTheSapStandIn_ByNCoAndByTheControl_WithThePasswordSavedEitherWay()
         AssetInRun()
         Dim sap = Path.Combine(Path.GetTempPath(), "h8-sap-" & Guid.NewGuid().ToString("N") & ".xml")
         File.WriteAllText(sap, "<SapSystem><User Name=""TESTER"" Password=""secret"" Client=""100"" /><Printer Name=""LP01"" />" &
                                "<Asset COMPANYCODE=""1000"" ASSET=""000000001000"" SUBNUMBER=""0000"" DESCRIPT=""Notebook"" /></SapSystem>")
-        Assert.NotNull(TALLETO.My.Application) ' the password is stored as the program does: as its Windows user
         Sql("INSERT INTO connsap (client, applicationserver, sysnum, lang, suser, sappassword, pc) VALUES (?, ?, ?, ?, ?, ?, ?)",
-            "100", sap, "00", "DE", "TESTER", TALLETO.Encryption.AES_Encrypt("secret", SelfHostedWcf.Lizenz.PCID), 1)
+            "100", sap, "00", "DE", "TESTER", "", 0)
         Sql("INSERT INTO station_parameter (station, xparameter, xvalue) VALUES (?, ?, ?), (?, ?, ?)", "$$TALLETO", "PRINTER", "LP01", "$$TALLETO", "USENCO", "YES")
         Dim id = CInt(Sql("SELECT ID FROM tbl_asset").Rows(0)(0))
-        Assert.Equal("1", Service().Print(id))
-        Sql("UPDATE station_parameter SET xvalue = ? WHERE xparameter = ?", "NO", "USENCO")
-        Assert.Equal("1", Service().PrintList(New List(Of Integer) From {id}))
-        Assert.Equal("1", Service().PrintbyAsset("1000", "000000001000", "0000", "MDE1"))
+        For Each pcKey In {False, True}
+            ' The password is saved as the program saves it: FormSavePassword, "PC-spezifisch" as given.
+            Dim savePassword As New TALLETO.FormSavePassword
+            savePassword.Show()
+            savePassword.TextBoxPasswort.Text = "secret"
+            savePassword.CheckBoxPcVerschlüsselung.Checked = pcKey
+            savePassword.ButtonSpeichern.PerformClick()
+            Sql("UPDATE station_parameter SET xvalue = ? WHERE xparameter = ?", "YES", "USENCO")
+            Assert.Equal("1", Service().Print(id))
+            Sql("UPDATE station_parameter SET xvalue = ? WHERE xparameter = ?", "NO", "USENCO")
+            Assert.Equal("1", Service().PrintList(New List(Of Integer) From {id}))
+            Assert.Equal("1", Service().PrintbyAsset("1000", "000000001000", "0000", "MDE1"))
+        Next
         Dim labels = File.ReadAllLines(Path.ChangeExtension(sap, ".spool.txt"))
-        Assert.Equal(3, labels.Count(Function(l) l.Contains(vbTab & "LP01" & vbTab & "1000" & vbTab & "000000001000" & vbTab & "0000")))
+        Assert.Equal(6, labels.Count(Function(l) l.Contains(vbTab & "LP01" & vbTab & "1000" & vbTab & "000000001000" & vbTab & "0000")))
+        Sql("UPDATE station_parameter SET xvalue = ? WHERE xparameter = ?", "DRUCKER99", "PRINTER")
+        Assert.Equal("0", Service().PrintList(New List(Of Integer) From {id}))
     End Sub
 
     <Fact>
