@@ -76,7 +76,7 @@ Public Class DataService
 
     Public Sub New()
         Dim debuglevel As String = SelfHostedWcf.DBLayer.LookUpQueryPH("SELECT xvalue FROM t4s_config WHERE xkey = ?", New Object() {"DEBUGLEVEL"}, "")
-        SelfHostedWcf.MRegistry.SetDebugLevel(CType(debuglevel, Integer))
+        SelfHostedWcf.MRegistry.SetDebugLevel(CType(Val(debuglevel), Integer))
     End Sub
 
     Public Function GetRunList(pScanner As String) As List(Of SelfHostedWcf.RunInfo) Implements IDataService.GetRunList
@@ -175,7 +175,7 @@ Public Class DataService
     End Function
 
     Public Function Information(Parameter As String, Optional Sstation As String = "", Optional context As String = "", Optional connectionstring As String = "") As String Implements IDataService.Information
-        Return ds.Information(Parameter, Sstation, context, connectionstring)
+        Return ds.Information(Parameter, Sstation, context, Me.ConnectionString)
     End Function
     Public Function Readparameter(station As String, xparameter As String) As String Implements IDataService.Readparameter
         Return ds.readParameter(station, xparameter)

@@ -110,7 +110,7 @@ Public Class Dataset
         Dim rsdg As Recordset
 
         ' The pos order of the config sets the column order.
-        rsdg = DataBase.Execute("SELECT field,display,htext,fwidth FROM tbl_asset_config order by pos")
+        rsdg = DataBase.Execute("SELECT field,display,htext,fwidth,readonly FROM tbl_asset_config order by pos")
         rsdg.MoveFirst()
         pDataGridView.Rows.Clear()
         pDataGridView.Columns.Clear()
@@ -264,6 +264,7 @@ Public Class Dataset
                 ' EOF and BOF both set means the recordset has no rows.
                 If rs.EOF And rs.BOF Then
                     MsgBox("Keine Daten")
+                    form_main.readingFromDB = False
                     Exit Sub
                 End If
 

@@ -22,7 +22,7 @@ Partial Public Class form_main
                 Dim row As DataGridViewRow = DataGridViewX.Rows(rowIndex)
 
                 ' Rows whose information text starts with "3" are left untouched and not counted.
-                If DataGridViewX.Columns.Contains(InformationColumnName) AndAlso row.Cells(InformationColumnName).Value.StartsWith("3") Then Continue For
+                If DataGridViewX.Columns.Contains(InformationColumnName) AndAlso (row.Cells(InformationColumnName).Value & "").StartsWith("3") Then Continue For
                 Try
                     ' Deletion ignores the checkbox and status filters, and equipment rows with
                     ' the same key are removed too.

@@ -124,11 +124,11 @@ Friend Class FormFilter
         CheckBoxShowEquipment.Checked = form_main.ShowEquipment
 
         ' A remove button starts enabled only when its list already holds entries.
-        ButtonClassRemove.Enabled = (CheckBoxClass.Enabled) And Not ListBoxClass.Items.Count.Equals(0)
-        ButtonRoomRemove.Enabled = (CheckBoxRoom.Enabled) And Not ListBoxRoom.Items.Count.Equals(0)
-        ButtonStatusRemove.Enabled = (CheckBoxStatus.Enabled) And Not ListBoxStatus.Items.Count.Equals(0)
-        ButtonCostcenterRemove.Enabled = (CheckBoxCostcenter.Enabled) And Not ListBoxCostcenter.Items.Count.Equals(0)
-        ButtonInventoryIdRemove.Enabled = (CheckBoxInventoryId.Enabled) And Not ListBoxInventoryId.Items.Count.Equals(0)
+        ButtonClassRemove.Enabled = (CheckBoxClass.Checked) And Not ListBoxClass.Items.Count.Equals(0)
+        ButtonRoomRemove.Enabled = (CheckBoxRoom.Checked) And Not ListBoxRoom.Items.Count.Equals(0)
+        ButtonStatusRemove.Enabled = (CheckBoxStatus.Checked) And Not ListBoxStatus.Items.Count.Equals(0)
+        ButtonCostcenterRemove.Enabled = (CheckBoxCostcenter.Checked) And Not ListBoxCostcenter.Items.Count.Equals(0)
+        ButtonInventoryIdRemove.Enabled = (CheckBoxInventoryId.Checked) And Not ListBoxInventoryId.Items.Count.Equals(0)
 
         ' Blocks until one of the close paths runs. Only then is filterReturn read.
         MyBase.ShowDialog()

@@ -85,7 +85,8 @@ Public Class FormLog
     End Sub
 
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles ButtonEinträgeBestimmteZeit.Click
-        DeleteOlderThanDays(Int32.Parse(TextBoxAnzahlTage.Text))
+        Dim ndays As Integer
+        If Int32.TryParse(TextBoxAnzahlTage.Text, ndays) Then DeleteOlderThanDays(ndays)
     End Sub
 
     Private Sub DeleteOlderThanDays(ByVal ndays As Integer)

@@ -54,9 +54,10 @@ Public Class FormSAPNcoLogin
                     DBexecute(SQL, Me.TextBoxHost.Text, Me.TextBoxSprache.Text, Me.TextBoxSysnum.Text, _
                                          Me.TextBoxBenutzer.Text, Me.TextBoxMandant.Text)
                 Else
-                    SQL = "UPDATE connsap SET applicationserver = ?, lang = ?, sysnum = ?, suser = ?, client = ?"
+                    SQL = "UPDATE connsap SET applicationserver = ?, lang = ?, sysnum = ?, suser = ?, client = ? where applicationserver = ? and lang = ? and sysnum = ? and suser = ? and client = ?"
                     DBexecute(SQL, Me.TextBoxHost.Text, Me.TextBoxSprache.Text, Me.TextBoxSysnum.Text, _
-                                         Me.TextBoxBenutzer.Text, Me.TextBoxMandant.Text)
+                                         Me.TextBoxBenutzer.Text, Me.TextBoxMandant.Text, Me.TextBoxHost.Text, Me.TextBoxSprache.Text, _
+                                         Me.TextBoxSysnum.Text, Me.TextBoxBenutzer.Text, Me.TextBoxMandant.Text)
 
                 End If
 

@@ -96,7 +96,7 @@ Partial Module MainModule
     '****************************************************************************
     ' Parses the input if contains #DATE and substilutes it with the actual date
     '****************************************************************************
-    Public Sub Parsen(ByVal Eingabe As String)
+    Public Sub Parsen(ByRef Eingabe As String)
 
         Dim Vorderteil As String
         Dim Hinterteil As String
@@ -148,6 +148,7 @@ Partial Module MainModule
                     Ergebnis = Vorderteil + datestr + "'"
                     Eingabe = Ergebnis
                 End If
+                Eingabe = Ergebnis
 
             End If
         End If
@@ -295,7 +296,7 @@ Partial Module MainModule
         If Not silent Then
             MsgBox("ReportException(ArgumentException): " & ex.Message & vbNewLine _
                             & "ArgumentException aufgetreten in der Methode: " & stackTraceObject.GetFrame(0).GetMethod().Name _
-                            & vbNewLine & "Datei: " & stackTraceObject.GetFrame(0).GetFileName().ToString() _
+                            & vbNewLine & "Datei: " & stackTraceObject.GetFrame(0).GetFileName() _
                             & vbNewLine & "Linie: " & stackTraceObject.GetFrame(0).GetFileLineNumber() _
                             & vbNewLine & "Reihe: " & stackTraceObject.GetFrame(0).GetFileColumnNumber() _
                             & vbNewLine & "Parameter: " & ex.ParamName)
@@ -314,6 +315,10 @@ Partial Module MainModule
     Public Sub LogEntry(ByVal text As String, Optional ByVal type As LogTypes = LogTypes.LogTypInformation, Optional ByVal sobject As String = "", Optional ByVal stechnical As String = "")
         Dim params As Object()
         Dim query As String
+        ' A failing FULLLOG read reports through ReportException, which logs again: that nested
+        ' entry is dropped, so a database that is down cannot make logging call itself forever.
+        If logging Then Exit Sub
+        logging = True
         Try
             ' LocalSettings.Log is the master switch. LogData below is a second, module-level
             ' switch.
@@ -344,9 +349,12 @@ Partial Module MainModule
         Catch exc As Exception
             ' A failure while logging is shown to the user and not logged again.
             MsgBox(exc.Message)
+        Finally
+            logging = False
         End Try
 
     End Sub
+    Private logging As Boolean
 
 
     '*****************************************************************************************
@@ -388,7 +396,7 @@ Partial Module MainModule
         ' parameter name.
         key = "ArgumentException report: " & ex.Message & vbNewLine _
                             & "ArgumentException aufgetreten in der Methode: " & stackTraceObject.GetFrame(0).GetMethod().Name _
-                            & vbNewLine & "Datei: " & stackTraceObject.GetFrame(0).GetFileName().ToString() _
+                            & vbNewLine & "Datei: " & stackTraceObject.GetFrame(0).GetFileName() _
                             & vbNewLine & "Linie: " & stackTraceObject.GetFrame(0).GetFileLineNumber() _
                             & vbNewLine & "Reihe: " & stackTraceObject.GetFrame(0).GetFileColumnNumber() _
                             & vbNewLine & "Parameter: " & ex.ParamName & vbNewLine
@@ -592,9 +600,9 @@ Partial Module MainModule
             If DFYearLength < 4 Then
                 DYear = CInt(StringToConvert.Substring(DFYearStart, DFYearLength))
                 If (DYear + 2000) > (Date.Now.Year + 15) Then
-                    DYear = CInt("1900".Substring(4 - DFYearLength) + StringToConvert.Substring(DFYearStart, DFYearLength))
+                    DYear = CInt("1900".Substring(0, 4 - DFYearLength) + StringToConvert.Substring(DFYearStart, DFYearLength))
                 Else
-                    DYear = CInt("2000".Substring(4 - DFYearLength) + StringToConvert.Substring(DFYearStart, DFYearLength))
+                    DYear = CInt("2000".Substring(0, 4 - DFYearLength) + StringToConvert.Substring(DFYearStart, DFYearLength))
                 End If
             Else
                 ' Year with 4-digits
@@ -683,9 +691,9 @@ Partial Module MainModule
             If YearLength < 4 Then
                 iYear = CInt(StringToConvert.Substring(YearStart, YearLength))
                 If (iYear + 2000) > (Date.Now.Year + 15) Then
-                    iYear = CInt("1900".Substring(4 - YearLength) + StringToConvert.Substring(YearStart, YearLength))
+                    iYear = CInt("1900".Substring(0, 4 - YearLength) + StringToConvert.Substring(YearStart, YearLength))
                 Else
-                    iYear = CInt("2000".Substring(4 - YearLength) + StringToConvert.Substring(YearStart, YearLength))
+                    iYear = CInt("2000".Substring(0, 4 - YearLength) + StringToConvert.Substring(YearStart, YearLength))
                 End If
             Else
                 iYear = CInt(StringToConvert.Substring(YearStart, 4))
@@ -841,6 +849,7 @@ Partial Module MainModule
             If IsNothing(oldvalue) Then
                 'Parameter muss neu angelegt werden
                 DBexecute("INSERT INTO station_parameter (station,xparameter,xvalue) VALUES (?, ?, ?)", station, xparameter, xvalue)
+                result = True
             Else
                 If oldvalue = xvalue Then
                     'Parameter ist schon so gesetzt, muss nicht geändert werden
@@ -848,6 +857,7 @@ Partial Module MainModule
                 Else
                     'Parameter muss verändert werden
                     DBexecute("UPDATE station_parameter SET xvalue = ? WHERE station = ? AND xparameter = ?", xvalue, station, xparameter)
+                    result = True
                 End If
             End If
 
@@ -887,6 +897,11 @@ Partial Module MainModule
 
                     ' The size matters only for adVarChar. The fixed-size types keep 25.
                     paramSize = 25
+                    ' DBNull, Nothing and empty strings are sent as a single space, so no empty
+                    ' varchar reaches the table. Readers get " " back for such values.
+                    If IsDBNull(params(i)) Or IsNothing(params(i)) Or String.Empty.Equals(params(i)) Then
+                        params(i) = " "
+                    End If
                     If GetType(System.DateTime) = params(i).GetType Then
                         adoParameter = ADODB.DataTypeEnum.adDate
                     ElseIf GetType(Boolean) = params(i).GetType Then
@@ -898,13 +913,8 @@ Partial Module MainModule
                     Else 'default to varchar
                         adoParameter = ADODB.DataTypeEnum.adVarChar
 
-                        ' DBNull and empty strings are sent as a single space, so no empty varchar
-                        ' reaches the table. Readers get " " back for such values.
-                        If IsDBNull(params(i)) Or IsNothing(params(i)) Or String.Empty.Equals(params(i)) Then
-                            params(i) = " "
-                        End If
                         ' The size is the actual string length, for example "ABC" gives 3.
-                        paramSize = params(i).length
+                        paramSize = params(i).ToString.Length
                     End If
 
                     .Parameters.Append(.CreateParameter("param" & i.ToString, adoParameter, _

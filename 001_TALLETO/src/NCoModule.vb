@@ -134,7 +134,7 @@ Module NCoModule
 
                     Try
                         ' Login
-                        Dim dest As RfcDestination = RfcDestinationManager.GetDestination(name) 'Destination to ping setup
+                        Dim dest As RfcDestination = RfcDestinationManager.GetDestination(p) 'Destination to ping setup
                         ' Login Check
                         dest.Ping()                                                             'Pinging destination try if there is an connection
                         LogEntry("Sap.Connect(silent=" & silent & ",FromSavedData=" & FromSavedData & "): Success, host: " & p.Item("ASHOST") & ", sysnumber: SYSNR", LogTypes.LogTypInformation, "", "")
@@ -422,7 +422,7 @@ Module NCoModule
                     r_Val.Fields(afield.name).Value = afield.Value
                 Next
 
-                If tabINVENTORY.Fields("ASSET").Value = tabGENRALDATA.Fields("ASSET").Value And tabINVENTORY.Fields("SUBNUMBER").Value = tabGENRALDATA.Fields("SUBNUMBER").Value Then 'Checks wether both representes the same
+                If Not tabINVENTORY.EOF AndAlso tabINVENTORY.Fields("ASSET").Value = tabGENRALDATA.Fields("ASSET").Value AndAlso tabINVENTORY.Fields("SUBNUMBER").Value = tabGENRALDATA.Fields("SUBNUMBER").Value Then 'Checks wether both representes the same
                     For Each afield In tabINVENTORY.Fields
                         r_Val.Fields(afield.name).Value = afield.Value
                     Next

@@ -91,6 +91,7 @@ Public Class SapModule
                     _sapconnection.Client = _client
                     _sapconnection.SystemNumber = _systemnumber
                     _sapconnection.ApplicationServer = _hostname
+                    _sapconnection.Language = _language
                     If _sapconnection.Logon(0, True) <> False Then
                         _connected = True
                         LogEntry("Sap.Connect(silent=" & silent & ",FromSavedData=" & FromSavedData & "): Success, host: " & _sapconnection.applicationserver & ", sysnumber: " & _sapconnection.systemnumber, LogTypes.LogTypInformation)
@@ -162,8 +163,9 @@ Public Class SapModule
             myParameters.Add(_sapconnection.language.ToString)
             sql.Append(" message = ?,")
             myParameters.Add(_sapconnection.messageserver.ToString)
-            sql.Append(" sappassword = ?,")
-            myParameters.Add(_sapconnection.Password.ToString)
+            ' Encrypted with the fixed key (pc = '0'), as Connect reads it back.
+            sql.Append(" sappassword = ?, pc = '0',")
+            myParameters.Add(Encryption.AES_Encrypt(_sapconnection.Password.ToString, "<ENCRYPTION_KEY>"))
             sql.Append(" rout = ?,")
             myParameters.Add(_sapconnection.saprouter.ToString)
             sql.Append(" sys = ?,")
@@ -257,7 +259,7 @@ Public Class SapModule
         End Get
     End Property
 
-    Public ReadOnly Property Connection As Adodb.Connection
+    Public ReadOnly Property Connection As Object
         Get
             Return _sapconnection
         End Get

@@ -106,11 +106,10 @@ Public Class clsRFC_BAPI_FIXEDASSET_CHANGE                     'Anlage ändern
             MsgBox(e.Message)
 
             Dim oRETURN As clsBAPI_RETURN = New clsBAPI_RETURN(e)
-            Exit Try
+            Return oRETURN
         End Try
 
-        ' Reached after an RFC exception or a caught error, so callers get an error result instead
-        ' of Nothing.
+        ' Reached after an RFC exception, so callers get an error result instead of Nothing.
         Return New clsBAPI_RETURN("Error RFC_BAPI_FIXEDASSET_CHANGE")
     End Function
 

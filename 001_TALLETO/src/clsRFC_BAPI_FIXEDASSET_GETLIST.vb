@@ -1,6 +1,6 @@
 ''' <summary>
-''' Wraps one BAPI_FIXEDASSET_GETLIST function object that is created once per instance in New and
-''' reused by every SetParams call.
+''' Wraps BAPI_FIXEDASSET_GETLIST. New checks the logon and adds the function; each SetParams call
+''' adds it again, so every call starts from empty parameters and tables.
 ''' </summary>
 Public Class clsRFC_BAPI_FIXEDASSET_GETLIST
 #Region "Klassenvariablen "
@@ -88,9 +88,11 @@ Public Class clsRFC_BAPI_FIXEDASSET_GETLIST
             If IsNothing(msapRFC) Then
                 Return Nothing
             End If
+            ' A fresh function object per call, so no selection row or flag of an earlier call
+            ' stays set.
+            msapRFC = msapRFCC.Add("BAPI_FIXEDASSET_GETLIST")
 
-            ' This runs before anything is set, so a message here reports an exception already
-            ' held by the reused function object. It only warns, and the call still goes ahead.
+            ' This runs before anything is set. It only warns, and the call still goes ahead.
             If msapRFC.Exception.ToString <> "" Then
                 MsgBox("RFC Exception raised: " + msapRFC.Exception.ToString)
             End If
@@ -262,6 +264,9 @@ Public Class clsRFC_BAPI_FIXEDASSET_GETLIST
             If IsNothing(msapRFC) Then
                 Return Nothing
             End If
+            ' A fresh function object per call, so no selection row or flag of an earlier call
+            ' stays set.
+            msapRFC = msapRFCC.Add("BAPI_FIXEDASSET_GETLIST")
 
             If msapRFC.Exception.ToString <> "" Then
                 MsgBox("RFC Exception raised: " + msapRFC.Exception.ToString)

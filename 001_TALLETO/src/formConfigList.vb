@@ -85,7 +85,7 @@ Public Class formConfigList
                         CB = New Odbc.OdbcCommandBuilder(dataAdapter)
                         dataAdapter.Update(Talleto_dataDataSet, "tbl_asset_config")
                     Else
-                        Tbl_asset_configTableAdapter.Update(changes)
+                        Tbl_asset_configTableAdapter.Update(Talleto_dataDataSet)
                     End If
                 End If
 
@@ -108,7 +108,7 @@ Public Class formConfigList
                         MsgBox("Daten aktualisiert")
                         conn.Close()
                     Else
-                        Tbl_asset_configTableAdapter.Update(changes)
+                        Tbl_asset_configTableAdapter.Update(Talleto_dataDataSet)
                         MsgBox("Daten aktualisiert")
 
                     End If

@@ -305,7 +305,7 @@ Partial Public Class form_main
             ColorsChanged = False
             CreateColorTable()
         End If
-        If StatusColorTable.ContainsKey(newstatus) Then
+        If newstatus IsNot Nothing AndAlso StatusColorTable.ContainsKey(newstatus) Then
             cell.Style.BackColor = StatusColorTable(newstatus)
         Else
             ' Statuses without a configured colour fall back to white.
@@ -337,7 +337,7 @@ Partial Public Class form_main
 
         ' Ad-hoc values that are not in StatusOptions are dropped after use, so Items does not
         ' keep growing.
-        If Not StatusOptions.Contains(oldStatus) Then
+        If Not StatusOptions.Contains(oldStatus) AndAlso oldStatus <> status Then
             cell.Items.Remove(oldStatus)
         End If
 

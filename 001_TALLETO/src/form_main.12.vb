@@ -11,7 +11,7 @@ Partial Public Class form_main
     Inherits System.Windows.Forms.Form
 
     Public Sub ReadfromSAPintoTabMultiple(Optional COMPANYCODE As String = "",
-                                Optional ByVal ReadInvKz As Boolean = False,
+                                Optional ByVal ReadInvKz As Boolean? = Nothing,
                                 Optional ByVal DepreciationArea As String = Nothing,
                                 Optional ByVal AssetClassArray As String() = Nothing,
                                 Optional ByVal CostCenterArray As String() = Nothing)

@@ -16,7 +16,7 @@ Partial Public Class form_main
     ''' <param name="CostCenterArray"></param>
     ''' <remarks></remarks>
     Public Sub ReadfromSAPintoTab(Optional ByVal COMPANYCODE As String = "",
-                                  Optional ByVal ReadInvKz As Boolean = False,
+                                  Optional ByVal ReadInvKz As Boolean? = Nothing,
                                   Optional ByVal DepreciationArea As String = Nothing,
                                   Optional ByVal AssetClassArray() As String = Nothing,
                                   Optional ByVal CostCenterArray() As String = Nothing)

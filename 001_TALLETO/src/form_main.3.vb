@@ -188,7 +188,8 @@ Partial Public Class form_main
                                 tmptxt = myreturn1.GetString("MESSAGE")
                                 ' While SAP's message contains "bereits", the call is repeated
                                 ' with no pause until 5 seconds after the first failure. The
-                                ' record is marked ERR only if the last answer is still an error.
+                                ' record is marked ERR if the last answer is still an error, and is
+                                ' queued and marked DON like a first-time success otherwise.
                                 tmpsaptime = Date.Now
                                 While (tmptxt.Contains("bereits"))
                                     If tmpsaptime.AddSeconds(5) > Date.Now Then
@@ -206,6 +207,11 @@ Partial Public Class form_main
                                         .Fields("SAPERROR").Value = myreturn1.GetString("MESSAGE")
                                         LogEntry(myreturn1.GetString("MESSAGE"), LogTypes.LogTypeError)
                                     End With
+                                Else
+                                    nco_SAP_Transaction.AddFunction(nco_SAP_Function_Call.Clone)
+                                    myRecordset.Fields("TALLETO_STATUS").Value = "DON"
+                                    myRecordset.Fields("SAPERROR").Value = "Sent: " & Now.ToString
+                                    TransactionFilled = True
                                 End If
                             End If
 

@@ -17,7 +17,7 @@ Partial Public Class form_main
             Dim assets = New Dictionary(Of String, Dictionary(Of String, String))
             For rowi As Integer = 0 To DataGridViewX.RowCount - 1
                 Dim row = DataGridViewX.Rows(rowi)
-                If Not (DataGridViewX.Columns.Contains(InformationColumnName) AndAlso row.Cells(InformationColumnName).Value.StartsWith("3")) Then
+                If Not (DataGridViewX.Columns.Contains(InformationColumnName) AndAlso (row.Cells(InformationColumnName).Value & "").StartsWith("3")) Then
                     Dim fields = New Dictionary(Of String, String)()
 
                     Try

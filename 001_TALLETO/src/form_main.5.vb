@@ -107,6 +107,11 @@ Partial Public Class form_main
                                         If Not FieldNamex = "EQUIPMENT" And Not FieldNamex = "XDATE" Then
                                             Dim FieldValue = .Cells.Item(EquiTblToDGV(FieldNamex)).Value
                                             PSize = 25
+                                            ' Null or empty text becomes one space, so the size
+                                            ' taken from its length is never zero.
+                                            If IsDBNull(FieldValue) Or IsNothing(FieldValue) Or String.Empty.Equals(FieldValue) Then
+                                                FieldValue = " "
+                                            End If
                                             ' DateTime, Boolean, Integer and Double map to their
                                             ' ADO types with a nominal size of 25. Any other value
                                             ' is sent as varchar sized to its own length, for
@@ -121,11 +126,6 @@ Partial Public Class form_main
                                                 PType = ADODB.DataTypeEnum.adDouble
                                             Else
                                                 PType = ADODB.DataTypeEnum.adVarChar
-                                                ' Null or empty text becomes one space, so the size
-                                                ' taken from its length is never zero.
-                                                If IsDBNull(FieldValue) Or IsNothing(FieldValue) Or String.Empty.Equals(FieldValue) Then
-                                                    FieldValue = " "
-                                                End If
                                                 PSize = FieldValue.length
                                             End If
                                             cmdUpdateEquipment.Parameters.Append(cmdUpdateEquipment.CreateParameter(FieldNamex, PType, ADODB.ParameterDirectionEnum.adParamInput, PSize, FieldValue))
@@ -161,6 +161,9 @@ Partial Public Class form_main
                                         If Not FieldNamex = "XDATE" Then
                                             Dim FieldValue = .Cells.Item(EquiTblToDGV(FieldNamex)).Value
                                             PSize = 25
+                                            If IsDBNull(FieldValue) Or IsNothing(FieldValue) Or String.Empty.Equals(FieldValue) Then
+                                                FieldValue = " "
+                                            End If
                                             If FieldValue.GetType Is GetType(DateTime) Then
                                                 PType = ADODB.DataTypeEnum.adDate
                                             ElseIf FieldValue.GetType Is GetType(Boolean) Then
@@ -171,9 +174,6 @@ Partial Public Class form_main
                                                 PType = ADODB.DataTypeEnum.adDouble
                                             Else
                                                 PType = ADODB.DataTypeEnum.adVarChar
-                                                If IsNothing(FieldValue) Or String.Empty.Equals(FieldValue) Then
-                                                    FieldValue = " "
-                                                End If
                                                 PSize = FieldValue.length
                                             End If
                                             cmdInsertEquipment.Parameters.Append(cmdInsertEquipment.CreateParameter(FieldNamex, PType, ADODB.ParameterDirectionEnum.adParamInput, PSize, FieldValue))
@@ -194,7 +194,11 @@ Partial Public Class form_main
                     End If
                 Catch ex As Exception
                     ' A failing row is recorded and the loop moves on to the next row. All
-                    ' collected errors are reported once in Finally.
+                    ' collected errors are reported once in Finally. Its parameters are dropped,
+                    ' so the next row starts with empty commands.
+                    For Each cmd In {Command, cmdSelectEquipment, cmdUpdateEquipment, cmdInsertEquipment}
+                        For x = cmd.Parameters.Count - 1 To 0 Step -1 : cmd.Parameters.Delete(x) : Next
+                    Next
                     ExceptionTableEntry(hshExceptionTable, ex, True)
                 End Try
                 zaehler = zaehler + 1

@@ -121,7 +121,7 @@ Partial Public Class form_main
                         If attr.Keys.Contains(oData.Name) AndAlso Not oData.name.Equals("XDATE") Then
                             Dim ts As Object = oData.Type
                             ' Integer columns take a converted value. A non-numeric string throws,
-                            ' and the error is recorded for that entry only.
+                            ' and the error is recorded for that entry only; the entry is not added.
                             If (ts = ADODB.DataTypeEnum.adBigInt OrElse ts = ADODB.DataTypeEnum.adInteger) Then
                                 Dim val As Integer = attr.Item(oData.Name)
                                 oData.Value = val
@@ -167,6 +167,8 @@ Partial Public Class form_main
 
                     Next
                 Catch ex As Exception
+                    ' The half-filled new row is dropped, so no later move or Update saves it.
+                    recset.CancelUpdate()
                     ExceptionTableEntry(ExTable, ex, True)
                 End Try
             Next
@@ -256,9 +258,9 @@ Partial Public Class form_main
                 iNameF = ts.Name
                 If iNameF = "DATE" Then iNameF = "XDATE"
                 If iNameF = "NOTE" Then iNameF = "XNOTE"
-                ' COMPANYCODE is left out here and appended after the loop, so it takes
-                ' iCompanyCode rather than the source value.
-                If ValidName(iNameF) And Not iNameF.Equals("COMPANYCODE") Or iNameF.Equals("TALLETO_STATUS") Then
+                ' COMPANYCODE and TALLETO_STATUS are left out here and appended after the loop,
+                ' so they take iCompanyCode and AStatus rather than the source values.
+                If ValidName(iNameF) And Not iNameF.Equals("COMPANYCODE") And Not iNameF.Equals("TALLETO_STATUS") Then
                     temp1 = temp1 & iNameF & ","
                 End If
             Next
@@ -273,7 +275,7 @@ Partial Public Class form_main
                 iName = ts.name
                 ' This condition must stay identical to the one in the column loop, so
                 ' placeholders and values line up with the column names.
-                If ValidName(iName) And Not iName.Equals("COMPANYCODE") Or iName.Equals("TALLETO_STATUS") Then
+                If ValidName(iName) And Not iName.Equals("COMPANYCODE") And Not iName.Equals("TALLETO_STATUS") Then
                     temp1 = temp1 + "?,"
                     Select Case iName
                         ' This matches the source name "DATE", before renaming, unlike the column

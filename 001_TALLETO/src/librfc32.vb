@@ -24,17 +24,19 @@ Public Class librfc32
     End Structure
 
 
-    Public Declare Function RfcOpenEx Lib "librfc32.dll" (ByVal ConString As String, ByRef RfcError As RFC_ERROR_INFO_EX) As Long
+    Public Declare Function RfcOpenEx Lib "librfc32.dll" (ByVal ConString As String, ByRef RfcError As RFC_ERROR_INFO_EX) As Integer
 
-    Public Declare Function RfcAllocParamSpace Lib "librfc32.dll" (ByVal ExportCount As Long, ByVal ImportCount As Long, ByVal TableCount As Long) As Long
+    Public Declare Function RfcAllocParamSpace Lib "librfc32.dll" (ByVal ExportCount As Integer, ByVal ImportCount As Integer, ByVal TableCount As Integer) As Integer
 
 
-    Public Declare Function RfcAddExportParam Lib "librfc32.dll" (ByVal hSpace As Long, ByVal ParamNo As Long, ByVal ParamName As String, ByVal nlen As Long, ByVal ParamType As Long, ByVal leng As Long, ByVal param As String) As Long
+    Public Declare Function RfcAddExportParam Lib "librfc32.dll" (ByVal hSpace As Integer, ByVal ParamNo As Integer, ByVal ParamName As String, ByVal nlen As Integer, ByVal ParamType As Integer, ByVal leng As Integer, ByVal param As String) As Integer
+
+    Public Declare Sub RfcClose Lib "librfc32.dll" (ByVal hRfc As Integer)
 
 
     Function Connect(ByVal UserName As String, ByVal Password As String, ByVal AppServer As String, ByVal SysNum As String, ByVal Mandant As String) As String
         Dim ConString As String
-        Dim rfc As Long
+        Dim rfc As Integer
         Dim ErrInfo As RFC_ERROR_INFO_EX
 
         ErrInfo = New RFC_ERROR_INFO_EX
@@ -53,8 +55,10 @@ Public Class librfc32
             MsgBox("Login erfolgreich")
         End If
         MsgBox(rfc.ToString)
-        ' The result is always RFC_OK converted to the String "0", whatever RfcOpenEx returned, so
-        ' callers cannot tell success from failure by it.
+        ' The connection only tests the logon, so it is closed again. The result is RFC_OK ("0")
+        ' for a successful logon and RFC_FAILURE ("1") otherwise.
+        If rfc = 0 Then Return RFC_FAILURE
+        RfcClose(rfc)
         Connect = RFC_OK
     End Function
 

@@ -106,7 +106,7 @@ Public Class DBLayer
                     'we assume strings
                     adoParamType = DataTypeEnum.adVarChar
                     'https://msdn.microsoft.com/it-it/library/windows/desktop/ms722636(v=vs.85).aspx
-                    param_length = params(c).length
+                    param_length = params(c).ToString.Length
                 End If
                 ' For strings the size is the value's length, e.g. "abc" gives 3 and "" (sent as "
                 ' ") gives 1.
@@ -168,6 +168,8 @@ Public Class DBLayer
             cmd.ActiveConnection = cn2
             cmd.ActiveConnection.CursorLocation = CursorLocationEnum.adUseClient
             rs = cmd.Execute()
+            ' Disconnected first, so closing cn2 leaves the client-side rows to the caller.
+            rs.ActiveConnection = Nothing
             cn2.Close()
             Return rs
 
@@ -285,7 +287,7 @@ Public Class DBLayer
                     'we assume strings
                     adoParamType = DataTypeEnum.adVarChar
                     'https://msdn.microsoft.com/it-it/library/windows/desktop/ms722636(v=vs.85).aspx
-                    param_length = params(c).length
+                    param_length = params(c).ToString.Length
                 End If
                 cmd.Parameters.Append(cmd.CreateParameter("param" & c.ToString, adoParamType, ParameterDirectionEnum.adParamInput, param_length, params(c)))
             Next
@@ -375,7 +377,7 @@ Public Class DBLayer
                     'we assume strings
                     adoParamType = DataTypeEnum.adVarChar
                     'https://msdn.microsoft.com/it-it/library/windows/desktop/ms722636(v=vs.85).aspx
-                    param_length = params(c).length
+                    param_length = params(c).ToString.Length
                 End If
                 cmd.Parameters.Append(cmd.CreateParameter("param" & c.ToString, adoParamType, ParameterDirectionEnum.adParamInput, param_length, params(c)))
                 s_log = s_log & "|" & params(c)
@@ -481,7 +483,7 @@ Public Class DBLayer
         Dim s_ret_value As String
         ' The single ? binds to param0, which holds the parameter name.
         dbquery = "select pvalue from tbl_parameter where parameter = ?"   'new parameterized form
-        s_ret_value = LookUpQueryPH(dbquery, New Object() {Parameter})
+        s_ret_value = LookUpQueryPH(dbquery, New Object() {Parameter}, If(external, MRegistry.ExternalDatabaseString(), ""))
         Return s_ret_value
     End Function
 

@@ -291,7 +291,7 @@ Public Class DataService : Implements IDataService
     End Function
 
     Function ReadData(ByVal Sstation As String) As System.Collections.Generic.IList(Of Record) Implements IDataService.ReadData
-        Return ReadData(Sstation, "")
+        Return ReadData(Sstation, MRegistry.AccessDatabaseString())
     End Function
 
     Function ReadData(ByVal Sstation As String, ByVal connectionString As String) As System.Collections.Generic.IList(Of Record)
@@ -367,7 +367,7 @@ Public Class DataService : Implements IDataService
 
 
     Function WriteData(ByVal Sstation As String, ByVal RecordList As System.Collections.Generic.IList(Of Record)) As System.Collections.Generic.IDictionary(Of Record, String) Implements IDataService.WriteData
-        Return WriteData(Sstation, RecordList, "")
+        Return WriteData(Sstation, RecordList, MRegistry.AccessDatabaseString())
     End Function
 
     Function WriteData(ByVal Sstation As String, ByVal RecordList As System.Collections.Generic.IList(Of Record), connectionString As String) As System.Collections.Generic.IDictionary(Of Record, String)
@@ -446,8 +446,9 @@ Public Class DataService : Implements IDataService
 
                         ' Outcome by trigger result: a TABLESYNCBUFFER failure keeps the row with
                         ' status "T" and reports "BUFFER". A TABLESYNC failure reports "ERROR
-                        ' TRIGGER" without calling Update. Success or no trigger saves with status
-                        ' "D". An Update that affects no rows sets the Record status to "E".
+                        ' TRIGGER" without calling Update and drops its row change. Success or no
+                        ' trigger saves with status "D". An Update that affects no rows sets the
+                        ' Record status to "E".
                         If (OledbTrig = trigAct.TriggerFailed) Then
                             dr("sstatus") = "T"
                             u = da.Update(ds)
@@ -460,6 +461,7 @@ Public Class DataService : Implements IDataService
                             End If
                         Else
                             If (OledbTrig = trigAct.SyncTriggerFailed) Then
+                                dr.RejectChanges()
                                 Item.sstatus = "E"
                                 result.Add(Item, "ERROR TRIGGER")
                             Else
@@ -609,6 +611,7 @@ Public Class DataService : Implements IDataService
             com.ActiveConnection.CursorLocation = ADODB.CursorLocationEnum.adUseClient
 
             Dim rs = com.Execute()
+            objExtConnection.Close()
             ClassLog.LogDisplay(" TABLESYNC OK", ClassLog.LogTypes.LogTypInformation)
             DBLayer.close_connection()
             Return trigAct.TriggerOK
@@ -2285,7 +2288,7 @@ Public Class DataService : Implements IDataService
             End If
 
             If finish Then
-                DBLayer.execute_Query("UPDATE inventory_run SET finished = true WHERE ID = ?", New Object() {runId})
+                DBLayer.execute_Query("UPDATE inventory_run SET finished = ? WHERE ID = ?", New Object() {True, runId})
             End If
 
             If Not connected Then
@@ -2609,9 +2612,9 @@ Public Class DataService : Implements IDataService
             If DFYearLength < 4 Then
                 ConvYear = CInt(StringToConvert.Substring(DFYearStart, DFYearLength))
                 If ConvYear + 2000 > Date.Now.Year + 15 Then
-                    ConvYear = CInt("1900".Substring(4 - DFYearLength) + StringToConvert.Substring(DFYearStart, DFYearLength))
+                    ConvYear = CInt("1900".Substring(0, 4 - DFYearLength) + StringToConvert.Substring(DFYearStart, DFYearLength))
                 Else
-                    ConvYear = CInt("2000".Substring(4 - DFYearLength) + StringToConvert.Substring(DFYearStart, DFYearLength))
+                    ConvYear = CInt("2000".Substring(0, 4 - DFYearLength) + StringToConvert.Substring(DFYearStart, DFYearLength))
                 End If
             Else
                 ConvYear = CInt(StringToConvert.Substring(DFYearStart, 4))

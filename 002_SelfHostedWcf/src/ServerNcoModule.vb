@@ -225,6 +225,7 @@ Module ServerNcoModule
             ' Failures outside the ping are shown in a dialog rather than written to the log.
             Call MsgBox(ex.Message)
             NCoDestConnected = False
+            If Not dbConnected Then DBLayer.close_connection()
             Return False
         End Try
 

@@ -20,10 +20,10 @@ Public Class clsFI_ASSET_LABEL_PRINT_RFC
         msapRFCC = CreateObject("SAP.Functions")
 
         ' 5 is only a starting value; the config lookup result replaces it before SetDebugLevel
-        ' runs.
+        ' runs. A missing or empty value counts as 0.
         Dim DbgL As Integer = 5
         ' Read Debug Level from Config file
-        DbgL = LookUpQueryPH("SELECT xvalue FROM t4s_config WHERE xkey = 'DEBUGLEVEL'", New Object() {}, "")
+        DbgL = Val(LookUpQueryPH("SELECT xvalue FROM t4s_config WHERE xkey = 'DEBUGLEVEL'", New Object() {}, ""))
         SetDebugLevel(DbgL)
 
         ' Any failure while connecting or adding the function is logged and swallowed, leaving

@@ -162,6 +162,21 @@ Public Class Recordset
         CommitPending()
     End Sub
 
+    ''' <summary>Drops the pending new row (the last row becomes current) or the current row's unsaved changes.</summary>
+    Public Sub CancelUpdate()
+        EnsureOpen()
+        If _edit = EditState.Adding Then
+            Dim row = CurrentRow()
+            _rows.Remove(row)
+            _table.Rows.Remove(row)
+            _pos = _rows.Count - 1
+        ElseIf _edit = EditState.Editing Then
+            CurrentRow().RejectChanges()
+        End If
+        _edit = EditState.None
+        _assigned.Clear()
+    End Sub
+
     ''' <summary>Deletes the current row, from the base table too; it stays current until the cursor moves.</summary>
     Public Sub Delete(Optional AffectRecords As AffectEnum = AffectEnum.adAffectCurrent)
         EnsureOpen()
