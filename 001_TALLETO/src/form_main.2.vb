@@ -499,6 +499,8 @@ Partial Public Class form_main
                     Next
 
                 Catch ex As Exception
+                    ' The half-filled row is dropped, so no later AddNew or move saves it.
+                    mRecordS.CancelUpdate()
                     ExceptionTableEntry(ExTable, ex)
                 End Try
             Next

@@ -22,8 +22,9 @@ Public Class DatabaseTests
     <Fact>
     Public Sub ParametersPreferTheUsersStationOverTheGlobalOne()
         Assert.Equal("", ReadParameter("DATEFORMAT"))
-        WriteParameter("DATEFORMAT", "yyyy-MM-dd")
+        Assert.True(WriteParameter("DATEFORMAT", "yyyy-MM-dd"))
         Assert.Equal("yyyy-MM-dd", ReadParameter("DATEFORMAT"))
+        Assert.True(WriteParameter("DATEFORMAT", "yyyy.MM.dd"))
         WriteParameter("$$$" & Environment.UserName, "DATEFORMAT", "dd.MM.yyyy")
         Assert.Equal("dd.MM.yyyy", ReadParameter("DATEFORMAT"))
         Assert.False(WriteParameter("PRINTER", Nothing))
@@ -42,6 +43,25 @@ Public Class DatabaseTests
         Assert.True(IsDBNull(rows.Rows(0)("suser")))
         Assert.Equal(Environment.UserName, rows.Rows(1)("suser"))
         Assert.Equal("obj", rows.Rows(1)("sobject"))
+    End Sub
+
+    <Fact>
+    Public Sub LoggingWhileTheDatabaseIsDownReportsAndReturns()
+        DataBase.Close()
+        ' Reopens the database if logging is still going on after five seconds.
+        Dim reopen As New Timer With {.Interval = 5000}
+        AddHandler reopen.Tick, Sub()
+                                    reopen.Stop()
+                                    DataBase.Open(TALLETO.MainModule.ConnectionString)
+                                End Sub
+        Dim before = Seen.Count
+        reopen.Start()
+        Try
+            LogEntry("down")
+        Finally
+            If reopen.Enabled Then reopen.Stop() : DataBase.Open(TALLETO.MainModule.ConnectionString)
+        End Try
+        Assert.InRange(Seen.Count - before, 1, 5)
     End Sub
 
 End Class

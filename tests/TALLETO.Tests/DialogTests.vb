@@ -175,6 +175,13 @@ Public Class DialogTests
                               Dim log = DirectCast(f, TALLETO.FormLog)
                               counts.Add(log.DataGridView1.Columns.Count)
                               counts.Add(log.DataGridView1.Rows.Count)
+                              log.TextBoxAnzahlTage.Text = ""
+                              Try
+                                  log.ButtonEinträgeBestimmteZeit.PerformClick()
+                                  counts.Add(log.DataGridView1.Rows.Count)
+                              Catch ex As FormatException
+                                  counts.Add(-1)
+                              End Try
                               log.TextBoxAnzahlTage.Text = "15"
                               log.ButtonEinträgeBestimmteZeit.PerformClick()
                               counts.Add(log.DataGridView1.Rows.Count)
@@ -191,7 +198,7 @@ Public Class DialogTests
                               counts.Add(log.DataGridView1.Columns.Count)
                           End Sub)
         main.LogToolStripMenuItem.PerformClick()
-        Assert.Equal({4, 4, 3, 2, 1, 0, 9}, counts)
+        Assert.Equal({4, 4, 4, 3, 2, 1, 0, 9}, counts)
         Assert.Equal(0, Sql("SELECT * FROM tbl_log WHERE stext = 'entry'").Rows.Count)
     End Sub
 

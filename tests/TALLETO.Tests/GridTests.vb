@@ -56,6 +56,10 @@ Public Class GridTests
         Assert.Equal("2/2 Equipments angezeigt", main.LabelEquipmentsShown.Text)
         Assert.Equal(System.Drawing.Color.Red.ToArgb, Row("Anlage 1").Cells("TALLETO_STATUS").Style.BackColor.ToArgb)
         Assert.Equal(System.Drawing.Color.White.ToArgb, Row("Anlage 2").Cells("TALLETO_STATUS").Style.BackColor.ToArgb)
+        ' The other fill puts the mark column, with the config's read-only flag, first.
+        Dim other As New DataGridView
+        TALLETO.Dataset.FillDataGridViewxxxx(New List(Of TALLETO.Dataset), other)
+        Assert.Equal("CHECKBOX", other.Columns(0).Name)
     End Sub
 
     <Fact>
@@ -116,6 +120,12 @@ Public Class GridTests
         CallPrivate("DataGridView1_DataError", grid, e)
         Assert.False(e.ThrowException)
         Assert.True(cell.Items.Contains("ZZZ"))
+        ' Setting the same unlisted status again keeps it in the list; an empty status is white.
+        main.SetStatus(cell, "ZZZ")
+        Assert.True(cell.Items.Contains("ZZZ"))
+        cell.Value = Nothing
+        main.SetStatusColor(cell)
+        Assert.Equal(System.Drawing.Color.White.ToArgb, cell.Style.BackColor.ToArgb)
     End Sub
 
     <Fact>
@@ -126,6 +136,7 @@ Public Class GridTests
         Row("E2").Cells("CHECKBOX").Value = True
         Row("E2").Cells("ROOM").Value = "R7"
         Row("Anlage 3").Cells("ROOM").Value = "unmarked"
+        Row("Anlage 3").Cells("SINFORMATION").Value = Nothing
         Click("Button3_Click")
         Assert.Equal({"R9", "R2", "R1"}, Sql("SELECT ROOM FROM tbl_asset ORDER BY ASSET").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
         Assert.Equal({"R1", "R7", "R1"}, Sql("SELECT ROOM FROM tbl_equipment ORDER BY EQUIPMENT").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
@@ -141,6 +152,18 @@ Public Class GridTests
         Row("E2").Cells("XDATE").Value = ""
         Click("Button3_Click")
         Assert.Equal({New Date(2025, 1, 5), New Date(2024, 3, 15)}, Sql("SELECT XDATE FROM tbl_equipment WHERE EQUIPMENT IN ('E1', 'E2') ORDER BY EQUIPMENT").Rows.Cast(Of DataRow).Select(Function(r) CDate(r(0)).Date).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub TwoDigitYearsAreOfThisCentury()
+        Dim format = TALLETO.MainModule.DateFormatString
+        Try
+            TALLETO.MainModule.ChangeDateFormat("dd.MM.yy")
+            Assert.Equal(New Date(2024, 3, 15), TALLETO.MainModule.ParseDate("15.03.24"))
+        Finally
+            TALLETO.MainModule.ChangeDateFormat(format)
+        End Try
+        Assert.Equal(New Date(2024, 3, 15), TALLETO.MainModule.ParseCustomDate("15.03.24", "dd.MM.yy"))
     End Sub
 
     <Fact>

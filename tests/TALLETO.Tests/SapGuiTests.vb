@@ -36,6 +36,11 @@ Public Class SapGuiTests
         Dim saved = Sql("SELECT suser, client FROM connsap")
         Assert.Equal("TESTER", saved.Rows(0)("suser"))
         Assert.Equal("100", saved.Rows(0)("client"))
+        ' With the password dialog closed unsaved, the password is stored encrypted, and the silent
+        ' login reads it.
+        Assert.NotEqual("secret", Sql("SELECT sappassword FROM connsap").Rows(0)(0))
+        TALLETO.MainModule.server.Disconnect()
+        Assert.True(TALLETO.MainModule.server.Connect(True, True))
     End Sub
 
     <Fact>

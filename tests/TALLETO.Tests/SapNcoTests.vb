@@ -72,6 +72,10 @@ Public Class SapNcoTests
         Assert.Equal("sap.example", row(0)("applicationserver"))
         TALLETO.NCoModule.NCoDestConnected = False
         Assert.True(TALLETO.NCoModule.CreateNCoDest(True))
+        ' Saving the same login again leaves the other stored connections as they are.
+        Sql("INSERT INTO connsap (applicationserver, lang, sysnum, suser, client) VALUES (?, ?, ?, ?, ?)", "other.example", "EN", "01", "OTHER", "200")
+        Login("secret", save:=True)
+        Assert.Equal({"other.example", "sap.example"}, Sql("SELECT applicationserver FROM connsap ORDER BY applicationserver").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
     End Sub
 
     <Fact>

@@ -75,6 +75,18 @@ Public Class WebServiceTests
         Assert.Equal("LP01", Service().GetXvalue("MDE1", "PRINTER"))
         Assert.Equal("LP02", Service().Readparameter("MDE2", "PRINTER"))
         Assert.Equal("LP01", Service().Information("PRINTER", "MDE1"))
+        ' The service's database is used whatever connection string the client sends.
+        Assert.Equal("LP01", Service().Information("PRINTER", "MDE1", "", "Driver={None}"))
+        ' A Long binds as text; execute_Query2's rows stay readable after its connection closes.
+        Assert.Equal("LP01", SelfHostedWcf.DBLayer.LookUpQueryPH("SELECT xvalue FROM station_parameter WHERE station = ? AND LENGTH(xparameter) = ?", New Object() {"MDE1", 7L}))
+        Assert.Equal(2, SelfHostedWcf.DBLayer.execute_Query2("SELECT * FROM station_parameter").RecordCount)
+        ' A DEBUGLEVEL without value counts as 0.
+        Sql("INSERT INTO t4s_config (xkey, xvalue) VALUES (?, NULL)", "DEBUGLEVEL")
+        Try
+            Assert.NotNull(New TALLETO.DataService())
+        Finally
+            Sql("DELETE FROM t4s_config WHERE xkey = ?", "DEBUGLEVEL")
+        End Try
     End Sub
 
     <Fact>
@@ -111,6 +123,11 @@ Public Class WebServiceTests
         Assert.Equal("1", Service().SetRunEntry2(-1, Scan("TYPE", "ASSET", "ASSET", "000000002000", "SUBNUMBER", "0000", "COMPANYCODE", "1000",
                                                          "DESCRIPT", "Neu", "QUANTITY", "1", "SCANNER_STATUS", "S", "TALLETO_STATUS", "NEW", "XDATE", today, "SCANNER_NAME", "MDE1")))
         Assert.Equal("Neu", Sql("SELECT DESCRIPT FROM tbl_asset WHERE ASSET = ?", "000000002000").Rows(0)(0))
+        ' A scanner date format with a two-digit year gives years of this century.
+        Dim scanner As New SelfHostedWcf.DataService
+        scanner.ParseDate(today)
+        scanner.ChangeDateFormat("dd.MM.yy")
+        Assert.Equal(New Date(2024, 3, 15), scanner.ParseDate("15.03.24"))
     End Sub
 
     <Fact>
@@ -158,6 +175,16 @@ Public Class WebServiceTests
         Sql("INSERT INTO t4spbuffer (stype, sstatus, sstring, sdatetime, sstation) VALUES (?, ?, ?, ?, ?)", "ZS", "I", "hello", "20240101120000", "P2")
         Assert.Equal("hello", Service().ReadData("P2").Single().sstring)
         Assert.Equal("D", Sql("SELECT sstatus FROM t4spbuffer WHERE sstation = ?", "P2").Rows(0)(0))
+        ' The service's own ReadData reads the registry's database.
+        Sql("INSERT INTO t4spbuffer (stype, sstatus, sstring, sdatetime, sstation) VALUES (?, ?, ?, ?, ?)", "ZS", "I", "later", "20240101120000", "P4")
+        Assert.Equal("later", New SelfHostedWcf.DataService().ReadData("P4").Single().sstring)
+
+        ' A record whose TABLESYNC fails is not stored when a later record of the list is.
+        Sql("INSERT INTO t4spburtype (stype, actiontype, ssystem) VALUES (?, ?, ?)", "ZF", "TABLESYNC", "Driver={None}")
+        Dim both = Service().WriteData("P3", {New SelfHostedWcf.Record With {.stype = "ZF", .sstatus = "I", .sstring = "MDE1PARAM2DEF", .sdatetime = "20240101120000"},
+                                              New SelfHostedWcf.Record With {.stype = "ZS", .sstatus = "I", .sstring = "MDE1PARAM3GHI", .sdatetime = "20240101120000"}})
+        Assert.Equal({"ERROR TRIGGER", "SUCCESS"}, both.Values.OrderBy(Function(v) v))
+        Assert.Equal("ZS", Sql("SELECT stype FROM t4spbuffer WHERE sstation = ?", "P3").Rows.Cast(Of DataRow).Single()(0))
     End Sub
 
 End Class
