@@ -138,7 +138,6 @@ Partial Module MainModule
                     Dim dateSuffix As String = Left(Hinterteil, InStr(Hinterteil, ")") - 1)
                     Dim toChange As Date = CDate(Today & dateSuffix)
                     Ergebnis = Vorderteil + CStr(toChange) + "'"
-                    Eingabe = Ergebnis
                 ElseIf osdateStringPos > 0 Then
                     Vorderteil = Left(Eingabe, InStr(Eingabe, priorFormatString) - 1)
                     Hinterteil = Mid(Eingabe, InStr(Eingabe, priorFormatString) + (Len(priorFormatString) + 2))
@@ -146,7 +145,6 @@ Partial Module MainModule
                     Dim toChange As Date = CDate(Today & dateSuffix)
                     Dim datestr As String = toChange.Year & Format(toChange.Month, "00") & Format(toChange.Day, "00")
                     Ergebnis = Vorderteil + datestr + "'"
-                    Eingabe = Ergebnis
                 End If
                 Eingabe = Ergebnis
 
