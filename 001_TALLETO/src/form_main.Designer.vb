@@ -40,8 +40,8 @@ Partial Public Class form_main
     Friend WithEvents EinstellungenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ButtonFilter As System.Windows.Forms.Button
     Friend WithEvents btnLoad As System.Windows.Forms.Button
-    Friend WithEvents Button2 As System.Windows.Forms.Button
-    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents btnScanner As System.Windows.Forms.Button
+    Friend WithEvents btnInventoryRuns As System.Windows.Forms.Button
     Friend WithEvents EinstellungenToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SOAPToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ScannerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem

@@ -644,7 +644,7 @@ Partial Public Class form_main
                 assetDeleted = assetDeleted OrElse AssetType(row) <> "3"
             End If
         Next
-        Button3_Click(Me, EventArgs.Empty)
+        btnSave_Click(Me, EventArgs.Empty)
     End Sub
 
     Private Sub AlleSätzeDirektLöschenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AlleSätzeDirektLöschenToolStripMenuItem.Click

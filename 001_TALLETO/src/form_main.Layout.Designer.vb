@@ -46,8 +46,8 @@ Partial Class form_main
         Me.btnNewInventur = New System.Windows.Forms.Button()
         Me.ButtonFilter = New System.Windows.Forms.Button()
         Me.btnLoad = New System.Windows.Forms.Button()
-        Me.Button2 = New System.Windows.Forms.Button()
-        Me.Button3 = New System.Windows.Forms.Button()
+        Me.btnScanner = New System.Windows.Forms.Button()
+        Me.btnInventoryRuns = New System.Windows.Forms.Button()
         Me.btnExcel = New System.Windows.Forms.Button()
         Me.btnLabel = New System.Windows.Forms.Button()
         Me.LabelAssetsShown = New System.Windows.Forms.Label()
@@ -352,23 +352,23 @@ Partial Class form_main
         Me.btnLoad.Text = "Lesen von DB"
         Me.btnLoad.UseVisualStyleBackColor = True
         '
-        'Button2
+        'btnScanner
         '
-        Me.Button2.Location = New System.Drawing.Point(323, 32)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(100, 31)
-        Me.Button2.TabIndex = 14
-        Me.Button2.Text = "Scanner"
-        Me.Button2.UseVisualStyleBackColor = True
+        Me.btnScanner.Location = New System.Drawing.Point(323, 32)
+        Me.btnScanner.Name = "btnScanner"
+        Me.btnScanner.Size = New System.Drawing.Size(100, 31)
+        Me.btnScanner.TabIndex = 14
+        Me.btnScanner.Text = "Scanner"
+        Me.btnScanner.UseVisualStyleBackColor = True
         '
-        'Button3
+        'btnInventoryRuns
         '
-        Me.Button3.Location = New System.Drawing.Point(181, 32)
-        Me.Button3.Name = "Button3"
-        Me.Button3.Size = New System.Drawing.Size(136, 31)
-        Me.Button3.TabIndex = 15
-        Me.Button3.Text = "Inventurläufe anzeigen"
-        Me.Button3.UseVisualStyleBackColor = True
+        Me.btnInventoryRuns.Location = New System.Drawing.Point(181, 32)
+        Me.btnInventoryRuns.Name = "btnInventoryRuns"
+        Me.btnInventoryRuns.Size = New System.Drawing.Size(136, 31)
+        Me.btnInventoryRuns.TabIndex = 15
+        Me.btnInventoryRuns.Text = "Inventurläufe anzeigen"
+        Me.btnInventoryRuns.UseVisualStyleBackColor = True
         '
         'btnExcel
         '
@@ -419,8 +419,8 @@ Partial Class form_main
         Me.Controls.Add(Me.LabelAssetsShown)
         Me.Controls.Add(Me.btnLabel)
         Me.Controls.Add(Me.btnExcel)
-        Me.Controls.Add(Me.Button3)
-        Me.Controls.Add(Me.Button2)
+        Me.Controls.Add(Me.btnInventoryRuns)
+        Me.Controls.Add(Me.btnScanner)
         Me.Controls.Add(Me.btnLoad)
         Me.Controls.Add(Me.ButtonFilter)
         Me.Controls.Add(Me.btnNewInventur)

@@ -80,7 +80,7 @@ Partial Public Class form_main
 
 	End Sub
 
-	Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
+	Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
 		Dim readResult As Integer
 		' The asset update runs first because its return value is passed on to the equipment
 		' update.
@@ -268,12 +268,12 @@ Partial Public Class form_main
         End Try
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+    Private Sub btnScanner_Click(sender As Object, e As EventArgs) Handles btnScanner.Click
         Dim scanner As New FormScanner
         scanner.ShowDialog()
     End Sub
 
-    Private Sub Button3_Click_1(sender As Object, e As EventArgs) Handles Button3.Click
+    Private Sub btnInventoryRuns_Click(sender As Object, e As EventArgs) Handles btnInventoryRuns.Click
         Dim run As New FormInventoryRun
         run.ShowDialog()
     End Sub

@@ -137,7 +137,7 @@ Public Class GridTests
         Row("E2").Cells("ROOM").Value = "R7"
         Row("Anlage 3").Cells("ROOM").Value = "unmarked"
         Row("Anlage 3").Cells("SINFORMATION").Value = Nothing
-        Click("Button3_Click")
+        Click("btnSave_Click")
         Assert.Equal({"R9", "R2", "R1"}, Sql("SELECT ROOM FROM tbl_asset ORDER BY ASSET").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
         Assert.Equal({"R1", "R7", "R1"}, Sql("SELECT ROOM FROM tbl_equipment ORDER BY EQUIPMENT").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
         Assert.Equal("R9", Row("Anlage 1").Cells("ROOM").Value)
@@ -150,7 +150,7 @@ Public Class GridTests
         Row("E1").Cells("XDATE").Value = New Date(2025, 1, 5).ToString(TALLETO.MainModule.DateFormatString)
         Row("E2").Cells("CHECKBOX").Value = True
         Row("E2").Cells("XDATE").Value = ""
-        Click("Button3_Click")
+        Click("btnSave_Click")
         Assert.Equal({New Date(2025, 1, 5), New Date(2024, 3, 15)}, Sql("SELECT XDATE FROM tbl_equipment WHERE EQUIPMENT IN ('E1', 'E2') ORDER BY EQUIPMENT").Rows.Cast(Of DataRow).Select(Function(r) CDate(r(0)).Date).ToArray())
     End Sub
 
