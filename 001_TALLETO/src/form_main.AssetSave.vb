@@ -1,11 +1,3 @@
-Imports System.Data.OleDb
-Imports System.Deployment
-Imports System.Net.Mail
-Imports Microsoft.VisualBasic.FileIO
-Imports SAPFEWSELib
-Imports SAPROTEM
-Imports System.Object
-
 Partial Public Class form_main
     Inherits Form
 

@@ -1,10 +1,3 @@
-#Region "Imports"
-
-Imports System.Data.SqlClient
-Imports SAP.Middleware.Connector
-
-#End Region
-
 Partial Public Class form_main
     Inherits System.Windows.Forms.Form
 

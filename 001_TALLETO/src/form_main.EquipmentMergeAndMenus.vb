@@ -1,13 +1,3 @@
-Imports System.Data.Common
-Imports System.Management
-Imports System.ServiceModel
-Imports System.ServiceModel.Description
-Imports SelfHostedWcf
-
-Imports System.Runtime.InteropServices
-
-Imports SAP.Middleware.Connector
-
 Partial Public Class form_main
     Inherits System.Windows.Forms.Form
 

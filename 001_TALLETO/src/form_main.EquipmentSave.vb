@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-
 Partial Public Class form_main
     Inherits System.Windows.Forms.Form
 

@@ -1,10 +1,3 @@
-Imports System.Runtime.InteropServices
-Imports System.Drawing.Printing
-Imports System.Runtime.CompilerServices
-Imports System.ServiceModel
-Imports System.Math
-Imports System.Runtime.CompilerServices.RuntimeHelpers
-
 Partial Public Class form_main
     Inherits System.Windows.Forms.Form
 

@@ -1,6 +1,4 @@
 Imports SelfHostedWcf
-Imports System.Management
-Imports TALLETO.MainModule
 
 Partial Public Class form_main
     Inherits System.Windows.Forms.Form

@@ -1,6 +1,5 @@
 Imports ADODB
 Imports System.ServiceModel.Description
-Imports System.Data.SqlClient
 
 Partial Public Class form_main
 	Inherits System.Windows.Forms.Form
@@ -81,11 +80,11 @@ Partial Public Class form_main
 	End Sub
 
 	Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
-		Dim readResult As Integer
+		Dim savedAssetCount As Integer
 		' The asset update runs first because its return value is passed on to the equipment
 		' update.
-		readResult = UpdateAssetTablefromGrid(DataGridView1, "", "NEW")
-		UpdateEquipmentTableFromGrid(DataGridView1, "", "NEW", readResult)
+		savedAssetCount = UpdateAssetTablefromGrid(DataGridView1, "", "NEW")
+		UpdateEquipmentTableFromGrid(DataGridView1, "", "NEW", savedAssetCount)
 		' The reload rebuilds the grid from the database, so checkbox marks are lost after saving.
 		ClearandReadFromDB()
 	End Sub
@@ -119,7 +118,7 @@ Partial Public Class form_main
 		Dim Row As DataGridViewRow
 		For Each Row In DataGridView1.Rows
 			' Only visible rows change, so rows hidden by the filter keep their previous mark.
-			If CBool(Row.Visible) = True Then
+			If Row.Visible Then
 				Row.Cells(CheckBoxColumnName).Value = True
 			End If
 		Next
@@ -128,7 +127,7 @@ Partial Public Class form_main
 	Private Sub btnUnmarkAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUnmarkAll.Click
 		Dim Row As DataGridViewRow
 		For Each Row In DataGridView1.Rows
-			If CBool(Row.Visible) = True Then
+			If Row.Visible Then
 				Row.Cells(CheckBoxColumnName).Value = False
 			End If
 		Next
@@ -137,7 +136,6 @@ Partial Public Class form_main
 
 	Private Sub EinstellungenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EinstellungenToolStripMenuItem.Click
 		Dim read_settings As New form_SAP_read_setting
-		' Show is non-modal, so each click opens another settings window.
 		read_settings.Show()
 	End Sub
 
@@ -167,9 +165,8 @@ Partial Public Class form_main
         Try
 
             ' The ID column is found by name because its position can change after each reload.
-            Dim assetNoColNumber = DataGridView1.Columns.IndexOf(DataGridView1.Columns("ID"))
-            ' The HashSet keeps each ID once; a duplicate Add is ignored without an error.
-            Dim dictTempAssetNumbers As New HashSet(Of Integer)
+            Dim idColumnIndex = DataGridView1.Columns.IndexOf(DataGridView1.Columns("ID"))
+            Dim assetIds As New HashSet(Of Integer)
 
 
             For i As Integer = 0 To DataGridView1.Rows.Count - 1
@@ -178,13 +175,13 @@ Partial Public Class form_main
                 If DataGridView1.Rows(i).Cells(CheckBoxColumnName).Value = True And DataGridView1.Rows(i).Visible And Not InformationColumn(i, "") = "3" Then
                     ' CInt throws on an empty or non-numeric ID. The Catch below then shows the
                     ' message and the dialog is not opened.
-                    dictTempAssetNumbers.Add(CInt(DataGridView1.Rows(i).Cells(assetNoColNumber).Value))
+                    assetIds.Add(CInt(DataGridView1.Rows(i).Cells(idColumnIndex).Value))
                 End If
             Next
 
             Dim dlgAlter As New FormInventoryRunAlter
             ' The dialog opens even when no row qualified and the set is empty.
-            dlgAlter.ShowDialog(dictTempAssetNumbers)
+            dlgAlter.ShowDialog(assetIds)
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try

@@ -1,4 +1,3 @@
-Imports TALLETO.MainModule
 Imports SAP.Middleware.Connector
 Partial Public Class form_main
     Inherits System.Windows.Forms.Form
@@ -23,7 +22,7 @@ Partial Public Class form_main
 
         ' True only when a depreciation area is given. Only then is DEPRECIATIONAREAVALS requested
         ' and the area filter set.
-        Dim Readdeprilimited As Boolean = Not (IsDBNull(DepreciationArea) OrElse
+        Dim depreciationAreaGiven As Boolean = Not (IsDBNull(DepreciationArea) OrElse
                                                IsNothing(DepreciationArea) OrElse
                                                String.Empty.Equals(DepreciationArea))
         If NCoModule.UseNco Then
@@ -83,7 +82,7 @@ Partial Public Class form_main
                     REQUESTEDTABLESX.SetValue("INVENTORY", "X")
                     REQUESTEDTABLESX.SetValue("GENERALDATA", "X")
                     REQUESTEDTABLESX.SetValue("TIMEDEPENDENTDATA", "X")
-                    If Readdeprilimited Then
+                    If depreciationAreaGiven Then
                         REQUESTEDTABLESX.SetValue("DEPRECIATIONAREAVALS", "X")
                         ' The table parameter is activated so that it is transferred with the
                         ' call.
@@ -109,24 +108,24 @@ Partial Public Class form_main
                     End If
 
                     For s = 0 To CostCenterArray.Count - 1
-                        Dim cc As String = CostCenterArray(s)
+                        Dim costCenter As String = CostCenterArray(s)
                         ' Blank cost centers add no criterion.
-                        If Not IsNothing(cc) AndAlso
-                           Not String.IsNullOrEmpty(cc) Then
+                        If Not IsNothing(costCenter) AndAlso
+                           Not String.IsNullOrEmpty(costCenter) Then
                             SELECTIONCRITERIA.Insert()
                             SELECTIONCRITERIA.CurrentIndex = 0
                             SELECTIONCRITERIA.CurrentRow.SetValue("PARAMETER", "TIMEDEPENDENTDATA")
                             SELECTIONCRITERIA.CurrentRow.SetValue("FIELD", "COSTCENTER")
                             SELECTIONCRITERIA.CurrentRow.SetValue("SIGN", "I")
                             SELECTIONCRITERIA.CurrentRow.SetValue("OPTION", "EQ")
-                            SELECTIONCRITERIA.CurrentRow.SetValue("LOW", cc)
+                            SELECTIONCRITERIA.CurrentRow.SetValue("LOW", costCenter)
                         End If
                     Next
 
                     For u = 0 To AssetClassArray.Count - 1
-                        Dim Class1 As String = AssetClassArray(u)
-                        If Not IsNothing(Class1) AndAlso
-                            Not String.IsNullOrEmpty(Class1) Then
+                        Dim assetClass As String = AssetClassArray(u)
+                        If Not IsNothing(assetClass) AndAlso
+                            Not String.IsNullOrEmpty(assetClass) Then
 
                             SELECTIONCRITERIA.Insert()
                             SELECTIONCRITERIA.CurrentIndex = 0
@@ -134,7 +133,7 @@ Partial Public Class form_main
                             SELECTIONCRITERIA.CurrentRow.SetValue("FIELD", "ASSETCLASS")
                             SELECTIONCRITERIA.CurrentRow.SetValue("SIGN", "I")
                             SELECTIONCRITERIA.CurrentRow.SetValue("OPTION", "EQ")
-                            SELECTIONCRITERIA.CurrentRow.SetValue("LOW", Class1)
+                            SELECTIONCRITERIA.CurrentRow.SetValue("LOW", assetClass)
                         End If
                     Next
 
@@ -151,11 +150,11 @@ Partial Public Class form_main
                     Dim StructTime() As Dictionary(Of String, String) = TableToArray(TimeTable)
                     Dim StructVal() As Dictionary(Of String, String)
 
-                    If Readdeprilimited Then
-                        Dim NumberTable As IRfcTable = fn.GetTable("DEPRECIATIONAREAVALS")
+                    If depreciationAreaGiven Then
+                        Dim depreciationTable As IRfcTable = fn.GetTable("DEPRECIATIONAREAVALS")
 
 
-                        StructVal = TableToArray(NumberTable)
+                        StructVal = TableToArray(depreciationTable)
                     Else
                         ' Nothing tells CombineArray that no depreciation values were read.
                         StructVal = Nothing
@@ -254,11 +253,11 @@ Partial Public Class form_main
             Dim mRecordS As New ADODB.Recordset
             Dim NewTableline As Dictionary(Of String, String)
 
-            Dim fns As String
-            Dim fieldname As Object
+            Dim fieldName As String
+            Dim fieldType As Object
 
             Dim Key As String
-            Dim Oldobjekt As String
+            Dim recordKey As String
 
             ' A client-side cursor makes RecordCount exact.
             mRecordS.CursorLocation = ADODB.CursorLocationEnum.adUseClient
@@ -311,7 +310,7 @@ Partial Public Class form_main
                 Exit Sub
             End If
 
-            Oldobjekt = ""
+            recordKey = ""
 
             While mRecordS.EOF = False
 
@@ -319,14 +318,14 @@ Partial Public Class form_main
                 ' SUBNUMBER "0000" give "47110000". Without a company filter the company code is
                 ' appended as well, e.g. "471100001000".
                 If Not (CompanyCode = "") Then
-                    Oldobjekt = mRecordS.Fields("ASSET").Value & mRecordS.Fields("SUBNUMBER").Value
+                    recordKey = mRecordS.Fields("ASSET").Value & mRecordS.Fields("SUBNUMBER").Value
                 Else
-                    Oldobjekt = mRecordS.Fields("ASSET").Value & mRecordS.Fields("SUBNUMBER").Value & mRecordS.Fields("COMPANYCODE").Value
+                    recordKey = mRecordS.Fields("ASSET").Value & mRecordS.Fields("SUBNUMBER").Value & mRecordS.Fields("COMPANYCODE").Value
                 End If
 
 
-                If NewTable.ContainsKey(Oldobjekt) Then
-                    NewTableline = NewTable(Oldobjekt)
+                If NewTable.ContainsKey(recordKey) Then
+                    NewTableline = NewTable(recordKey)
 
                     ' "XXX" marks a record for removal. The local row is deleted and the key is
                     ' dropped so the insert loop cannot add it back. MoveNext and Continue are
@@ -337,13 +336,13 @@ Partial Public Class form_main
 
                         mRecordS.MoveNext()
 
-                        NewTable.Remove(Oldobjekt)
+                        NewTable.Remove(recordKey)
                         Continue While
                     End If
 
                     OldDate = mRecordS.Fields("XDATE").Value
 
-                    Dim datecalced As Boolean = False
+                    Dim overwrite As Boolean = False
 
                     Try
                         ' Update rule: with a date from SAP, the row is overwritten only when the
@@ -353,32 +352,32 @@ Partial Public Class form_main
                         If DateField.Equals("") OrElse NewTableline(DateField).Trim = "" Then
 
                             If OldDate.Year < 1901 Then
-                                datecalced = True
+                                overwrite = True
                                 xnewDate = Nothing
 
                             End If
                         Else
 
                             xnewDate = ParseDate(NewTableline(DateField))
-                            datecalced = Date.Compare(xnewDate, OldDate) >= 0
+                            overwrite = Date.Compare(xnewDate, OldDate) >= 0
                         End If
 
-                        If datecalced Then
+                        If overwrite Then
                             For Each i In mRecordS.Fields
-                                fns = i.name
+                                fieldName = i.name
 
-                                If fns.Equals("XDATE") Then
+                                If fieldName.Equals("XDATE") Then
 
                                     mRecordS.Fields("XDATE").Value = xnewDate
 
-                                ElseIf NewTableline.ContainsKey(fns) And Not fns.Equals("ID") Then
+                                ElseIf NewTableline.ContainsKey(fieldName) And Not fieldName.Equals("ID") Then
 
                                     ' Values for NumberFields are stored untrimmed and all other
                                     ' values are trimmed. ID is never overwritten.
-                                    If NumberFields.Contains(fns) Then
-                                        i.Value = NewTableline(fns)
+                                    If NumberFields.Contains(fieldName) Then
+                                        i.Value = NewTableline(fieldName)
                                     Else
-                                        i.Value = NewTableline(fns).Trim()
+                                        i.Value = NewTableline(fieldName).Trim()
                                     End If
                                 ElseIf NewTableline.ContainsKey("NOTE") Then
 
@@ -393,12 +392,12 @@ Partial Public Class form_main
                         ' so the next read, dated or not, overwrites this row again.
                         Try
                             For Each i In mRecordS.Fields
-                                fns = i.name
+                                fieldName = i.name
 
-                                If fns.Equals("XDATE") Then
+                                If fieldName.Equals("XDATE") Then
                                     mRecordS.Fields("XDATE").Value = Date.MinValue
-                                ElseIf NewTableline.ContainsKey(fns) Then
-                                    i.Value = NewTableline(fns).Trim()
+                                ElseIf NewTableline.ContainsKey(fieldName) Then
+                                    i.Value = NewTableline(fieldName).Trim()
                                 ElseIf NewTableline.ContainsKey("NOTE") Then
 
                                     mRecordS.Fields("XNOTE").Value = NewTableline("NOTE").Trim()
@@ -413,7 +412,7 @@ Partial Public Class form_main
 
                     ' Matched keys are removed so that only unmatched SAP records are left for the
                     ' insert loop below.
-                    NewTable.Remove(Oldobjekt)
+                    NewTable.Remove(recordKey)
                 ElseIf IsDBNull(mRecordS.Fields("ASSET").Value) Or
                         IsDBNull(mRecordS.Fields("SUBNUMBER").Value) Or
                         IsDBNull(mRecordS.Fields("COMPANYCODE").Value) Then
@@ -441,23 +440,21 @@ Partial Public Class form_main
 
 
                     For Each i In mRecordS.Fields
-                        fns = i.name
+                        fieldName = i.name
 
                         If NewTableline.Keys.Contains(i.Name) AndAlso
                             Not i.name.Equals("XDATE") Then
-                            fieldname = i.Type
+                            fieldType = i.Type
 
-                            If fieldname = ADODB.DataTypeEnum.adBigInt OrElse
-                                fieldname = ADODB.DataTypeEnum.adInteger Then
+                            If fieldType = ADODB.DataTypeEnum.adBigInt OrElse
+                                fieldType = ADODB.DataTypeEnum.adInteger Then
 
                                 ' CInt throws on non-numeric or out-of-range text. The error is
                                 ' logged for this record only.
-                                Dim thisNumber As Integer = CInt(NewTableline(i.Name))
-                                i.Value = thisNumber
+                                i.Value = CInt(NewTableline(i.Name))
                             Else
 
-                                Dim thisValue As String = NewTableline(i.Name)
-                                i.Value = thisValue
+                                i.Value = NewTableline(i.Name)
                             End If
 
                         ElseIf i.Name.Equals("XDATE") Then

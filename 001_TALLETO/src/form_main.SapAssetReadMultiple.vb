@@ -1,12 +1,6 @@
 Imports SAP.Middleware.Connector
 Imports System.ComponentModel
 
-Imports System.Data.OleDb
-Imports System.Data.SqlClient
-
-Imports System.Runtime.InteropServices
-
-
 Partial Public Class form_main
     Inherits System.Windows.Forms.Form
 

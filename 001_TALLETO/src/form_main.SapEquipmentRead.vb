@@ -1,7 +1,4 @@
 Imports SAP.Middleware.Connector
-Imports System.Data.SqlClient
-Imports System.Data.OleDb
-Imports Microsoft.Win32
 Imports ADODB
 
 Partial Public Class form_main

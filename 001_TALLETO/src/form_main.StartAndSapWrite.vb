@@ -1,12 +1,5 @@
-Imports System
-Imports System.Environment
-Imports System.Reflection
-Imports System.Math
-Imports System.Data.SqlClient
 Imports SAP.Middleware.Connector
-Imports System.ServiceModel
 Imports SelfHostedWcf
-
 
 Partial Public Class form_main
     Inherits System.Windows.Forms.Form
@@ -53,16 +46,16 @@ Partial Public Class form_main
         Dim RfcException As Exception
 
         'NCo alocated data containers for call of FM_Export
-        Dim myInventory, myInventorx, myreturn1 As IRfcStructure
+        Dim myInventory, myInventorx, sapReturn As IRfcStructure
         Dim progressbar As FormProgressBar
         Dim nco_SAP_Function_Call As IRfcFunction
         Dim nco_SAP_Transaction As RfcTransaction
 
-        Dim irow As Integer
-        Dim tmxvalue1 As String
+        Dim paramIndex As Integer
+        Dim sapDate As String
         Dim RfcException2 As Exception
-        Dim tmptxt As String
-        Dim tmpsaptime As DateTime
+        Dim sapMessage As String
+        Dim retryStart As DateTime
 
         If NCoModule.UseNco Then
             DestReturn = True
@@ -110,13 +103,13 @@ Partial Public Class form_main
 
                     myInventory = nco_SAP_Function_Call.GetStructure("INVENTORY")
                     myInventorx = nco_SAP_Function_Call.GetStructure("INVENTORYX")
-                    myreturn1 = nco_SAP_Function_Call.GetStructure("RETURN")
+                    sapReturn = nco_SAP_Function_Call.GetStructure("RETURN")
 
                     'setting parameters inactive
-                    For irow = 0 To 30
+                    For paramIndex = 0 To 30
                         ' All parameters are switched off first, so only the six activated below
                         ' take part in the call. This has to run before the named activations.
-                        nco_SAP_Function_Call.SetParameterActive(irow, False)
+                        nco_SAP_Function_Call.SetParameterActive(paramIndex, False)
                     Next
 
                     'Activate some out- and import parameters
@@ -161,11 +154,11 @@ Partial Public Class form_main
                                 ' A null or unreadable XDATE makes CDate throw, so an all-zero
                                 ' date is sent instead. Example: 5 March 2021 becomes
                                 ' "2021-03-05".
-                                tmxvalue1 = CDate(myRecordset.Fields("XDATE").Value).ToString("yyyy-MM-dd")
+                                sapDate = CDate(myRecordset.Fields("XDATE").Value).ToString("yyyy-MM-dd")
                             Catch RfcException2
-                                tmxvalue1 = "0000-00-00"
+                                sapDate = "0000-00-00"
                             End Try
-                            myInventory.SetValue("DATE", tmxvalue1)
+                            myInventory.SetValue("DATE", sapDate)
                             myInventory.SetValue("NOTE", myRecordset.Fields("XNOTE").Value)
                             myInventory.SetValue("INCLUDE_IN_LIST", myRecordset.Fields("INCLUDE_IN_LIST").Value)
 
@@ -176,7 +169,7 @@ Partial Public Class form_main
                             ' On success a clone of the call is queued, because the same function
                             ' object is refilled for the next record and would otherwise change
                             ' what gets committed.
-                            If Not NCoModule.SapReturnIsError(myreturn1.GetString("TYPE")) Then
+                            If Not NCoModule.SapReturnIsError(sapReturn.GetString("TYPE")) Then
                                 'BAPI with translation succesful
                                 nco_SAP_Transaction.AddFunction(nco_SAP_Function_Call.Clone)
                                 myRecordset.Fields("TALLETO_STATUS").Value = "DON"
@@ -185,27 +178,27 @@ Partial Public Class form_main
                             Else
 
                                 'Go into Loop to wait for max 5 seconds and repeat sending if Asset has been changed before
-                                tmptxt = myreturn1.GetString("MESSAGE")
+                                sapMessage = sapReturn.GetString("MESSAGE")
                                 ' While SAP's message contains "bereits", the call is repeated
                                 ' with no pause until 5 seconds after the first failure. The
                                 ' record is marked ERR if the last answer is still an error, and is
                                 ' queued and marked DON like a first-time success otherwise.
-                                tmpsaptime = Date.Now
-                                While (tmptxt.Contains("bereits"))
-                                    If tmpsaptime.AddSeconds(5) > Date.Now Then
+                                retryStart = Date.Now
+                                While (sapMessage.Contains("bereits"))
+                                    If retryStart.AddSeconds(5) > Date.Now Then
                                         nco_SAP_Function_Call.Invoke(NCoModule.NCoDest)
-                                        tmptxt = myreturn1.GetString("MESSAGE")
+                                        sapMessage = sapReturn.GetString("MESSAGE")
                                     Else
                                         Exit While
                                     End If
                                 End While
 
-                                If NCoModule.SapReturnIsError(myreturn1.GetString("TYPE")) Then
+                                If NCoModule.SapReturnIsError(sapReturn.GetString("TYPE")) Then
                                     'BAPI with translation not succesful
                                     With myRecordset
                                         .Fields("TALLETO_STATUS").Value = "ERR"
-                                        .Fields("SAPERROR").Value = myreturn1.GetString("MESSAGE")
-                                        LogEntry(myreturn1.GetString("MESSAGE"), LogTypes.LogTypeError)
+                                        .Fields("SAPERROR").Value = sapReturn.GetString("MESSAGE")
+                                        LogEntry(sapReturn.GetString("MESSAGE"), LogTypes.LogTypeError)
                                     End With
                                 Else
                                     nco_SAP_Transaction.AddFunction(nco_SAP_Function_Call.Clone)
@@ -278,10 +271,10 @@ Partial Public Class form_main
                 End If
 
                 'declaration of BAPI calls
-                Dim BAPIFAAP As New clsRFC_BAPI_FIXEDASSET_CHANGE
+                Dim assetChange As New clsRFC_BAPI_FIXEDASSET_CHANGE
                 Dim BAPICom As New clsBAPI_TRANSACTION_COMMIT
                 Dim BAPIRoll As New clsBAPI_TRANSACTION_ROLLBACK
-                Dim BAPISampleParam As clsBAPI_RETURN
+                Dim changeResult As clsBAPI_RETURN
 
 
                 'connection to SAP R3 System
@@ -306,10 +299,10 @@ Partial Public Class form_main
                             Catch ex As Exception
                                 xxdate = ""
                             End Try
-                            BAPISampleParam = BAPIFAAP.SetParams(myRecordset.Fields("COMPANYCODE").Value, CStr(myRecordset.Fields("ASSET").Value), myRecordset.Fields("SUBNUMBER").Value, xxdate, CStr(myRecordset.Fields("XNOTE").Value), myRecordset.Fields("INCLUDE_IN_LIST").Value)
+                            changeResult = assetChange.SetParams(myRecordset.Fields("COMPANYCODE").Value, CStr(myRecordset.Fields("ASSET").Value), myRecordset.Fields("SUBNUMBER").Value, xxdate, CStr(myRecordset.Fields("XNOTE").Value), myRecordset.Fields("INCLUDE_IN_LIST").Value)
 
                             'making SAP BAPI CALL
-                            If Not BAPISampleParam.isError Then
+                            If Not changeResult.isError Then
                                 ' Unlike the NCo path, commit or rollback runs once per record
                                 ' here, not once after the loop.
                                 BAPICom.SetParams()
@@ -319,8 +312,8 @@ Partial Public Class form_main
                                 'BAPIRoll
                                 BAPIRoll.SetParams()
                                 myRecordset.Fields("TALLETO_STATUS").Value = "ERR"
-                                myRecordset.Fields("SAPERROR").Value = BAPISampleParam.ErrorText.ToString
-                                LogEntry(BAPISampleParam.ToString, LogTypes.LogTypeError)
+                                myRecordset.Fields("SAPERROR").Value = changeResult.ErrorText.ToString
+                                LogEntry(changeResult.ToString, LogTypes.LogTypeError)
                             End If
                         Catch RfcException
                             myRecordset.Fields("TALLETO_STATUS").Value = "ERR"
@@ -345,19 +338,19 @@ Partial Public Class form_main
 
 #Region "SAP login"
 
-    Sub SAP_Login(Optional ByVal xsilent As Boolean = False, _
-                    Optional ByVal xnosave As Boolean = False)
-        Dim tmpwinuser As Boolean = False
-        ' Silent login is only allowed when READSAPLOGIN is "YES"; otherwise the caller's xsilent
+    Sub SAP_Login(Optional ByVal silent As Boolean = False, _
+                    Optional ByVal noSave As Boolean = False)
+        Dim fromSavedData As Boolean = False
+        ' Silent login is only allowed when READSAPLOGIN is "YES"; otherwise the caller's silent
         ' is overridden so the user is prompted.
-        If "YES" = ReadParameter("READSAPLOGIN") Then tmpwinuser = True Else xsilent = False
-        If server.Connect(xsilent, tmpwinuser) Then
+        If "YES" = ReadParameter("READSAPLOGIN") Then fromSavedData = True Else silent = False
+        If server.Connect(silent, fromSavedData) Then
             ' Saving the login is offered only when SAVESAPLOGIN is "YES" and the caller did not
-            ' pass xnosave.
+            ' pass noSave.
             If "YES" <> ReadParameter("SAVESAPLOGIN") Then
-                xnosave = True
+                noSave = True
             End If
-            If Not xnosave Then
+            If Not noSave Then
                 If MsgBox("Login-Daten Datenbank speichern  (für connector)?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                     server.SaveData()
                     My.Forms.FormSavePassword.Show()
