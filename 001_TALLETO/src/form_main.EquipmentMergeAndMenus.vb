@@ -8,9 +8,9 @@ Partial Public Class form_main
             Dim recset As New ADODB.Recordset
             recset.CursorLocation = ADODB.CursorLocationEnum.adUseClient
             Dim attr As Dictionary(Of String, String)
-            Dim SQLCMD, ts1 As String
+            Dim SQLCMD, fieldName As String
             Dim RecList As New LinkedList(Of Dictionary(Of String, Object))
-            Dim oData As Object
+            Dim field As Object
             Dim UpdatedDate As DateTime = Nothing
             Dim LastDate As DateTime
 
@@ -36,27 +36,27 @@ Partial Public Class form_main
             ' stays as it was and no error report is shown.
             If NewTable.Count = 0 Then Exit Sub
 
-            Dim iValue As String = ""
+            Dim equipmentNumber As String = ""
             Dim NeedUpdate As Boolean = False
             While Not recset.EOF
                 NeedUpdate = False
 
-                iValue = recset.Fields("EQUIPMENT").Value
+                equipmentNumber = recset.Fields("EQUIPMENT").Value
 
-                If NewTable.ContainsKey(iValue) Then
-                    attr = NewTable.Item(iValue)
+                If NewTable.ContainsKey(equipmentNumber) Then
+                    attr = NewTable.Item(equipmentNumber)
                     If attr.ContainsKey("TALLETO_STATUS") AndAlso attr("TALLETO_STATUS").Equals("XXX") Then
                         'remove the line form the DB
                         recset.Delete(ADODB.AffectEnum.adAffectCurrent)
                         recset.MoveNext()
-                        NewTable.Remove(iValue)
+                        NewTable.Remove(equipmentNumber)
                         Continue While
                     End If
 
                     LastDate = recset.Fields("XDATE").Value
                     Try
                         If dateKey.Equals("") OrElse attr.Item(dateKey).Trim() = "" Then
-                            ' alwaye update
+                            ' without a date, only undated rows are updated
                             If LastDate.Year < 1901 Then
                                 NeedUpdate = True
                                 UpdatedDate = Nothing
@@ -68,12 +68,12 @@ Partial Public Class form_main
                             NeedUpdate = (UpdatedDate >= LastDate)
                         End If
                         If NeedUpdate Then
-                            For Each oData In recset.Fields 'Update row value
-                                ts1 = oData.name
-                                If ts1.Equals("XDATE") Then 'UPDATE XDATE
+                            For Each field In recset.Fields 'Update row value
+                                fieldName = field.name
+                                If fieldName.Equals("XDATE") Then 'UPDATE XDATE
                                     recset.Fields("XDATE").Value = UpdatedDate
-                                ElseIf attr.ContainsKey(ts1) And Not ts1.Equals("EQUIPMENT") Then
-                                    oData.Value = attr.Item(ts1).Trim()
+                                ElseIf attr.ContainsKey(fieldName) And Not fieldName.Equals("EQUIPMENT") Then
+                                    field.Value = attr.Item(fieldName).Trim()
                                 ElseIf attr.ContainsKey("NOTE") Then
 
 
@@ -86,7 +86,7 @@ Partial Public Class form_main
                     End Try
 
                     ' Whatever is left in NewTable after this loop is treated as new equipment.
-                    NewTable.Remove(iValue)
+                    NewTable.Remove(equipmentNumber)
                 Else
                     'Remove record in recset but not in NewTable only if is a wrong record (null values)
                     If IsDBNull(recset.Fields("ASSET").Value) Or IsDBNull(recset.Fields("SUBNUMBER").Value) Or IsDBNull(recset.Fields("COMPANYCODE").Value) Then
@@ -106,53 +106,51 @@ Partial Public Class form_main
                     End If
 
                     recset.AddNew("EQUIPMENT", key)
-                    For Each oData In recset.Fields
-                        ts1 = oData.name
-                        If attr.Keys.Contains(oData.Name) AndAlso Not oData.name.Equals("XDATE") Then
-                            Dim ts As Object = oData.Type
+                    For Each field In recset.Fields
+                        fieldName = field.name
+                        If attr.Keys.Contains(field.Name) AndAlso Not field.name.Equals("XDATE") Then
+                            Dim fieldType As Object = field.Type
                             ' Integer columns take a converted value. A non-numeric string throws,
                             ' and the error is recorded for that entry only; the entry is not added.
-                            If (ts = ADODB.DataTypeEnum.adBigInt OrElse ts = ADODB.DataTypeEnum.adInteger) Then
-                                Dim val As Integer = attr.Item(oData.Name)
-                                oData.Value = val
+                            If (fieldType = ADODB.DataTypeEnum.adBigInt OrElse fieldType = ADODB.DataTypeEnum.adInteger) Then
+                                field.Value = CInt(attr.Item(field.Name))
                             Else
-                                Dim val As String = attr.Item(oData.Name)
-                                oData.Value = val
+                                field.Value = attr.Item(field.Name)
                             End If
 
-                        ElseIf oData.Name.Equals("XDATE") Then
+                        ElseIf field.Name.Equals("XDATE") Then
 
                             If Not dateKey = "" Then
 
                                 Try
 
-                                    oData.value = ParseDate(attr(dateKey))
+                                    field.value = ParseDate(attr(dateKey))
 
                                 Catch ex As Exception
 
                                     ' A date that cannot be parsed is stored as DateTime.MinValue.
-                                    oData.value = DateTime.MinValue    'new value
+                                    field.value = DateTime.MinValue    'new value
 
                                 End Try
                             Else
 
-                                oData.value = DateTime.MinValue    'new value
+                                field.value = DateTime.MinValue    'new value
 
                             End If
-                        ElseIf oData.name.Equals("XNOTE") AndAlso attr.Keys.Contains("NOTE") Then
-                            oData.Value = attr("NOTE")
-                        ElseIf NumberFields.Contains(oData.name) Then
-                            oData.value = 0
-                        ElseIf oData.name.Equals("INCLUDE_IN_LIST") Then
-                            oData.value = False
-                        ElseIf oData.name.Equals("COMPANYCODE") Then
-                            oData.value = CompanyCode
-                        ElseIf oData.name.Equals("TALLETO_STATUS") Then
-                            oData.value = "NEW"
-                        ElseIf oData.Name.Equals("EQUIPMENT") Then
+                        ElseIf field.name.Equals("XNOTE") AndAlso attr.Keys.Contains("NOTE") Then
+                            field.Value = attr("NOTE")
+                        ElseIf NumberFields.Contains(field.name) Then
+                            field.value = 0
+                        ElseIf field.name.Equals("INCLUDE_IN_LIST") Then
+                            field.value = False
+                        ElseIf field.name.Equals("COMPANYCODE") Then
+                            field.value = CompanyCode
+                        ElseIf field.name.Equals("TALLETO_STATUS") Then
+                            field.value = "NEW"
+                        ElseIf field.Name.Equals("EQUIPMENT") Then
                             'do nothing. already added
                         Else
-                            oData.Value = ""
+                            field.Value = ""
                         End If
 
                     Next

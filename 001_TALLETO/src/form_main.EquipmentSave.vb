@@ -223,8 +223,8 @@ Partial Public Class form_main
         Try
             xfield = 0
             '----------------------------------------------------------------------------------------------------
-            Dim EquiList As New Dictionary(Of String, Dictionary(Of String, String))
-            Dim EquiX As Dictionary(Of String, String)
+            Dim equipmentByNumber As New Dictionary(Of String, Dictionary(Of String, String))
+            Dim equipmentFields As Dictionary(Of String, String)
             For xfield = 0 To EquiTblToDGV.Count - 1
             Next
             For xrow = 0 To DataGridViewX.RowCount - 1
@@ -234,22 +234,22 @@ Partial Public Class form_main
                         With GridRow
                             ' A row is skipped only when it is both unchecked and not "XXX".
                             If Not .Cells.Item(CheckBoxColumnName).Value = True AndAlso Not .Cells("TALLETO_STATUS").Value = "XXX" Then Continue For
-                            EquiX = New Dictionary(Of String, String)
-                            For Each XF As String In EquiTblToDGV.Keys
+                            equipmentFields = New Dictionary(Of String, String)
+                            For Each fieldName As String In EquiTblToDGV.Keys
                                 ' Values are trimmed strings. A cell holding Nothing makes
                                 ' ToString throw, and that row is then recorded as an error and
                                 ' left out.
-                                If Not XF.Equals("EQUIPMENT") AndAlso DataGridView1.Columns.Contains(EquiTblToDGV(XF)) Then EquiX.Add(XF, .Cells.Item(EquiTblToDGV(XF)).Value.ToString.Trim)
+                                If Not fieldName.Equals("EQUIPMENT") AndAlso DataGridView1.Columns.Contains(EquiTblToDGV(fieldName)) Then equipmentFields.Add(fieldName, .Cells.Item(EquiTblToDGV(fieldName)).Value.ToString.Trim)
                             Next
                             ' Asset keys are taken from the information column only when no grid
                             ' column supplied them already. This avoids a duplicate-key exception
                             ' from Add.
-                            If Not EquiX.ContainsKey("SUBNUMBER") Then EquiX.Add("SUBNUMBER", InformationColumn(GridRow, "SUBNUMBER"))
-                            If Not EquiX.ContainsKey("COMPANYCODE") Then EquiX.Add("COMPANYCODE", InformationColumn(GridRow, "COMPANYCODE"))
-                            If Not EquiX.ContainsKey("ASSET") Then EquiX.Add("ASSET", InformationColumn(GridRow, "ASSET"))
+                            If Not equipmentFields.ContainsKey("SUBNUMBER") Then equipmentFields.Add("SUBNUMBER", InformationColumn(GridRow, "SUBNUMBER"))
+                            If Not equipmentFields.ContainsKey("COMPANYCODE") Then equipmentFields.Add("COMPANYCODE", InformationColumn(GridRow, "COMPANYCODE"))
+                            If Not equipmentFields.ContainsKey("ASSET") Then equipmentFields.Add("ASSET", InformationColumn(GridRow, "ASSET"))
                             ' A repeated EQUIPMENT value makes Add throw, so only the first row
                             ' with that value is kept.
-                            EquiList.Add(.Cells.Item(EquiTblToDGV("EQUIPMENT")).Value.ToString, EquiX)
+                            equipmentByNumber.Add(.Cells.Item(EquiTblToDGV("EQUIPMENT")).Value.ToString, equipmentFields)
                         End With
                     End If
                 Catch ex As Exception
@@ -258,7 +258,7 @@ Partial Public Class form_main
                 zaehler = zaehler + 1
             Next
             ' This call is made even when no row qualified, so it receives an empty map.
-            UpdateEquipmentTableFromDictionary(EquiList, "")
+            UpdateEquipmentTableFromDictionary(equipmentByNumber, "")
             If zaehler = 0 Then MsgBox("Nothing marked for update")
         Catch ex As Exception
             ReportException(ex, False)

@@ -91,14 +91,14 @@ Partial Public Class form_main
             End If
         Else
             Dim newStatus As String = ""
-            Dim assetrow As DataGridViewRow
+            Dim equipmentRow As DataGridViewRow
             If New String() {"1", "2"}.Contains(row.Cells(InformationColumnName).Value.substring(0, 1)) Then
                 If Not New String() {"OK", "OK2", "XXX", "SND"}.Contains(row.Cells("TALLETO_STATUS").Value) Then
                     Dim equipmentFiltered As Boolean = False
                     indexVar = indexVar + 1
                     While DataGridView1.RowCount > indexVar AndAlso DataGridView1.Rows(indexVar).Cells(InformationColumnName).Value.startswith("3")
-                        assetrow = DataGridView1.Rows(indexVar)
-                        Select Case assetrow.Cells("TALLETO_STATUS").Value
+                        equipmentRow = DataGridView1.Rows(indexVar)
+                        Select Case equipmentRow.Cells("TALLETO_STATUS").Value
 
                             Case "OK"
                             Case "OK2"
@@ -127,18 +127,18 @@ Partial Public Class form_main
     ''' </summary>
     Public Sub UpdateAssetFromEquis(rowId As Integer)
         Dim newStatus As String
-        Dim eqirow As DataGridViewRow
+        Dim assetRow As DataGridViewRow
         Dim newroom As String
         Dim sameRoom As Boolean
-        eqirow = DataGridView1.Rows(rowId)
+        assetRow = DataGridView1.Rows(rowId)
         sameRoom = True
         Dim statusOK As Boolean = True
-        Dim eqirow2 As DataGridViewRow
+        Dim firstEquipmentRow As DataGridViewRow
 
-        eqirow2 = DataGridView1.Rows(rowId + 1)
-        If eqirow2.Cells(InformationColumnName).Value.StartsWith("3") Then
-            newStatus = eqirow2.Cells("TALLETO_STATUS").Value
-            newroom = eqirow2.Cells("ROOM").Value
+        firstEquipmentRow = DataGridView1.Rows(rowId + 1)
+        If firstEquipmentRow.Cells(InformationColumnName).Value.StartsWith("3") Then
+            newStatus = firstEquipmentRow.Cells("TALLETO_STATUS").Value
+            newroom = firstEquipmentRow.Cells("ROOM").Value
             Dim i As Integer
             Dim row As DataGridViewRow
             i = 2
@@ -155,10 +155,10 @@ Partial Public Class form_main
                 End If
             End While
             If statusOK Then
-                SetStatus(eqirow, newStatus)
+                SetStatus(assetRow, newStatus)
             End If
             If sameRoom Then
-                eqirow.Cells("ROOM").Value = newroom
+                assetRow.Cells("ROOM").Value = newroom
 
             End If
         End If
@@ -336,7 +336,7 @@ Partial Public Class form_main
 
     End Sub
 
-    'returns the asset type (Asset (3) or equipment (0,1,2)
+    'returns the row type (equipment (3) or asset (0,1,2))
     Public Function AssetType(ByVal rowNr As Integer) As String
         Return DataGridView1.Rows(rowNr).Cells(InformationColumnName).Value.Substring(0, 1)
     End Function
@@ -377,26 +377,17 @@ Partial Public Class form_main
             If name.Equals(String.Empty) Then
                 name = "type"
             End If
-            Dim type As String = CStr(columnValue.Substring(0, 1))
+            Dim type As String = columnValue.Substring(0, 1)
 
             Select Case type
-                Case "0" 'Header
+                Case "0" 'Asset without equipment
                     Select Case name.ToLower
                         Case "type"
                             Return columnValue.Substring(0, 1)
                         Case Else
                             Exit Select
                     End Select
-                Case "1" 'Equipment
-                    Select Case name.ToLower
-                        Case "type"
-                            Return columnValue.Substring(0, 1)
-                        Case "equifiltered"
-                            Return columnValue.Substring(1, 1)
-                        Case Else
-                            Exit Select
-                    End Select
-                Case "2" 'Equipment Filtered -> same like Equipment
+                Case "1" 'Asset with equipment, expanded
                     Select Case name.ToLower
                         Case "type"
                             Return columnValue.Substring(0, 1)
@@ -405,7 +396,16 @@ Partial Public Class form_main
                         Case Else
                             Exit Select
                     End Select
-                Case "3" 'Asset
+                Case "2" 'Asset with equipment, collapsed -> same like expanded
+                    Select Case name.ToLower
+                        Case "type"
+                            Return columnValue.Substring(0, 1)
+                        Case "equifiltered"
+                            Return columnValue.Substring(1, 1)
+                        Case Else
+                            Exit Select
+                    End Select
+                Case "3" 'Equipment
                     Select Case name.ToLower
                         Case "type"
                             Return columnValue.Substring(0, 1)

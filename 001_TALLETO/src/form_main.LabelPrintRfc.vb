@@ -69,8 +69,6 @@ Partial Public Class form_main
                 Imports1 = Nothing
 
             Catch ex As Exception
-                ' msapRFC is late-bound, so a wrong member or parameter name fails here at run
-                ' time.
                 MsgBox(ex.Message)
                 Return New clsBAPI_RETURN(ex)
             End Try
@@ -82,8 +80,8 @@ Partial Public Class form_main
 
     Public Enum GridViewEquipmentStatus
         AssetWithNoEquipment = 0
-        AssetWithEquipmentNotExpanded = 1
-        AssetWithEquipmentExpanded = 2
+        AssetWithEquipmentExpanded = 1
+        AssetWithEquipmentNotExpanded = 2
         Equipment = 3
     End Enum
 

@@ -419,7 +419,6 @@ Partial Public Class form_main
                     End If
                 End If
             Next
-            ' The dialog's result is passed straight to ApplyFilter.
             ApplyFilter(filter.ShowDialog(currentFilter, allowedStates, allowedAssetClass, allowedroom, allowedcostcenter, allowedInvRunId))
         Catch ex As Exception
             ReportException(ex, False)

@@ -26,7 +26,7 @@ Partial Public Class form_main
             End If
 
 
-            Dim NCoLoggenOn As Boolean = True
+            Dim connected As Boolean = True
 
             LogEntry("Read Assets from SAP with Nco", LogTypes.LogTypInformation, "", "")
 
@@ -52,14 +52,14 @@ Partial Public Class form_main
                         'If something happens to the Destination try relogin.
                         NCoDest.Ping()
                     Catch ex As Exception
-                        NCoLoggenOn = CreateNCoDest(False)
+                        connected = CreateNCoDest(False)
                     End Try
                 Else
-                    NCoLoggenOn = CreateNCoDest(False)
+                    connected = CreateNCoDest(False)
                 End If
 
 
-                If NCoLoggenOn Then
+                If connected Then
 
 
                     Dim NCoRFC As IRfcFunction = NCoDest.Repository.CreateFunction("BAPI_FIXEDASSET_GETLIST")
@@ -78,17 +78,17 @@ Partial Public Class form_main
                         NCoRFC.SetParameterActive("DEPRECIATIONAREAVALS", True)
                         NCoRFC.SetValue("DEPRECIATIONAREA", DepreciationArea)
                     End If
-                    Dim extparams As IRfcTable = NCoRFC.GetTable("SELECTIONCRITERIA")
+                    Dim selectionCriteria As IRfcTable = NCoRFC.GetTable("SELECTIONCRITERIA")
 
                     If (ReadInvKz) Then
 
-                        extparams.Insert()
-                        extparams.CurrentIndex = 0
-                        extparams.CurrentRow.SetValue("PARAMETER", "INVENTORY")
-                        extparams.CurrentRow.SetValue("FIELD", "INCLUDE_IN_LIST")
-                        extparams.CurrentRow.SetValue("SIGN", "I")
-                        extparams.CurrentRow.SetValue("OPTION", "EQ")
-                        extparams.CurrentRow.SetValue("LOW", "X")
+                        selectionCriteria.Insert()
+                        selectionCriteria.CurrentIndex = 0
+                        selectionCriteria.CurrentRow.SetValue("PARAMETER", "INVENTORY")
+                        selectionCriteria.CurrentRow.SetValue("FIELD", "INCLUDE_IN_LIST")
+                        selectionCriteria.CurrentRow.SetValue("SIGN", "I")
+                        selectionCriteria.CurrentRow.SetValue("OPTION", "EQ")
+                        selectionCriteria.CurrentRow.SetValue("LOW", "X")
 
                     End If
 
@@ -97,25 +97,25 @@ Partial Public Class form_main
                     ' null entries are skipped, so an all-empty array applies no filter.
                     For Each stCostCent As String In CostCenterArray
                         If Not IsNothing(stCostCent) AndAlso Not String.IsNullOrEmpty(stCostCent) Then
-                            extparams.Insert()
-                            extparams.CurrentIndex = 0
-                            extparams.CurrentRow.SetValue("PARAMETER", "TIMEDEPENDENTDATA")
-                            extparams.CurrentRow.SetValue("FIELD", "COSTCENTER")
-                            extparams.CurrentRow.SetValue("SIGN", "I")
-                            extparams.CurrentRow.SetValue("OPTION", "EQ")
-                            extparams.CurrentRow.SetValue("LOW", stCostCent)
+                            selectionCriteria.Insert()
+                            selectionCriteria.CurrentIndex = 0
+                            selectionCriteria.CurrentRow.SetValue("PARAMETER", "TIMEDEPENDENTDATA")
+                            selectionCriteria.CurrentRow.SetValue("FIELD", "COSTCENTER")
+                            selectionCriteria.CurrentRow.SetValue("SIGN", "I")
+                            selectionCriteria.CurrentRow.SetValue("OPTION", "EQ")
+                            selectionCriteria.CurrentRow.SetValue("LOW", stCostCent)
                         End If
                     Next
 
                     For Each stAssClass As String In AssetClassArray
                         If Not IsNothing(stAssClass) AndAlso Not String.IsNullOrEmpty(stAssClass) Then
-                            extparams.Insert()
-                            extparams.CurrentIndex = 0
-                            extparams.CurrentRow.SetValue("PARAMETER", "GENERALDATA")
-                            extparams.CurrentRow.SetValue("FIELD", "ASSETCLASS")
-                            extparams.CurrentRow.SetValue("SIGN", "I")
-                            extparams.CurrentRow.SetValue("OPTION", "EQ")
-                            extparams.CurrentRow.SetValue("LOW", stAssClass)
+                            selectionCriteria.Insert()
+                            selectionCriteria.CurrentIndex = 0
+                            selectionCriteria.CurrentRow.SetValue("PARAMETER", "GENERALDATA")
+                            selectionCriteria.CurrentRow.SetValue("FIELD", "ASSETCLASS")
+                            selectionCriteria.CurrentRow.SetValue("SIGN", "I")
+                            selectionCriteria.CurrentRow.SetValue("OPTION", "EQ")
+                            selectionCriteria.CurrentRow.SetValue("LOW", stAssClass)
                         End If
                     Next
 
@@ -124,22 +124,22 @@ Partial Public Class form_main
                     NCoRFC.Invoke(NCoDest)
                     Dim tablegen As IRfcTable = NCoRFC.GetTable("GENERALDATA")
                     Dim tableinv As IRfcTable = NCoRFC.GetTable("INVENTORY")
-                    Dim TableIndepArea As IRfcTable
+                    Dim depreciationTable As IRfcTable
                     Dim tableRITimedependent As IRfcTable = NCoRFC.GetTable("TIMEDEPENDENTDATA")
 
                     Dim CompareDate As DateTime = DateTime.Now
                     Dim tablegenA As Dictionary(Of String, String)() = TableToArrayMultiple(tablegen)
                     Dim tableinvA As Dictionary(Of String, String)() = TableToArrayMultiple(tableinv)
-                    Dim TableIndepAreaA As Dictionary(Of String, String)()
+                    Dim depreciationRows As Dictionary(Of String, String)()
                     Dim tableRITimedependentA As Dictionary(Of String, String)() = TableToArrayMultiple(tableRITimedependent)
 
                     If DepreciationAreaGiven Then
-                        TableIndepArea = NCoRFC.GetTable("DEPRECIATIONAREAVALS")
+                        depreciationTable = NCoRFC.GetTable("DEPRECIATIONAREAVALS")
                         ' Depreciation values use TableToArray, so unlike the other tables they
                         ' are not repeated per pass.
-                        TableIndepAreaA = TableToArray(TableIndepArea)
+                        depreciationRows = TableToArray(depreciationTable)
                     Else
-                        TableIndepAreaA = Nothing
+                        depreciationRows = Nothing
                     End If
 
                     'Process changed Assets
@@ -147,8 +147,8 @@ Partial Public Class form_main
 
                     dataSetListtemp.Clear()
 
-                    ' TableIndepAreaA is Nothing when no depreciation area was given.
-                    DataByKeyDic = CombineArray(tablegenA, tableinvA, tableRITimedependentA, TableIndepAreaA)
+                    ' depreciationRows is Nothing when no depreciation area was given.
+                    DataByKeyDic = CombineArray(tablegenA, tableinvA, tableRITimedependentA, depreciationRows)
 
                     UpdateAssetTableFromDictionary(DataByKeyDic, COMPANYCODE)
 
@@ -282,9 +282,7 @@ Partial Public Class form_main
 
                                 pos = 0
                                 Do
-                                    ' Each straight quote is replaced by ´. For example, "O'Brien"
-                                    ' gives pos 2, Left = "O" and Right(7 - 2 - 1 + 1 = 5) =
-                                    ' "Brien", so the result is "O´Brien".
+                                    ' Each straight quote is replaced by ´.
                                     pos = InStr(pos + 1, val, "'") '39 "'"
                                     If pos <> 0 Then
                                         val = Strings.Left(val, pos - 1) + "´" + Strings.Right(val, Len(val) - pos - Len("'") + 1)

@@ -17,7 +17,7 @@ Partial Public Class form_main
         Dim rsData As ADODB.Recordset
 
         Dim sData As New LinkedList(Of String)
-        Dim altName As String = ""
+        Dim previousEquipment As String = ""
 
         Dim str_equipment As String, str_asset As String, str_subnumber As String, str_companycode As String, str_text As String
 
@@ -34,7 +34,7 @@ Partial Public Class form_main
 
         Dim sapEquipments As New LinkedList(Of String)
 
-        Dim tmpS As String
+        Dim assetKey As String
 
         Dim fields() As Object
 
@@ -43,20 +43,20 @@ Partial Public Class form_main
             If UseNco = True Then                                   'Zmiana 20130313
                 Dim v As String = ""
 
-                Dim b As Boolean = True
+                Dim connected As Boolean = True
                 ' A cached destination is pinged first. If there is none, or the ping fails, a new
                 ' one is created.
                 If NCoDestConnected Then
                     Try
                         NCoDest.Ping()
                     Catch ex As Exception
-                        b = CreateNCoDest(False)
+                        connected = CreateNCoDest(False)
                     End Try
                 Else
-                    b = CreateNCoDest(False)
+                    connected = CreateNCoDest(False)
                 End If
 
-                If b Then
+                If connected Then
                     rfx = NCoDest.Repository.CreateFunction("RFC_READ_TABLE")
                     rfx.SetValue("QUERY_TABLE", "V_EQUI")
 
@@ -152,7 +152,7 @@ Partial Public Class form_main
             For i = 0 To sapEquipments.Count - 1
                 dbEquip(i) = ht.Value
                 ' The key is asset+subnumber+company code (12+4+4 = 20 characters). It must line
-                ' up with the tmpS concatenation below.
+                ' up with the assetKey concatenation below.
                 sapEquip(i) = ht.Value.Substring(58, 20)
                 ht = ht.Next
             Next i
@@ -167,19 +167,19 @@ Partial Public Class form_main
             For i = 0 To sapEquipments.Count - 1
 
                 If Not (rsData.EOF) Then
-                    tmpS = rsData.Fields("ASSET").Value & rsData.Fields("SUBNUMBER").Value & rsData.Fields("COMPANYCODE").Value
+                    assetKey = rsData.Fields("ASSET").Value & rsData.Fields("SUBNUMBER").Value & rsData.Fields("COMPANYCODE").Value
                     ' The recordset is never rewound. The merge only works if the database order
                     ' agrees with String.Compare order. Several equipment rows with the same asset
                     ' all match because the cursor stays on that record.
-                    Do While Not rsData.EOF AndAlso String.Compare(tmpS, sapEquip(i)) < 0
+                    Do While Not rsData.EOF AndAlso String.Compare(assetKey, sapEquip(i)) < 0
                         rsData.MoveNext()
                         If Not (rsData.EOF) Then
-                            tmpS = rsData.Fields("ASSET").Value & rsData.Fields("SUBNUMBER").Value & rsData.Fields("COMPANYCODE").Value
+                            assetKey = rsData.Fields("ASSET").Value & rsData.Fields("SUBNUMBER").Value & rsData.Fields("COMPANYCODE").Value
                         End If
                     Loop
 
                     If rsData.EOF = False Then
-                        If tmpS = sapEquip(i) Then
+                        If assetKey = sapEquip(i) Then
                             sData.AddLast(dbEquip(i))
                         End If
                     End If
@@ -215,7 +215,7 @@ Partial Public Class form_main
                 Try
                     ' Equal numbers are adjacent after the sort, so only the first row for each
                     ' equipment number is applied. Later ones are skipped.
-                    If Not dbVal(i) = altName Then
+                    If Not dbVal(i) = previousEquipment Then
                         Do While Not rsEquipment.EOF AndAlso String.Compare(rsEquipment.Fields("EQUIPMENT").Value.trim, dbVal(i)) < 0                    'nie TEQ nia ma w tabeli EQUI nie ma numeru inwentarzowego lub str_equipment jest nie ali ni ze str_equipment to przejdż do następnego         'porównaj index i string
                             rsEquipment.MoveNext()
                         Loop
@@ -231,7 +231,7 @@ Partial Public Class form_main
                             Equipments.AddLast(dbKey(i))
                         End If
 
-                        altName = dbVal(i)
+                        previousEquipment = dbVal(i)
                     End If
                 Catch ex As Exception
                 End Try

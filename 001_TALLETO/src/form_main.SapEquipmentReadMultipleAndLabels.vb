@@ -11,8 +11,8 @@ Partial Public Class form_main
     ''' </summary>
     Private Sub ReadEquipmentFromSAPtoDBMultiple()
         Dim dtimStartTime As DateTime
-        Dim strFunloc, strAnlnr, strAnln1 As String
-        Dim strPlant As String
+        Dim strSubnumber, strText, strAssetNumber As String
+        Dim strCompanyCode As String
         Dim rstAsset As ADODB.Recordset
         Dim strEquipment As String
         Dim strValue As String
@@ -23,7 +23,7 @@ Partial Public Class form_main
             Dim SqlStringArray As New LinkedList(Of String)
             Dim items As New LinkedList(Of String)
             Dim strASSET As String
-            Dim strASSETOLD As String
+            Dim previousEquipment As String
             Dim astr_KEY As Array
             Dim astr_ASSET As Array
             Dim rst_EQUI As ADODB.Recordset
@@ -31,7 +31,7 @@ Partial Public Class form_main
 
             'End add 6.7.2011
 
-            strASSETOLD = ""
+            previousEquipment = ""
 
             If UseNco Then
                 Dim currentConn As Boolean
@@ -136,18 +136,18 @@ Partial Public Class form_main
                         Dim read As New clsRFC_Read_TABLE
                         Dim selection As Object
 
-                        Dim where_fieldnames As New List(Of String)
+                        Dim fieldNames As New List(Of String)
                         Dim where_options As New List(Of String)
 
-                        where_fieldnames.Add("EQUNR")
-                        where_fieldnames.Add("EQKTX")
-                        where_fieldnames.Add("ANLNR")
-                        where_fieldnames.Add("ANLUN")
-                        where_fieldnames.Add("BUKRS")
+                        fieldNames.Add("EQUNR")
+                        fieldNames.Add("EQKTX")
+                        fieldNames.Add("ANLNR")
+                        fieldNames.Add("ANLUN")
+                        fieldNames.Add("BUKRS")
 
                         where_options.Add("SPRAS = 'DE'")
 
-                        selection = read.SetParams("V_EQUI", where_fieldnames, where_options)
+                        selection = read.SetParams("V_EQUI", fieldNames, where_options)
                         For Each row As Object In selection.Rows
                             strValue = CStr(row.value("WA"))
                             If strValue.Length = 78 Then
@@ -249,7 +249,7 @@ Partial Public Class form_main
                     ' Only the first row per equipment number is handled; later duplicates are
                     ' skipped. Array.Sort is not stable, so which duplicate comes first is not
                     ' fixed.
-                    If Not (astr_SqlStringArray(intI) = strASSETOLD) Then
+                    If Not (astr_SqlStringArray(intI) = previousEquipment) Then
                         'set search keys
                         'correct existing sqlstring field
                         While rst_EQUI.EOF = False AndAlso String.Compare(rst_EQUI.Fields("EQUIPMENT").value.trim, astr_SqlStringArray(intI)) < 0
@@ -274,7 +274,7 @@ Partial Public Class form_main
                         End If
 
                         'set last data record handled
-                        strASSETOLD = astr_SqlStringArray(intI)
+                        previousEquipment = astr_SqlStringArray(intI)
                     End If
                 Catch ex As Exception
 
@@ -282,26 +282,23 @@ Partial Public Class form_main
 
             Next
 
-            Dim KeyValuePair As Object() = {"EQUIPMENT", "COMPANYCODE", "ASSET", "SUBNUMBER", "TEXT"}
+            Dim suppliedFields As Object() = {"EQUIPMENT", "COMPANYCODE", "ASSET", "SUBNUMBER", "TEXT"}
 
             strListItem = SqlStringArrayold.First
 
             For intI = 0 To SqlStringArrayold.Count - 1
-                ' The variable names do not follow their contents. strAnlnr holds the
-                ' 40-character text, strAnln1 the asset, strFunloc the subnumber and strPlant
-                ' the company code; the Select below maps them to the right columns.
                 strEquipment = strListItem.Value.Substring(0, 18).Trim
-                strAnlnr = strListItem.Value.Substring(18, 40)
-                strAnln1 = strListItem.Value.Substring(58, 12)
-                strFunloc = strListItem.Value.Substring(70, 4)
-                strPlant = strListItem.Value.Substring(74, 4)
+                strText = strListItem.Value.Substring(18, 40)
+                strAssetNumber = strListItem.Value.Substring(58, 12)
+                strSubnumber = strListItem.Value.Substring(70, 4)
+                strCompanyCode = strListItem.Value.Substring(74, 4)
 
                 rst_EQUI.AddNew()
 
                 For Each Field_Equi In rst_EQUI.Fields
                     ' Other columns get a single space and XDATE gets Date.MinValue, so new
                     ' rows carry values rather than nulls.
-                    If Not KeyValuePair.Contains(Field_Equi.Name) Then
+                    If Not suppliedFields.Contains(Field_Equi.Name) Then
                         If Field_Equi.name.Equals("XDATE") Then
                             Field_Equi.Value = Date.MinValue
                         Else
@@ -312,13 +309,13 @@ Partial Public Class form_main
                             Case "EQUIPMENT"
                                 Field_Equi.Value = strEquipment
                             Case "COMPANYCODE"
-                                Field_Equi.Value = strPlant
+                                Field_Equi.Value = strCompanyCode
                             Case "ASSET"
-                                Field_Equi.Value = strAnln1
+                                Field_Equi.Value = strAssetNumber
                             Case "SUBNUMBER"
-                                Field_Equi.Value = strFunloc
+                                Field_Equi.Value = strSubnumber
                             Case Else
-                                Field_Equi.Value = strAnlnr
+                                Field_Equi.Value = strText
                         End Select
                     End If
                 Next
@@ -345,7 +342,7 @@ Partial Public Class form_main
         Dim labelPrint As New clsFI_ASSET_LABEL_PRINT_RFC
         Dim printed As Integer = 0
         For Each row As DataGridViewRow In DataGridView1.Rows
-            If CBool(row.Cells("CHECKBOX").Value) Then
+            If CBool(row.Cells(CheckBoxColumnName).Value) Then
                 Dim ret = labelPrint.SetPrintParams(row.Cells("COMPANYCODE").Value, row.Cells("ASSET").Value, row.Cells("SUBNUMBER").Value, "", ReadParameter("PRINTER"))
                 If ret IsNot Nothing AndAlso ret.isError Then
                     MsgBox(ret.RMESSAGE)
