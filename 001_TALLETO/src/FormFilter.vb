@@ -137,7 +137,7 @@ Friend Class FormFilter
 
     End Function
 
-    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxStatus.CheckedChanged
+    Private Sub CheckBoxStatus_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxStatus.CheckedChanged
         If CheckBoxStatus.Checked Then
             ButtonStatusAdd.Enabled = True
             ' Remove stays disabled while the list is empty, so nothing can be removed from an
@@ -222,7 +222,7 @@ Friend Class FormFilter
         End If
     End Sub
 
-    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DoneButton.Click
+    Private Sub DoneButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DoneButton.Click
 
         Dim tmp As New FilterOptions
 
@@ -283,7 +283,7 @@ Friend Class FormFilter
         ComboBoxClass.Items.Remove(text)
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonClassAdd.Click
+    Private Sub ButtonClassAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonClassAdd.Click
 
         Dim tmp As String
 

@@ -11,7 +11,7 @@ Public Class FormLog
     ''' <summary>
     ''' The designer sets KeyPreview, so F1 reaches the form even when a child control has focus.
     ''' </summary>
-    Private Sub FormStart_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub FormLog_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 
         If e.KeyCode = Keys.F1 Then
 
@@ -69,7 +69,7 @@ Public Class FormLog
 
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles ButtonEintraglöschen.Click
+    Private Sub ButtonEintraglöschen_Click(sender As Object, e As EventArgs) Handles ButtonEintraglöschen.Click
         'rows löschen
         For i As Integer = DataGridView1.SelectedRows.Count - 1 To 0 Step -1
             ' The entry is deleted in the database while the row still exists, because DeleteEntry
@@ -80,11 +80,11 @@ Public Class FormLog
 
     End Sub
 
-    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles ButtonEinträgeLetzteWoche.Click
+    Private Sub ButtonEinträgeLetzteWoche_Click(sender As Object, e As EventArgs) Handles ButtonEinträgeLetzteWoche.Click
         DeleteOlderThanDays(Int32.Parse(7))
     End Sub
 
-    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles ButtonEinträgeBestimmteZeit.Click
+    Private Sub ButtonEinträgeBestimmteZeit_Click(sender As Object, e As EventArgs) Handles ButtonEinträgeBestimmteZeit.Click
         Dim ndays As Integer
         If Int32.TryParse(TextBoxAnzahlTage.Text, ndays) Then DeleteOlderThanDays(ndays)
     End Sub
@@ -116,14 +116,14 @@ Public Class FormLog
 
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles ButtonAlleEinträgeLöschen.Click
+    Private Sub ButtonAlleEinträgeLöschen_Click(sender As Object, e As EventArgs) Handles ButtonAlleEinträgeLöschen.Click
         For i As Integer = DataGridView1.Rows.Count - 1 To 0 Step -1
             DeleteEntry(DataGridView1.Rows(i))
             DataGridView1.Rows.RemoveAt(i)
         Next
     End Sub
 
-    Private Sub Button5_Click(sender As Object, e As EventArgs) Handles ButtonSchließen.Click
+    Private Sub ButtonSchließen_Click(sender As Object, e As EventArgs) Handles ButtonSchließen.Click
         Me.Close()
     End Sub
 

@@ -79,7 +79,7 @@ Public Class FormSAPNcoLogin
         Me.Close()
     End Sub
 
-    Private Sub SAPNcoLogin_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FormSAPNcoLogin_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             Dim conn = DataBase.Execute("SELECT * FROM connsap")
             ' An empty table throws here and is swallowed, leaving the fields blank; only the

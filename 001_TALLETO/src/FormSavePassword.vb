@@ -1,14 +1,14 @@
 Public Class FormSavePassword
     Private CorrectPw As String
     Private WrongPwCount As Integer = 0
-    Private Sub CheckBox2_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxPasswortAnzeigen.CheckedChanged
+    Private Sub CheckBoxPasswortAnzeigen_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxPasswortAnzeigen.CheckedChanged
         If CheckBoxPasswortAnzeigen.Checked = True Then
             TextBoxPasswort.PasswordChar = ""
         Else
             TextBoxPasswort.PasswordChar = "*"
         End If
     End Sub
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles ButtonSpeichern.Click
+    Private Sub ButtonSpeichern_Click(sender As Object, e As EventArgs) Handles ButtonSpeichern.Click
         ' If ShowDialog got no password, any entry is saved unchecked; otherwise the entry must
         ' equal the password passed in.
         If IsNothing(CorrectPw) OrElse CorrectPw = TextBoxPasswort.Text Then
@@ -53,7 +53,7 @@ Public Class FormSavePassword
 
         End If
     End Sub
-    Private Sub FormStart_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub FormSavePassword_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode = Keys.F1 Then
             OpenHelp(Me.Name)
         End If

@@ -29,7 +29,7 @@ Partial Class FormSelectforWriteSAP
         Me.CheckBoxDAM = New System.Windows.Forms.CheckBox()
         Me.ButtonMark = New System.Windows.Forms.Button()
         Me.CheckBoxMarked = New System.Windows.Forms.CheckBox()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.ButtonCancelUpload = New System.Windows.Forms.Button()
         Me.ButtonOKquit = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
@@ -93,14 +93,14 @@ Partial Class FormSelectforWriteSAP
         Me.CheckBoxMarked.Text = "Markierte Anlagen"
         Me.CheckBoxMarked.UseVisualStyleBackColor = True
         '
-        'Button1
+        'ButtonCancelUpload
         '
-        Me.Button1.Location = New System.Drawing.Point(14, 136)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(244, 26)
-        Me.Button1.TabIndex = 6
-        Me.Button1.Text = "Cancel Upload (Status STP)"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.ButtonCancelUpload.Location = New System.Drawing.Point(14, 136)
+        Me.ButtonCancelUpload.Name = "ButtonCancelUpload"
+        Me.ButtonCancelUpload.Size = New System.Drawing.Size(244, 26)
+        Me.ButtonCancelUpload.TabIndex = 6
+        Me.ButtonCancelUpload.Text = "Cancel Upload (Status STP)"
+        Me.ButtonCancelUpload.UseVisualStyleBackColor = True
         '
         'ButtonOKquit
         '
@@ -117,7 +117,7 @@ Partial Class FormSelectforWriteSAP
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(278, 265)
         Me.Controls.Add(Me.ButtonOKquit)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.ButtonCancelUpload)
         Me.Controls.Add(Me.CheckBoxMarked)
         Me.Controls.Add(Me.ButtonMark)
         Me.Controls.Add(Me.CheckBoxDAM)
@@ -137,7 +137,7 @@ Partial Class FormSelectforWriteSAP
     Friend WithEvents CheckBoxDAM As System.Windows.Forms.CheckBox
     Friend WithEvents ButtonMark As System.Windows.Forms.Button
     Friend WithEvents CheckBoxMarked As System.Windows.Forms.CheckBox
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents ButtonCancelUpload As System.Windows.Forms.Button
     Friend WithEvents ButtonOKquit As System.Windows.Forms.Button
 
 End Class

@@ -1,6 +1,6 @@
 Public Class FormSelectforWriteSAP
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles ButtonWrite.Click
+    Private Sub ButtonWrite_Click(sender As Object, e As EventArgs) Handles ButtonWrite.Click
         ' The rows must carry SND before the table is updated from the grid and the upload starts.
         SetStatusMarked("SND")
         form_main.UpdateAssetTablefromGrid(form_main.DataGridView1, "SND", "NEW")
@@ -12,7 +12,7 @@ Public Class FormSelectforWriteSAP
         SetStatusMarked("SND")
     End Sub
 
-    Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub ButtonCancelUpload_Click(sender As Object, e As EventArgs) Handles ButtonCancelUpload.Click
         SetStatusMarked("STP")
     End Sub
 

@@ -19,7 +19,7 @@ Public Class form_SOAP_read_setting
 
     End Sub
 
-    Private Sub form_SAP_read_setting_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub form_SOAP_read_setting_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         txtIPaddress.Text = My.Settings.IPADDRESS
 
         CheckBoxSOAPactive.Checked = My.Settings.SOAP_active

@@ -8,7 +8,7 @@ Public Class formt4sconfig
     Private OledbAdapter As OleDbDataAdapter
     Private OledbConn As OleDbConnection
 
-    Private Sub formParameter_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub formt4sconfig_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Under Mono the grid shows no rows filled in while its new-row line is pending, so that line
         ' is off during the fill.
         DataGridView1.AllowUserToAddRows = False
