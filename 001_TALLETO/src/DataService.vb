@@ -1,8 +1,5 @@
-Imports System.Collections.Generic
-Imports System.Linq
 Imports System.ServiceModel
 Imports SelfHostedWcf
-Imports ADODB
 
 <ServiceContract()>
 Public Interface IDataService

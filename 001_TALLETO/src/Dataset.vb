@@ -118,17 +118,17 @@ Public Class Dataset
             ' Hidden config rows are recorded too, so later lookups give False for them; a
             ' repeated field name makes Add throw.
             FieldDisplayList.Add(rsdg.Fields.Item("field").Value.ToString, CBool(rsdg.Fields.Item("display").Value))
-            Dim description As New DataGridViewTextBoxColumn
+            Dim textColumn As New DataGridViewTextBoxColumn
             Dim displayfield As Boolean = CBool(rsdg.Fields.Item("display").Value)
             If displayfield Then
                 If rsdg.Fields.Item("field").Value.ToString = "CHECKBOX" Then
-                    Dim aitem_select As New DataGridViewCheckBoxColumn
-                    aitem_select.HeaderText = rsdg.Fields.Item("htext").Value.ToString
-                    aitem_select.Width = CInt(rsdg.Fields.Item("fwidth").Value.ToString)
-                    aitem_select.Name = rsdg.Fields.Item("field").Value.ToString
-                    aitem_select.ReadOnly = CBool(rsdg.Fields.Item("readonly").Value.ToString)
+                    Dim checkBoxColumn As New DataGridViewCheckBoxColumn
+                    checkBoxColumn.HeaderText = rsdg.Fields.Item("htext").Value.ToString
+                    checkBoxColumn.Width = CInt(rsdg.Fields.Item("fwidth").Value.ToString)
+                    checkBoxColumn.Name = rsdg.Fields.Item("field").Value.ToString
+                    checkBoxColumn.ReadOnly = CBool(rsdg.Fields.Item("readonly").Value.ToString)
                     ' The checkbox column always goes first, whatever its pos in the config.
-                    pDataGridView.Columns.Insert(0, aitem_select)
+                    pDataGridView.Columns.Insert(0, checkBoxColumn)
 
                 ElseIf rsdg.Fields.Item("field").Value.ToString = "TALLETO_STATUS" Then
 
@@ -140,10 +140,10 @@ Public Class Dataset
                     talletoStatusBox.Items.AddRange(form_main.StatusOptions)
                     pDataGridView.Columns.Add(talletoStatusBox)
                 Else
-                    description.HeaderText = rsdg.Fields.Item("htext").Value.ToString
-                    description.Name = rsdg.Fields.Item("field").Value.ToString
-                    description.Width = CInt(rsdg.Fields.Item("fwidth").Value.ToString)
-                    pDataGridView.Columns.Add(description)
+                    textColumn.HeaderText = rsdg.Fields.Item("htext").Value.ToString
+                    textColumn.Name = rsdg.Fields.Item("field").Value.ToString
+                    textColumn.Width = CInt(rsdg.Fields.Item("fwidth").Value.ToString)
+                    pDataGridView.Columns.Add(textColumn)
                 End If
             End If
             rsdg.MoveNext()
@@ -199,7 +199,7 @@ Public Class Dataset
 
             While rsdg.EOF = False
                 FieldDisplayList.Add(rsdg.Fields.Item("field").Value.ToString, CBool(rsdg.Fields.Item("display").Value))
-                Dim description As New DataGridViewTextBoxColumn
+                Dim textColumn As New DataGridViewTextBoxColumn
                 Dim displayfield = CBool(rsdg.Fields.Item("display").Value)
                 ' Core columns are always created, even when display is off, because rows fill
                 ' them too.
@@ -207,13 +207,13 @@ Public Class Dataset
 
                 If displayfield Or usedfield Then
                     If rsdg.Fields.Item("field").Value.ToString = "CHECKBOX" Then
-                        Dim aitem_select As New DataGridViewCheckBoxColumn
-                        aitem_select.HeaderText = rsdg.Fields.Item("htext").Value.ToString
-                        aitem_select.Width = CInt(rsdg.Fields.Item("fwidth").Value.ToString)
-                        aitem_select.Name = rsdg.Fields.Item("field").Value.ToString
-                        aitem_select.Frozen = True
-                        aitem_select.Resizable = DataGridViewTriState.False
-                        pDataGridView.Columns.Insert(0, aitem_select)
+                        Dim checkBoxColumn As New DataGridViewCheckBoxColumn
+                        checkBoxColumn.HeaderText = rsdg.Fields.Item("htext").Value.ToString
+                        checkBoxColumn.Width = CInt(rsdg.Fields.Item("fwidth").Value.ToString)
+                        checkBoxColumn.Name = rsdg.Fields.Item("field").Value.ToString
+                        checkBoxColumn.Frozen = True
+                        checkBoxColumn.Resizable = DataGridViewTriState.False
+                        pDataGridView.Columns.Insert(0, checkBoxColumn)
 
                     ElseIf rsdg.Fields.Item("field").Value.ToString = "TALLETO_STATUS" Then
 
@@ -227,29 +227,29 @@ Public Class Dataset
 
                         pDataGridView.Columns.Add(talletoStatusBox)
                     Else
-                        description.HeaderText = rsdg.Fields.Item("htext").Value.ToString
-                        description.Name = rsdg.Fields.Item("field").Value.ToString
-                        description.Width = CInt(rsdg.Fields.Item("fwidth").Value.ToString)
+                        textColumn.HeaderText = rsdg.Fields.Item("htext").Value.ToString
+                        textColumn.Name = rsdg.Fields.Item("field").Value.ToString
+                        textColumn.Width = CInt(rsdg.Fields.Item("fwidth").Value.ToString)
                         ' Core columns are never editable and stay hidden unless their display
                         ' flag is set.
                         If usedfield Then
-                            description.ReadOnly = True
-                            description.Visible = displayfield
+                            textColumn.ReadOnly = True
+                            textColumn.Visible = displayfield
 
                         Else
-                            description.ReadOnly = CBool(rsdg.Fields.Item("readonly").Value)
+                            textColumn.ReadOnly = CBool(rsdg.Fields.Item("readonly").Value)
                         End If
 
-                        pDataGridView.Columns.Add(description)
+                        pDataGridView.Columns.Add(textColumn)
                     End If
                 End If
                 rsdg.MoveNext()
             End While
             ' Add Tooltip with subnode info 
-            Dim deactivated As New DataGridViewTextBoxColumn
+            Dim informationColumn As New DataGridViewTextBoxColumn
             ' Hidden, read-only column that the fill loop sets for every row.
-            deactivated.Name = "SINFORMATION" : deactivated.ReadOnly = True : deactivated.Visible = False
-            pDataGridView.Columns.Add(deactivated)
+            informationColumn.Name = "SINFORMATION" : informationColumn.ReadOnly = True : informationColumn.Visible = False
+            pDataGridView.Columns.Add(informationColumn)
 
             Dim icon As New DataGridViewImageColumn
             If form_main.showImage Then

@@ -19,10 +19,10 @@ Module Encryption
 
             AES.Key = AESKey
             AES.Mode = CipherMode.ECB 'ECB oder CBC angeben
-            Dim DESEncrypter As ICryptoTransform = AES.CreateEncryptor 'Verschlüsseler Objekt erstellen
+            Dim encryptor As ICryptoTransform = AES.CreateEncryptor 'Verschlüsseler Objekt erstellen
             Dim Buffer As Byte() = System.Text.UnicodeEncoding.Unicode.GetBytes(input) 'Klartext in Bytes kodieren
 
-            encrypted = Convert.ToBase64String(DESEncrypter.TransformFinalBlock(Buffer, 0, Buffer.Length))
+            encrypted = Convert.ToBase64String(encryptor.TransformFinalBlock(Buffer, 0, Buffer.Length))
             Return encrypted
         Catch
             Return String.Empty
@@ -34,7 +34,7 @@ Module Encryption
         Dim AESKey() As Byte
         Dim MD5 As New MD5CryptoServiceProvider
         Dim hash() As Byte
-        Dim encrypted As String = ""
+        Dim decrypted As String = ""
 
         Try
             'Initialisierung
@@ -45,10 +45,10 @@ Module Encryption
 
             AES.Key = AESKey
             AES.Mode = CipherMode.ECB 'ECB oder CBC angeben
-            Dim DESEncrypter As ICryptoTransform = AES.CreateDecryptor 'Entschlüsseler Objekt erstellen
+            Dim decryptor As ICryptoTransform = AES.CreateDecryptor 'Entschlüsseler Objekt erstellen
             Dim Buffer As Byte() = Convert.FromBase64String(input) 'Kodierter String in Bytes umwandeln
-            encrypted = System.Text.UnicodeEncoding.Unicode.GetString(DESEncrypter.TransformFinalBlock(Buffer, 0, Buffer.Length))
-            Return encrypted
+            decrypted = System.Text.UnicodeEncoding.Unicode.GetString(decryptor.TransformFinalBlock(Buffer, 0, Buffer.Length))
+            Return decrypted
         Catch
             Return input
         End Try

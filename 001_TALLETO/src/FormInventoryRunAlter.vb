@@ -327,7 +327,7 @@ Public Class FormInventoryRunAlter
         Next
 
         If IsNothing(sortColumn) = False Then
-            If sort <> 0 Then
+            If sort <> SortOrder.None Then
                 ' This maps SortOrder (None=0, Ascending=1, Descending=2) onto ListSortDirection
                 ' (Ascending=0, Descending=1), so Descending gives 2-1=1. The re-sort is needed
                 ' because moved rows are appended at the bottom.
@@ -362,7 +362,7 @@ Public Class FormInventoryRunAlter
         Next
 
         If IsNothing(sortColumn) = False Then
-            If sort <> 0 Then
+            If sort <> SortOrder.None Then
                 DataGridViewAssignedAssets.Sort(sortColumn, CType(sort - 1, ListSortDirection))
             End If
         End If
@@ -429,38 +429,38 @@ Public Class FormInventoryRunAlter
             DBexecute("INSERT INTO inventory_run_assets (inventory_run_id, asset_id) VALUES (?,?);", {_id, aID})
         Next
 
-        Dim tmpString1 As String
-        Dim tmpString2 As String
-        tmpString1 = ""
-        tmpString2 = ""
+        Dim addedIdsFilter As String
+        Dim removedIdsFilter As String
+        addedIdsFilter = ""
+        removedIdsFilter = ""
 
         If AddList.Count > 0 Then
-            tmpString1 = " WHERE [ID] IN ("
+            addedIdsFilter = " WHERE [ID] IN ("
 
             For Each addListID As Integer In AddList
-                tmpString1 += addListID.ToString & ", "
+                addedIdsFilter += addListID.ToString & ", "
             Next
 
             ' This cuts the trailing ", ", so {3, 7} gives " WHERE [ID] IN (3, 7)".
-            tmpString1 = tmpString1.Substring(0, tmpString1.Length - 2)
-            tmpString1 += ")"
+            addedIdsFilter = addedIdsFilter.Substring(0, addedIdsFilter.Length - 2)
+            addedIdsFilter += ")"
 
-            DBexecute("UPDATE tbl_asset SET INVENTORY_RUN_ID = " & _id.ToString & tmpString1)
+            DBexecute("UPDATE tbl_asset SET INVENTORY_RUN_ID = " & _id.ToString & addedIdsFilter)
         End If
 
         If RemoveList.Count > 0 Then
-            tmpString2 = " AND [ID] IN ("
+            removedIdsFilter = " AND [ID] IN ("
 
-            For Each addListID As Integer In RemoveList
-                tmpString2 += addListID.ToString & ", "
+            For Each removedId As Integer In RemoveList
+                removedIdsFilter += removedId.ToString & ", "
             Next
 
-            tmpString2 = tmpString2.Substring(0, tmpString2.Length - 2)
-            tmpString2 += ")"
+            removedIdsFilter = removedIdsFilter.Substring(0, removedIdsFilter.Length - 2)
+            removedIdsFilter += ")"
 
             ' Only assets still pointing at this run are reset to 0. Assets since moved to another
             ' run keep their value.
-            DBexecute("UPDATE tbl_asset SET INVENTORY_RUN_ID = 0 WHERE INVENTORY_RUN_ID = ?" & tmpString2, {_id})
+            DBexecute("UPDATE tbl_asset SET INVENTORY_RUN_ID = 0 WHERE INVENTORY_RUN_ID = ?" & removedIdsFilter, {_id})
         End If
         ' Fallbacks ensure neither value is stored as an empty string. An empty comment becomes a
         ' single space.

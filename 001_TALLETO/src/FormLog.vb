@@ -1,5 +1,4 @@
 Option Explicit On
-Imports System.Windows.Forms
 
 ''' <summary>
 ''' Both delete paths remove entries from tbl_log one ID at a time, and only for rows currently in
@@ -81,7 +80,7 @@ Public Class FormLog
     End Sub
 
     Private Sub ButtonEinträgeLetzteWoche_Click(sender As Object, e As EventArgs) Handles ButtonEinträgeLetzteWoche.Click
-        DeleteOlderThanDays(Int32.Parse(7))
+        DeleteOlderThanDays(7)
     End Sub
 
     Private Sub ButtonEinträgeBestimmteZeit_Click(sender As Object, e As EventArgs) Handles ButtonEinträgeBestimmteZeit.Click

@@ -1,5 +1,3 @@
-Imports TALLETO.MainModule
-Imports TALLETO.NCoModule
 Public Class FormSAPDownloadSelection
 
     Private Sub ButtonCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCancel.Click

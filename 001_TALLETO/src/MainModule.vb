@@ -1,12 +1,7 @@
-Imports System.ServiceModel
-Imports System
 Imports System.IO
-Imports System.IO.File
 Imports System.Management
 Imports System.Runtime.InteropServices
 Imports System.Text
-
-Imports TALLETO.LocalSettings
 
 Partial Module MainModule
 
@@ -106,23 +101,23 @@ Partial Module MainModule
         '   Parse a date Tag in a String
         '***************************************************
         Dim stringPos As Short
-        Dim priorFormatString As String = String.Empty
+        Dim dateTag As String = String.Empty
         Dim dateStringPos As Short = InStr(Eingabe, "#DATE")
         Dim sdateStringPos As Short = InStr(Eingabe, "#SDATE")
         Dim odateStringPos As Short = InStr(Eingabe, "#(DATE")
         Dim osdateStringPos As Short = InStr(Eingabe, "#(SDATE")
         ' The checks run in this order, so when several tags appear the later one in this list
-        ' sets priorFormatString. Only the first occurrence of that tag is handled in one call.
-        If dateStringPos > 0 Then priorFormatString = "#DATE"
-        If sdateStringPos > 0 Then priorFormatString = "#SDATE"
-        If odateStringPos > 0 Then priorFormatString = "#(DATE"
-        If osdateStringPos > 0 Then priorFormatString = "#(SDATE"
-        If Not String.IsNullOrEmpty(priorFormatString) Then
+        ' sets dateTag. Only the first occurrence of that tag is handled in one call.
+        If dateStringPos > 0 Then dateTag = "#DATE"
+        If sdateStringPos > 0 Then dateTag = "#SDATE"
+        If odateStringPos > 0 Then dateTag = "#(DATE"
+        If osdateStringPos > 0 Then dateTag = "#(SDATE"
+        If Not String.IsNullOrEmpty(dateTag) Then
             ' do parse 
-            stringPos = InStr(Eingabe, priorFormatString)
+            stringPos = InStr(Eingabe, dateTag)
             If stringPos <> 0 Then 'OK ..subzu ersetzen gefunden
-                Vorderteil = Left(Eingabe, InStr(Eingabe, priorFormatString) - 1)
-                Hinterteil = Mid(Eingabe, InStr(Eingabe, priorFormatString) + Len(priorFormatString))
+                Vorderteil = Left(Eingabe, InStr(Eingabe, dateTag) - 1)
+                Hinterteil = Mid(Eingabe, InStr(Eingabe, dateTag) + Len(dateTag))
                 If dateStringPos > 0 Then
                     Ergebnis = Vorderteil + Today() + Hinterteil
                 ElseIf sdateStringPos > 0 Then
@@ -131,16 +126,16 @@ Partial Module MainModule
                     Dim datestr As String = Year(Today()) & Format(Month(Today()), "00") & Format(Today.Day, "00")
                     Ergebnis = Vorderteil + datestr + Hinterteil
                 ElseIf odateStringPos > 0 Then
-                    Vorderteil = Left(Eingabe, InStr(Eingabe, priorFormatString) - 1)
+                    Vorderteil = Left(Eingabe, InStr(Eingabe, dateTag) - 1)
                     ' The + 2 skips two more characters after the tag. Everything after the
                     ' closing bracket is dropped and the result ends with a single quote instead.
-                    Hinterteil = Mid(Eingabe, InStr(Eingabe, priorFormatString) + Len(priorFormatString) + 2)
+                    Hinterteil = Mid(Eingabe, InStr(Eingabe, dateTag) + Len(dateTag) + 2)
                     Dim dateSuffix As String = Left(Hinterteil, InStr(Hinterteil, ")") - 1)
                     Dim toChange As Date = CDate(Today & dateSuffix)
                     Ergebnis = Vorderteil + CStr(toChange) + "'"
                 ElseIf osdateStringPos > 0 Then
-                    Vorderteil = Left(Eingabe, InStr(Eingabe, priorFormatString) - 1)
-                    Hinterteil = Mid(Eingabe, InStr(Eingabe, priorFormatString) + (Len(priorFormatString) + 2))
+                    Vorderteil = Left(Eingabe, InStr(Eingabe, dateTag) - 1)
+                    Hinterteil = Mid(Eingabe, InStr(Eingabe, dateTag) + (Len(dateTag) + 2))
                     Dim dateSuffix As String = Left(Hinterteil, InStr(Hinterteil, ")") - 1)
                     Dim toChange As Date = CDate(Today & dateSuffix)
                     Dim datestr As String = toChange.Year & Format(toChange.Month, "00") & Format(toChange.Day, "00")
@@ -489,8 +484,8 @@ Partial Module MainModule
     Public Sub appShortcutToDesktop(ByVal app As String, ByVal shortcutName As String)
 
         'Getting the path to the current user's desktop:    
-        Dim os As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
-        Dim linkPath As String = Path.Combine(os, shortcutName & ".lnk")
+        Dim desktopFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
+        Dim linkPath As String = Path.Combine(desktopFolder, shortcutName & ".lnk")
 
         'If the shortcut already exist, no need to re-create it:
         If File.Exists(linkPath) Then
@@ -504,8 +499,8 @@ Partial Module MainModule
     'Add a shortcut to start menu default folder
     Public Sub appShortcutToStartMenu(ByVal app As String, ByVal shortcutName As String)
 
-        Dim os As String = Environment.GetFolderPath(Environment.SpecialFolder.StartMenu)
-        Dim linkPath As String = Path.Combine(os, shortcutName & ".lnk")
+        Dim startMenuFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.StartMenu)
+        Dim linkPath As String = Path.Combine(startMenuFolder, shortcutName & ".lnk")
         If File.Exists(linkPath) Then Exit Sub
         createShortcut(app, linkPath, shortcutName, "", Application.StartupPath)
 
@@ -886,7 +881,7 @@ Partial Module MainModule
                 .CommandType = ADODB.CommandTypeEnum.adCmdText
                 .CommandText = query
 
-                Dim adoParameter As ADODB.DataTypeEnum = Nothing
+                Dim adoType As ADODB.DataTypeEnum = Nothing
                 Dim paramSize As Integer = 25
 
                 ' Parameters are bound by position to the "?" markers in query order. The names
@@ -901,21 +896,21 @@ Partial Module MainModule
                         params(i) = " "
                     End If
                     If GetType(System.DateTime) = params(i).GetType Then
-                        adoParameter = ADODB.DataTypeEnum.adDate
+                        adoType = ADODB.DataTypeEnum.adDate
                     ElseIf GetType(Boolean) = params(i).GetType Then
-                        adoParameter = ADODB.DataTypeEnum.adBoolean
+                        adoType = ADODB.DataTypeEnum.adBoolean
                     ElseIf GetType(Integer) = params(i).GetType Then
-                        adoParameter = ADODB.DataTypeEnum.adInteger
+                        adoType = ADODB.DataTypeEnum.adInteger
                     ElseIf GetType(Double) = params(i).GetType Then
-                        adoParameter = ADODB.DataTypeEnum.adDouble
+                        adoType = ADODB.DataTypeEnum.adDouble
                     Else 'default to varchar
-                        adoParameter = ADODB.DataTypeEnum.adVarChar
+                        adoType = ADODB.DataTypeEnum.adVarChar
 
                         ' The size is the actual string length, for example "ABC" gives 3.
                         paramSize = params(i).ToString.Length
                     End If
 
-                    .Parameters.Append(.CreateParameter("param" & i.ToString, adoParameter, _
+                    .Parameters.Append(.CreateParameter("param" & i.ToString, adoType, _
                                                          ADODB.ParameterDirectionEnum.adParamInput, _
                                                          paramSize, params(i)))
 

@@ -1,6 +1,4 @@
 Imports SAP.Middleware.Connector
-Imports System.Windows.Forms
-Imports System.Reflection
 Module NCoModule
     Public NCoDest As RfcDestination
     Public NCoDestParameter As New RfcConfigParameters
@@ -342,61 +340,61 @@ Module NCoModule
         Public AssetDate As Date
         Public ValueDictionary As Dictionary(Of String, String)
     End Structure
-    Public Function CombineRS(ByVal tabGENRALDATA As ADODB.Recordset, ByVal tabINVENTORY As ADODB.Recordset, ByVal tabTIMEDEPENDENT As ADODB.Recordset, Optional ByVal tabDEPRECIATION As ADODB.Recordset = Nothing) As ADODB.Recordset                           'combines the 3 AssetDaten tables to one (asset column is ambiguous)
+    Public Function CombineRS(ByVal tabGENERALDATA As ADODB.Recordset, ByVal tabINVENTORY As ADODB.Recordset, ByVal tabTIMEDEPENDENT As ADODB.Recordset, Optional ByVal tabDEPRECIATION As ADODB.Recordset = Nothing) As ADODB.Recordset                           'combines the 3 AssetDaten tables to one (asset column is ambiguous)
 
         Dim fld As ADODB.Field
         Dim r_Val As New ADODB.Recordset
-        Dim fldCount As Integer
-        Dim txtstr As String
-        Dim txtstrN As Integer
+        Dim fieldIndex As Integer
+        Dim fieldName As String
+        Dim fieldSize As Integer
         Dim UseDepreciation As Boolean = Not IsNothing(tabDEPRECIATION)
 
         '
         'Fal nicht notwendig werden die Werte wie gewünscht aus tabinvest aufgenommen so wird jeder wert doppelt gespeichert
         'Assetdaten zusammenführen
         '
-        For fldCount = 0 To tabGENRALDATA.Fields.Count - 1                                  'Appends the names of the fields to r_Val (recordset to combine all the data)
-            fld = tabGENRALDATA.Fields(fldCount)
-            txtstr = fld.Name
-            txtstrN = fld.DefinedSize
-            r_Val.Fields.Append(txtstr, ADODB.DataTypeEnum.adChar, txtstrN) 'Feldeigenschaften von anderer Tabelle
+        For fieldIndex = 0 To tabGENERALDATA.Fields.Count - 1                                  'Appends the names of the fields to r_Val (recordset to combine all the data)
+            fld = tabGENERALDATA.Fields(fieldIndex)
+            fieldName = fld.Name
+            fieldSize = fld.DefinedSize
+            r_Val.Fields.Append(fieldName, ADODB.DataTypeEnum.adChar, fieldSize) 'Feldeigenschaften von anderer Tabelle
         Next
-        For fldCount = 0 To tabINVENTORY.Fields.Count - 1
-            fld = tabINVENTORY.Fields(fldCount)
-            txtstr = fld.Name
+        For fieldIndex = 0 To tabINVENTORY.Fields.Count - 1
+            fld = tabINVENTORY.Fields(fieldIndex)
+            fieldName = fld.Name
             ' ASSET and SUBNUMBER are already appended from the general data, and a second field
             ' of the same name cannot be appended. The inventory values written below go into
             ' those same fields.
-            If txtstr = "ASSET" Then Continue For                                           'Because Every value is stored two time, since "ASSET" is already in r_val with GAGENERAL Data is doesn't need to be appended again
-            If txtstr = "SUBNUMBER" Then Continue For
+            If fieldName = "ASSET" Then Continue For                                           'Because Every value is stored two time, since "ASSET" is already in r_val with GAGENERAL Data is doesn't need to be appended again
+            If fieldName = "SUBNUMBER" Then Continue For
             ' DATE keeps a timestamp type. All other fields become adChar sized from their source
             ' field.
-            If txtstr = "DATE" Then
-                r_Val.Fields.Append(txtstr, ADODB.DataTypeEnum.adDBTimeStamp) 'Feldeigenschaften von anderer Tabelle
+            If fieldName = "DATE" Then
+                r_Val.Fields.Append(fieldName, ADODB.DataTypeEnum.adDBTimeStamp) 'Feldeigenschaften von anderer Tabelle
             Else
-                txtstrN = fld.DefinedSize
-                r_Val.Fields.Append(txtstr, ADODB.DataTypeEnum.adChar, txtstrN) 'Feldeigenschaften von anderer Tabelle
+                fieldSize = fld.DefinedSize
+                r_Val.Fields.Append(fieldName, ADODB.DataTypeEnum.adChar, fieldSize) 'Feldeigenschaften von anderer Tabelle
             End If
         Next
-        For fldCount = 0 To tabTIMEDEPENDENT.Fields.Count - 1
-            fld = tabTIMEDEPENDENT.Fields(fldCount)
-            txtstr = fld.Name                                                   'Apends the required fields
-            If txtstr = "ROOM" Then
-                txtstrN = fld.DefinedSize
-                r_Val.Fields.Append(txtstr, ADODB.DataTypeEnum.adChar, txtstrN) 'Feldeigenschaften von anderer Tabelle
+        For fieldIndex = 0 To tabTIMEDEPENDENT.Fields.Count - 1
+            fld = tabTIMEDEPENDENT.Fields(fieldIndex)
+            fieldName = fld.Name                                                   'Apends the required fields
+            If fieldName = "ROOM" Then
+                fieldSize = fld.DefinedSize
+                r_Val.Fields.Append(fieldName, ADODB.DataTypeEnum.adChar, fieldSize) 'Feldeigenschaften von anderer Tabelle
             End If
-            If txtstr = "COSTCENTER" Then
-                txtstrN = fld.DefinedSize
-                r_Val.Fields.Append(txtstr, ADODB.DataTypeEnum.adChar, txtstrN) 'Feldeigenschaften von anderer Tabelle
+            If fieldName = "COSTCENTER" Then
+                fieldSize = fld.DefinedSize
+                r_Val.Fields.Append(fieldName, ADODB.DataTypeEnum.adChar, fieldSize) 'Feldeigenschaften von anderer Tabelle
             End If
         Next
         If UseDepreciation Then
-            For fldCount = 0 To tabDEPRECIATION.Fields.Count - 1
-                fld = tabDEPRECIATION.Fields(fldCount)
-                txtstr = fld.Name
-                If DepreciationAreaFields.Contains(txtstr) Then
-                    txtstrN = fld.DefinedSize
-                    r_Val.Fields.Append(txtstr, ADODB.DataTypeEnum.adChar, txtstrN) 'Feldeigenschaften von anderer Tabelle
+            For fieldIndex = 0 To tabDEPRECIATION.Fields.Count - 1
+                fld = tabDEPRECIATION.Fields(fieldIndex)
+                fieldName = fld.Name
+                If DepreciationAreaFields.Contains(fieldName) Then
+                    fieldSize = fld.DefinedSize
+                    r_Val.Fields.Append(fieldName, ADODB.DataTypeEnum.adChar, fieldSize) 'Feldeigenschaften von anderer Tabelle
                 End If
             Next
         End If
@@ -411,25 +409,25 @@ Module NCoModule
         ' The merge walks all tables in step and never searches. Inventory and depreciation must
         ' be sorted by ASSET and SUBNUMBER in the same order as the general data. A row there that
         ' matches nothing stays current, so later general rows cannot match past it.
-        If tabGENRALDATA.RecordCount > 0 Then
-            tabGENRALDATA.MoveFirst()
+        If tabGENERALDATA.RecordCount > 0 Then
+            tabGENERALDATA.MoveFirst()
             If tabINVENTORY.RecordCount > 0 Then tabINVENTORY.MoveFirst()
             If tabTIMEDEPENDENT.RecordCount > 0 Then tabTIMEDEPENDENT.MoveFirst()
             If UseDepreciation AndAlso tabDEPRECIATION.RecordCount > 0 Then tabDEPRECIATION.MoveFirst()
-            Do While Not tabGENRALDATA.EOF
+            Do While Not tabGENERALDATA.EOF
                 r_Val.AddNew()
-                For Each afield In tabGENRALDATA.Fields
+                For Each afield In tabGENERALDATA.Fields
                     r_Val.Fields(afield.name).Value = afield.Value
                 Next
 
-                If Not tabINVENTORY.EOF AndAlso tabINVENTORY.Fields("ASSET").Value = tabGENRALDATA.Fields("ASSET").Value AndAlso tabINVENTORY.Fields("SUBNUMBER").Value = tabGENRALDATA.Fields("SUBNUMBER").Value Then 'Checks wether both representes the same
+                If Not tabINVENTORY.EOF AndAlso tabINVENTORY.Fields("ASSET").Value = tabGENERALDATA.Fields("ASSET").Value AndAlso tabINVENTORY.Fields("SUBNUMBER").Value = tabGENERALDATA.Fields("SUBNUMBER").Value Then 'Checks wether both representes the same
                     For Each afield In tabINVENTORY.Fields
                         r_Val.Fields(afield.name).Value = afield.Value
                     Next
                     tabINVENTORY.MoveNext()
                 End If
 
-                If tabTIMEDEPENDENT.Fields("ASSET").Value = tabGENRALDATA.Fields("ASSET").Value And tabTIMEDEPENDENT.Fields("SUBNUMBER").Value = tabGENRALDATA.Fields("SUBNUMBER").Value Then 'Checks wether both representes the same
+                If tabTIMEDEPENDENT.Fields("ASSET").Value = tabGENERALDATA.Fields("ASSET").Value And tabTIMEDEPENDENT.Fields("SUBNUMBER").Value = tabGENERALDATA.Fields("SUBNUMBER").Value Then 'Checks wether both representes the same
                     r_Val.Fields("ROOM").Value = tabTIMEDEPENDENT.Fields("ROOM").Value
                     r_Val.Fields("COSTCENTER").Value = tabTIMEDEPENDENT.Fields("COSTCENTER").Value
 
@@ -442,7 +440,7 @@ Module NCoModule
                 If UseDepreciation Then
                     ' EOF is tested first, and AndAlso stops the field reads once depreciation
                     ' rows run out.
-                    If Not tabDEPRECIATION.EOF AndAlso tabDEPRECIATION.Fields("ASSET").Value = tabGENRALDATA.Fields("ASSET").Value AndAlso tabDEPRECIATION.Fields("SUBNUMBER").Value = tabGENRALDATA.Fields("SUBNUMBER").Value Then 'Checks wether both representes the same
+                    If Not tabDEPRECIATION.EOF AndAlso tabDEPRECIATION.Fields("ASSET").Value = tabGENERALDATA.Fields("ASSET").Value AndAlso tabDEPRECIATION.Fields("SUBNUMBER").Value = tabGENERALDATA.Fields("SUBNUMBER").Value Then 'Checks wether both representes the same
                         For Each afield In tabDEPRECIATION.Fields
                             If DepreciationAreaFields.Contains(afield.Name) Then
                                 r_Val.Fields(afield.name).Value = afield.Value
@@ -459,7 +457,7 @@ Module NCoModule
                         Next
                     End If
                 End If
-                tabGENRALDATA.MoveNext()
+                tabGENERALDATA.MoveNext()
             Loop
         End If
         Return r_Val

@@ -1,5 +1,4 @@
 Imports System.Text
-Imports ADODB
 
 Public Class SapModule
     Dim _functioncontrol As Object
@@ -433,20 +432,18 @@ Public Class SapModule
 
     ''' <summary>
     ''' Returns DateTime.MinValue when the text is shorter than ten characters, not numeric, gives a
-    ''' zero month or day, or forms no valid date. Substring(6, 4) is passed as the year, (3, 2) as
-    ''' the month and (0, 2) as the day, whatever the variable names say. Example: "31.12.2023"
-    ''' gives New DateTime(2023, 12, 31).
+    ''' zero month or day, or forms no valid date. Example: "31.12.2023" gives
+    ''' New DateTime(2023, 12, 31).
     ''' </summary>
-    Function ParseRFCDAte(ByVal stringToConvert As Object) As DateTime
+    Function ParseRFCDate(ByVal stringToConvert As Object) As DateTime
         Try
-            Dim d As Integer = CStr(stringToConvert).Substring(6, 4)
-            Dim m As Integer = CStr(stringToConvert).Substring(3, 2)
-            Dim y As Integer = CStr(stringToConvert).Substring(0, 2)
-            If m = 0 OrElse y = 0 Then
+            Dim year As Integer = CStr(stringToConvert).Substring(6, 4)
+            Dim month As Integer = CStr(stringToConvert).Substring(3, 2)
+            Dim day As Integer = CStr(stringToConvert).Substring(0, 2)
+            If month = 0 OrElse day = 0 Then
                 Return DateTime.MinValue
             End If
-            Dim dte As DateTime = New DateTime(d, m, y)
-            Return dte
+            Return New DateTime(year, month, day)
         Catch ex As Exception
             Return DateTime.MinValue
         End Try

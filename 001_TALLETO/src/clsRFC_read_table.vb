@@ -1,5 +1,3 @@
-Imports System.ComponentModel
-
 ''' <summary>
 ''' Wraps one RFC_READ_TABLE call through the SAP.Functions ActiveX object, using the connection
 ''' held by server.
@@ -45,8 +43,8 @@ Public Class clsRFC_Read_TABLE
         Dim intRow As Integer = 1
         Dim objFIELDNAME As Object
         Dim objOPTIONS As Object
-        Dim intColumn As Integer
-        Dim intR As Integer
+        Dim optionRow As Integer
+        Dim fieldRow As Integer
         Dim rsData As Object
         Try
             If IsNothing(msapRFC) Then
@@ -63,14 +61,14 @@ Public Class clsRFC_Read_TABLE
             objData = msapRFC.tables("DATA")
             ' RFC table rows count from 1 and the lists from 0. For example, three field names
             ' fill rows 1 to 3 from items 0 to 2. Empty lists add no rows.
-            For intR = 1 To iFIELDNAME.Count
+            For fieldRow = 1 To iFIELDNAME.Count
                 objFIELDNAME.rows.add()
-                objFIELDNAME.rows(intR).Value("FIELDNAME") = iFIELDNAME(intR - 1)
+                objFIELDNAME.rows(fieldRow).Value("FIELDNAME") = iFIELDNAME(fieldRow - 1)
             Next
 
-            For intColumn = 1 To iOPTIONS.Count
+            For optionRow = 1 To iOPTIONS.Count
                 objOPTIONS.rows.add()
-                objOPTIONS.rows(intColumn).Value("TEXT") = iOPTIONS(intColumn - 1)
+                objOPTIONS.rows(optionRow).Value("TEXT") = iOPTIONS(optionRow - 1)
             Next
             If msapRFC.Exception.ToString <> "" Then MsgBox("RFC Exception raised: " & msapRFC.Exception.ToString)
 

@@ -27,10 +27,10 @@ Public Class formExecSQL
     End Sub
 
     Private Sub formExecSQL_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim sQL As String
+        Dim execSqlSetting As String
         'System parameter
-        sQL = ReadParameter("EXECSQL")
-        If sQL <> "ON" Then
+        execSqlSetting = ReadParameter("EXECSQL")
+        If execSqlSetting <> "ON" Then
             MsgBox("Bitte Paramter EXECSQL setzen")
             Me.Close()
         End If

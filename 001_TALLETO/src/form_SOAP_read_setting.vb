@@ -1,6 +1,3 @@
-Imports SelfHostedWcf
-Imports System.ServiceModel
-Imports System.ServiceModel.Description
 Imports System.Net
 
 Public Class form_SOAP_read_setting

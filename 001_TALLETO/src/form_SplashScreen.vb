@@ -1,4 +1,3 @@
-Imports System.IO
 Partial Public Class form_SplashScreen
 
     Private Sub form_SplashScreen_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
