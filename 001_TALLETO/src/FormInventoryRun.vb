@@ -32,20 +32,20 @@ Public Class FormInventoryRun
     End Sub
 
     Private Sub btnChange_Click(sender As Object, e As EventArgs) Handles btnChange.Click
-        Dim selectedIndex As Integer = -1
+        Dim selectedRunId As Integer = -1
         If DataGridView1.SelectedCells.Count > 0 Then
             Dim selectedRowIndex As Integer = DataGridView1.SelectedCells(0).RowIndex
-            selectedIndex = Me.DataGridView1.Rows(selectedRowIndex).Cells(0).Value
+            selectedRunId = Me.DataGridView1.Rows(selectedRowIndex).Cells(0).Value
         End If
         ' Checked after the cell selection, so a selected whole row takes precedence; -1 stays
         ' when nothing is selected.
         If DataGridView1.SelectedRows.Count > 0 Then
             Dim selectedRowIndex As Integer = DataGridView1.SelectedRows(0).Index
-            selectedIndex = Me.DataGridView1.Rows(selectedRowIndex).Cells(0).Value
+            selectedRunId = Me.DataGridView1.Rows(selectedRowIndex).Cells(0).Value
         End If
-        If selectedIndex <> -1 Then
+        If selectedRunId <> -1 Then
             Dim f As FormInventoryRunAlter = New FormInventoryRunAlter()
-            f.ShowDialog(selectedIndex)
+            f.ShowDialog(selectedRunId)
             LoadData()
         Else
             MsgBox("Es wurde kein Inventurlauf ausgewählt.")
@@ -53,23 +53,23 @@ Public Class FormInventoryRun
     End Sub
 
     Private Sub btnDelete_Click(sender As Object, e As EventArgs) Handles btnDelete.Click
-        Dim selectedIndex As Integer = -1
+        Dim selectedRunId As Integer = -1
         If DataGridView1.SelectedCells.Count > 0 Then
             Dim selectedRowIndex As Integer = DataGridView1.SelectedCells(0).RowIndex
-            selectedIndex = Me.DataGridView1.Rows(selectedRowIndex).Cells(0).Value
+            selectedRunId = Me.DataGridView1.Rows(selectedRowIndex).Cells(0).Value
         End If
         If DataGridView1.SelectedRows.Count > 0 Then
             Dim selectedRowIndex As Integer = DataGridView1.SelectedRows(0).Index
-            selectedIndex = Me.DataGridView1.Rows(selectedRowIndex).Cells(0).Value
+            selectedRunId = Me.DataGridView1.Rows(selectedRowIndex).Cells(0).Value
         End If
-        If selectedIndex <> -1 Then
+        If selectedRunId <> -1 Then
             ' Removes the run with its asset links and assignments, then resets assets still
             ' pointing at it to run 0.
             If MsgBox("Möchten Sie den ausgewählten Inventurlauf mit den dazugehörigen Verknüpfungen löschen?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                DBexecute("DELETE FROM inventory_run WHERE ID = ?", selectedIndex)
-                DBexecute("DELETE FROM inventory_run_assets WHERE inventory_run_id = ?", selectedIndex)
-                DBexecute("DELETE FROM inventory_run_assignment WHERE inventory_run_id = ?", selectedIndex)
-                DBexecute("UPDATE tbl_asset SET INVENTORY_RUN_ID = 0 WHERE INVENTORY_RUN_ID = ?", selectedIndex)
+                DBexecute("DELETE FROM inventory_run WHERE ID = ?", selectedRunId)
+                DBexecute("DELETE FROM inventory_run_assets WHERE inventory_run_id = ?", selectedRunId)
+                DBexecute("DELETE FROM inventory_run_assignment WHERE inventory_run_id = ?", selectedRunId)
+                DBexecute("UPDATE tbl_asset SET INVENTORY_RUN_ID = 0 WHERE INVENTORY_RUN_ID = ?", selectedRunId)
             End If
             LoadData()
         Else

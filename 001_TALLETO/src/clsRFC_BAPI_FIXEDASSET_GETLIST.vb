@@ -63,7 +63,7 @@ Public Class clsRFC_BAPI_FIXEDASSET_GETLIST
         Dim REQUESTEDTABLES_GENERALDATA
 
         Dim SELECTIONCRITERIA
-        Dim isDeprAra As Boolean
+        Dim hasDepreciationArea As Boolean
 
         Dim COMPANYCODE
         Dim MAXENTRIES
@@ -78,9 +78,9 @@ Public Class clsRFC_BAPI_FIXEDASSET_GETLIST
         ' A Nothing or empty area counts as no area; DEPRECIATIONAREAVALS is then neither
         ' requested nor mapped.
         If IsDBNull(iDepreciationArea) OrElse IsNothing(iDepreciationArea) OrElse String.Empty.Equals(iDepreciationArea) Then
-            isDeprAra = False
+            hasDepreciationArea = False
         Else
-            isDeprAra = True
+            hasDepreciationArea = True
         End If
 
         Try
@@ -121,7 +121,7 @@ Public Class clsRFC_BAPI_FIXEDASSET_GETLIST
             SELECTIONCRITERIA = msapRFC.Tables("SELECTIONCRITERIA")
             Dim DEPRECIATIONAREAVALS = msapRFC.Tables("DEPRECIATIONAREAVALS")
 
-            If isDeprAra Then
+            If hasDepreciationArea Then
                 REQUESTEDTABLESX("DEPRECIATIONAREAVALS") = "X"
                 DEPRECIATIONAREA.Value = iDepreciationArea
             End If
@@ -192,7 +192,7 @@ Public Class clsRFC_BAPI_FIXEDASSET_GETLIST
                 server.MapAdoRs(REQUESTEDTABLES_GENERALDATA, ADOrsGeneraldata)
                 server.MapAdoRs(REQUESTEDTABLES_INVENTORY, ADOrsInventory)
                 server.MapAdoRs(REQUESTEDTABLES_TIMEDEPENDENTDATA, ADOrsTimeDependent)
-                If isDeprAra Then
+                If hasDepreciationArea Then
                     ADOrsDeprecArea = New ADODB.Recordset
                     server.MapAdoRs(DEPRECIATIONAREAVALS, ADOrsDeprecArea)
                 End If
@@ -239,7 +239,7 @@ Public Class clsRFC_BAPI_FIXEDASSET_GETLIST
         Dim REQUESTEDTABLES_GENERALDATA
 
         Dim SELECTIONCRITERIA
-        Dim isDeprAra As Boolean
+        Dim hasDepreciationArea As Boolean
 
         Dim COMPANYCODE
         Dim MAXENTRIES
@@ -254,9 +254,9 @@ Public Class clsRFC_BAPI_FIXEDASSET_GETLIST
         If IsNothing(AssetClassArray) Then AssetClassArray = {}
 
         If IsDBNull(iDepreciationArea) OrElse IsNothing(iDepreciationArea) OrElse String.Empty.Equals(iDepreciationArea) Then
-            isDeprAra = False
+            hasDepreciationArea = False
         Else
-            isDeprAra = True
+            hasDepreciationArea = True
         End If
 
         Try
@@ -292,7 +292,7 @@ Public Class clsRFC_BAPI_FIXEDASSET_GETLIST
             SELECTIONCRITERIA = msapRFC.Tables("SELECTIONCRITERIA")
             Dim DEPRECIATIONAREAVALS = msapRFC.Tables("DEPRECIATIONAREAVALS")
 
-            If isDeprAra Then
+            If hasDepreciationArea Then
                 REQUESTEDTABLESX("DEPRECIATIONAREAVALS") = "X"
                 DEPRECIATIONAREA.Value = iDepreciationArea
             End If
@@ -351,7 +351,7 @@ Public Class clsRFC_BAPI_FIXEDASSET_GETLIST
                 ' Nothing.
                 Dim DeprecArea() As Dictionary(Of String, String)
 
-                If isDeprAra Then
+                If hasDepreciationArea Then
                     DeprecArea = server.MapArray(DEPRECIATIONAREAVALS)
                 Else
                     DeprecArea = Nothing
