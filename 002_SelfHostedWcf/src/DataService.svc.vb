@@ -43,8 +43,7 @@ Public Class DataService : Implements IDataService
     End Function
 
     Public Function GetRunEntry(pRunId As Integer, pEntryId As Integer) As System.Collections.Hashtable
-        Dim res As New Hashtable
-        res = GetRunEntry(pRunId, pEntryId, "")
+        Dim res As Hashtable = GetRunEntry(pRunId, pEntryId, "")
 
         Try
             ClassLog.LogDisplay("Es wurden Informationen zum Asset '" & res("ASSET") & "' mit ID " & res("ID") & " aus dem Inventurlauf mit ID " & pRunId.ToString() & " zurückgegeben. ", ClassLog.LogTypes.LogTypInformation)
@@ -81,10 +80,10 @@ Public Class DataService : Implements IDataService
             Dim assetNo As String = ""
 
             Dim tmpSRH As ScanResultsHashtable
-            For Each ScanResultHashtable As String In pXML
+            For Each entryXml As String In pXML
                 tmpSRH = New ScanResultsHashtable
                 Dim x As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(tmpSRH.GetType())
-                Dim r As System.IO.StringReader = New System.IO.StringReader(ScanResultHashtable)
+                Dim r As System.IO.StringReader = New System.IO.StringReader(entryXml)
                 tmpSRH = CType(x.Deserialize(r), ScanResultsHashtable)
                 If tmpSRH.Key = "ASSET" Then
                     assetNo = tmpSRH.Value
@@ -110,10 +109,10 @@ Public Class DataService : Implements IDataService
             Dim EquipmentNo As String = ""
 
             Dim tmpSRH As ScanResultsHashtable
-            For Each ScanResultHashtable As String In pXML
+            For Each entryXml As String In pXML
                 tmpSRH = New ScanResultsHashtable
                 Dim x As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(tmpSRH.GetType())
-                Dim r As System.IO.StringReader = New System.IO.StringReader(ScanResultHashtable)
+                Dim r As System.IO.StringReader = New System.IO.StringReader(entryXml)
                 tmpSRH = CType(x.Deserialize(r), ScanResultsHashtable)
                 If tmpSRH.Key = "TEXT" Then
                     EquipmentNo = tmpSRH.Value
@@ -279,9 +278,7 @@ Public Class DataService : Implements IDataService
             Case "DELAY"
                 s = "1"
             Case "VERSION"
-                Dim version As String = My.Application.Info.Version.ToString()
-
-                s = version
+                s = My.Application.Info.Version.ToString()
             Case Else
                 'do nothing
         End Select
@@ -395,9 +392,9 @@ Public Class DataService : Implements IDataService
             da.FillSchema(ds, SchemaType.Source)
             da.Fill(ds)
             Dim dr As System.Data.DataRow
-            Dim OledbTrig As trigAct
+            Dim triggerResult As trigAct
             Dim result As System.Collections.Generic.Dictionary(Of Record, String) = New System.Collections.Generic.Dictionary(Of Record, String)
-            Dim u As Integer
+            Dim updatedRows As Integer
             ' An empty list still yields one result: a dummy Record with stype "00" mapped to
             ' "ERROR Zero Data".
             If RecordList.Count = 0 Then
@@ -442,17 +439,17 @@ Public Class DataService : Implements IDataService
                     Try
                         Item.sdatetime = Date.UtcNow().ToString("yyyyMMddHHmmss")
                         Item.sstation = Sstation
-                        OledbTrig = RSTriggerAction(Item, connectionString)
+                        triggerResult = RSTriggerAction(Item, connectionString)
 
                         ' Outcome by trigger result: a TABLESYNCBUFFER failure keeps the row with
                         ' status "T" and reports "BUFFER". A TABLESYNC failure reports "ERROR
                         ' TRIGGER" without calling Update and drops its row change. Success or no
                         ' trigger saves with status "D". An Update that affects no rows sets the
                         ' Record status to "E".
-                        If (OledbTrig = trigAct.TriggerFailed) Then
+                        If (triggerResult = trigAct.TriggerFailed) Then
                             dr("sstatus") = "T"
-                            u = da.Update(ds)
-                            If u > 0 Then
+                            updatedRows = da.Update(ds)
+                            If updatedRows > 0 Then
                                 Item.sstatus = "T"
                                 result.Add(Item, "BUFFER")
                             Else
@@ -460,13 +457,13 @@ Public Class DataService : Implements IDataService
                                 result.Add(Item, "ERROR 0B")
                             End If
                         Else
-                            If (OledbTrig = trigAct.SyncTriggerFailed) Then
+                            If (triggerResult = trigAct.SyncTriggerFailed) Then
                                 dr.RejectChanges()
                                 Item.sstatus = "E"
                                 result.Add(Item, "ERROR TRIGGER")
                             Else
-                                u = da.Update(ds)
-                                If u > 0 Then
+                                updatedRows = da.Update(ds)
+                                If updatedRows > 0 Then
                                     Item.sstatus = "D"
                                     result.Add(Item, "SUCCESS")
                                 Else
@@ -542,58 +539,58 @@ Public Class DataService : Implements IDataService
     ''' </summary>
     Function TABLESYNC(Item As Record, ssystem As String, connectionString As String) As trigAct
         DBLayer.open_connection(connectionString)
-        Dim trdt = DBLayer.execute_Query("select * from t4spbustr where stype = ? order by pos", New Object() {Item.stype})
+        Dim layout = DBLayer.execute_Query("select * from t4spbustr where stype = ? order by pos", New Object() {Item.stype})
 
         Dim i As Int32 = 0
-        Dim v1 As String
-        Dim v2 As String
-        Dim lop As Int32 = 0
+        Dim columnList As String
+        Dim valueList As String
+        Dim offset As Int32 = 0
         Try
             ' With no layout rows MoveFirst throws and the result is TriggerFailed.
-            trdt.MoveFirst()
-            Dim idoc_seg As String = trdt.Fields("idoc_seg").Value
-            v1 = "INSERT INTO " + idoc_seg & " ("
-            v2 = " VALUES ('"
-            Dim l As Int32
-            Dim wv, v3 As String
-            While Not trdt.EOF
-                l = trdt.Fields("length").Value
-                v3 = DBLayer.Nz(trdt.Fields("const").Value, "")
-                Dim v5 As String
+            layout.MoveFirst()
+            Dim idoc_seg As String = layout.Fields("idoc_seg").Value
+            columnList = "INSERT INTO " + idoc_seg & " ("
+            valueList = " VALUES ('"
+            Dim fieldLength As Int32
+            Dim slice, constValue As String
+            While Not layout.EOF
+                fieldLength = layout.Fields("length").Value
+                constValue = DBLayer.Nz(layout.Fields("const").Value, "")
+                Dim fieldValue As String
                 ' A layout row with a const value inserts that constant and consumes nothing of
                 ' sstring. Otherwise the next "length" characters are cut from sstring and
                 ' right-padded with spaces. Example: sstring "AB123" with lengths 2, 4 and 3 gives
                 ' "AB", "123 " and "   ".
-                If Not v3 = "" Then
-                    v5 = v3
+                If Not constValue = "" Then
+                    fieldValue = constValue
                 Else
-                    If lop > Item.sstring.Length Then
-                        wv = ""
-                    ElseIf lop + l > Item.sstring.Length Then
-                        wv = Item.sstring.Substring(lop, Item.sstring.Length - lop)
+                    If offset > Item.sstring.Length Then
+                        slice = ""
+                    ElseIf offset + fieldLength > Item.sstring.Length Then
+                        slice = Item.sstring.Substring(offset, Item.sstring.Length - offset)
                     Else
-                        wv = Item.sstring.Substring(lop, l)
+                        slice = Item.sstring.Substring(offset, fieldLength)
                     End If
 
-                    While wv.Length < l
-                        wv = wv & " "
+                    While slice.Length < fieldLength
+                        slice = slice & " "
                     End While
-                    v5 = wv
-                    lop = lop + l
+                    fieldValue = slice
+                    offset = offset + fieldLength
                 End If
                 If i > 0 Then
-                    v1 = v1 + ", "
-                    v2 = v2 + "', '"
+                    columnList = columnList + ", "
+                    valueList = valueList + "', '"
                 End If
-                v1 = v1 & trdt.Fields("seg_field").Value
+                columnList = columnList & layout.Fields("seg_field").Value
                 ' Single quotes are doubled so each value stays inside its quoted literal.
                 ' seg_field and idoc_seg are inserted from the configuration as they are.
-                v2 = v2 + v5.Replace("'", "''")
+                valueList = valueList + fieldValue.Replace("'", "''")
                 i = i + 1
-                trdt.MoveNext()
+                layout.MoveNext()
             End While
-            Dim v6 As String
-            v6 = v1 + ") " + v2 + "');"
+            Dim insertSql As String
+            insertSql = columnList + ") " + valueList + "');"
             Dim ssystemdsn As String
             ' An empty ssystem uses MRegistry.ExternalDatabaseString as the connection string.
             If String.IsNullOrEmpty(ssystem) Then
@@ -602,15 +599,15 @@ Public Class DataService : Implements IDataService
                 ssystemdsn = ssystem
             End If
 
-            ClassLog.LogEntry("TABLESYNC DSN:" & ssystemdsn, ClassLog.LogTypes.LogTypInformation, v6)
+            ClassLog.LogEntry("TABLESYNC DSN:" & ssystemdsn, ClassLog.LogTypes.LogTypInformation, insertSql)
             Dim objExtConnection As ADODB.Connection = New ADODB.Connection()
             objExtConnection.Open(ssystemdsn)
             Dim com As New ADODB.Command
-            com.CommandText = v6
+            com.CommandText = insertSql
             com.ActiveConnection = objExtConnection
             com.ActiveConnection.CursorLocation = ADODB.CursorLocationEnum.adUseClient
 
-            Dim rs = com.Execute()
+            com.Execute()
             objExtConnection.Close()
             ClassLog.LogDisplay(" TABLESYNC OK", ClassLog.LogTypes.LogTypInformation)
             DBLayer.close_connection()
@@ -661,10 +658,10 @@ Public Class DataService : Implements IDataService
     ''' counted in the warning; they do not turn the result into "0".
     ''' </summary>
     Public Function PrintList(assetId As List(Of Integer), connectionString As String) As String
-        Dim NErrors As Integer = 0
-        Dim allOk As Boolean = True
+        Dim assetsWithoutPrinter As Integer = 0
+        Dim allHavePrinter As Boolean = True
         Dim anyError As Boolean = False
-        Dim errorsa As Integer = 0
+        Dim failedPrints As Integer = 0
         Dim returnCode As String = "1"
 
         Try
@@ -672,9 +669,9 @@ Public Class DataService : Implements IDataService
 
             ' USENCO is read for the service user's "$$$" station with $$TALLETO fallback. Only "YES"
             ' selects SAP NCo; anything else uses the local print class.
-            Dim imms As String = readParameter("USENCO", True, "")
+            Dim useNco As String = readParameter("USENCO", True, "")
 
-            If imms = "YES" Then
+            If useNco = "YES" Then
                 Dim ok As Boolean = True
                 ' A cached destination is pinged first and rebuilt only when the ping fails.
                 If ServerNcoModule.NCoDestConnected Then
@@ -719,8 +716,8 @@ Public Class DataService : Implements IDataService
 
                             If IsNothing(SCANNER_PRINTER) OrElse SCANNER_PRINTER = "" Then
                                 ' Kein dem Scanner zugeordneter Drucker oder Standarddrucker vorhanden, Drucken wird abgebrochen. 
-                                allOk = False
-                                NErrors += 1
+                                allHavePrinter = False
+                                assetsWithoutPrinter += 1
                             Else
                                 newF.SetValue("I_BUKRS", assetReco.Fields("COMPANYCODE").Value)
                                 newF.SetValue("I_ANLN1", assetReco.Fields("ASSET").Value)
@@ -732,7 +729,7 @@ Public Class DataService : Implements IDataService
                                     ClassLog.LogDisplay(PR_RETURN.GetString("MESSAGE"), ClassLog.LogTypes.LogTypeError)
                                     returnCode = "0"
                                     anyError = True
-                                    errorsa += 1
+                                    failedPrints += 1
                                 End If
                             End If
                         Else
@@ -745,7 +742,7 @@ Public Class DataService : Implements IDataService
                     ClassLog.LogDisplay("Verbinden mit SAP fehlgeschlagen", ClassLog.LogTypes.LogTypInformation)
                 End If
             Else
-                Dim ocl As clsFI_ASSET_LABEL_PRINT_RFC = New clsFI_ASSET_LABEL_PRINT_RFC
+                Dim labelPrint As clsFI_ASSET_LABEL_PRINT_RFC = New clsFI_ASSET_LABEL_PRINT_RFC
                 ' Its SAP logon reads connsap through DBLayer and closes the shared connection.
                 DBLayer.open_connection(connectionString)
                 For i As Integer = 0 To assetId.Count - 1
@@ -762,15 +759,15 @@ Public Class DataService : Implements IDataService
 
                         If IsNothing(SCANNER_PRINTER) OrElse SCANNER_PRINTER = "" Then
                             ' Kein dem Scanner zugeordneter Drucker oder Standarddrucker vorhanden, Drucken wird abgebrochen. 
-                            allOk = False
-                            NErrors += 1
+                            allHavePrinter = False
+                            assetsWithoutPrinter += 1
                         Else
-                            Dim b = ocl.SetPrintParams(assetReco.Fields("COMPANYCODE").Value, assetReco.Fields("ASSET").Value, assetReco.Fields("SUBNUMBER").Value, SCANNER_PRINTER)
-                            If b.isError Then
+                            Dim bapiReturn = labelPrint.SetPrintParams(assetReco.Fields("COMPANYCODE").Value, assetReco.Fields("ASSET").Value, assetReco.Fields("SUBNUMBER").Value, SCANNER_PRINTER)
+                            If bapiReturn.isError Then
                                 anyError = True
-                                errorsa += 1
+                                failedPrints += 1
                                 returnCode = "0"
-                                ClassLog.LogDisplay(b.ErrorText, ClassLog.LogTypes.LogTypeError)
+                                ClassLog.LogDisplay(bapiReturn.ErrorText, ClassLog.LogTypes.LogTypeError)
                             End If
                         End If
                     Else
@@ -785,12 +782,12 @@ Public Class DataService : Implements IDataService
             returnCode = "0"
         End Try
 
-        If Not allOk Then
-            ClassLog.LogDisplay("Ein oder mehrere Scanner haben keinen zugeordneten Drucker und es gibt keinen Standarddrucker, " & NErrors.ToString & " von " & assetId.Count.ToString & " Assets wurden nicht weitergegeben. ", ClassLog.LogTypes.LogTypWarning)
+        If Not allHavePrinter Then
+            ClassLog.LogDisplay("Ein oder mehrere Scanner haben keinen zugeordneten Drucker und es gibt keinen Standarddrucker, " & assetsWithoutPrinter.ToString & " von " & assetId.Count.ToString & " Assets wurden nicht weitergegeben. ", ClassLog.LogTypes.LogTypWarning)
         End If
         If anyError Then
             ' The error count is given out of the assets that had a printer.
-            ClassLog.LogDisplay("Bei der Weitergabe des Druckauftrages ist ein Fehler aufgetreten, " & errorsa.ToString & " von " & (assetId.Count - NErrors).ToString & " Assets wurden nicht weitergegeben. ", ClassLog.LogTypes.LogTypeError)
+            ClassLog.LogDisplay("Bei der Weitergabe des Druckauftrages ist ein Fehler aufgetreten, " & failedPrints.ToString & " von " & (assetId.Count - assetsWithoutPrinter).ToString & " Assets wurden nicht weitergegeben. ", ClassLog.LogTypes.LogTypeError)
         End If
         Return returnCode
     End Function
@@ -851,8 +848,8 @@ Public Class DataService : Implements IDataService
                     Return "0"
                 End If
 
-                Dim imms As String = readParameter("USENCO", True, "")
-                If imms = "YES" Then
+                Dim useNco As String = readParameter("USENCO", True, "")
+                If useNco = "YES" Then
 
                     Dim ok As Boolean = True
                     If ServerNcoModule.NCoDestConnected Then
@@ -895,8 +892,8 @@ Public Class DataService : Implements IDataService
 
                 Else
 
-                    Dim ocl As clsFI_ASSET_LABEL_PRINT_RFC = New clsFI_ASSET_LABEL_PRINT_RFC
-                    Dim bapireturn = ocl.SetPrintParams(assetReco.Fields("COMPANYCODE").Value, assetReco.Fields("ASSET").Value, assetReco.Fields("SUBNUMBER").Value, SCANNER_PRINTER)
+                    Dim labelPrint As clsFI_ASSET_LABEL_PRINT_RFC = New clsFI_ASSET_LABEL_PRINT_RFC
+                    Dim bapireturn = labelPrint.SetPrintParams(assetReco.Fields("COMPANYCODE").Value, assetReco.Fields("ASSET").Value, assetReco.Fields("SUBNUMBER").Value, SCANNER_PRINTER)
 
                     returnCode = "1"
                     If bapireturn.isError Then
@@ -953,8 +950,8 @@ Public Class DataService : Implements IDataService
                 Return "0"
             End If
 
-            Dim imms As String = readParameter("USENCO", False, connectionString)
-            If imms = "YES" Then
+            Dim useNco As String = readParameter("USENCO", False, connectionString)
+            If useNco = "YES" Then
 
                 Dim ok As Boolean = True
                 If ServerNcoModule.NCoDestConnected Then
@@ -996,8 +993,8 @@ Public Class DataService : Implements IDataService
                 End If
             Else
 
-                Dim ocl As clsFI_ASSET_LABEL_PRINT_RFC = New clsFI_ASSET_LABEL_PRINT_RFC
-                Dim bapireturn As clsBAPI_RETURN = ocl.SetPrintParams(iCOMPANYCODE, iASSET, iSUBNUMBER, SCANNER_PRINTER)
+                Dim labelPrint As clsFI_ASSET_LABEL_PRINT_RFC = New clsFI_ASSET_LABEL_PRINT_RFC
+                Dim bapireturn As clsBAPI_RETURN = labelPrint.SetPrintParams(iCOMPANYCODE, iASSET, iSUBNUMBER, SCANNER_PRINTER)
 
                 If bapireturn.isError Then
                     ClassLog.LogDisplay(bapireturn.RMESSAGE, ClassLog.LogTypes.LogTypeError)
@@ -1138,39 +1135,39 @@ Public Class DataService : Implements IDataService
 
 
         Dim lst As System.Collections.Generic.List(Of RunInfo) = New System.Collections.Generic.List(Of RunInfo)
-        Dim ir As ADODB.Recordset
-        Dim scnnrscnrId As Integer
+        Dim assignments As ADODB.Recordset
+        Dim scannerId As Integer
 
         Dim scanner_reco As ADODB.Recordset = DBLayer.execute_Query("SELECT ID FROM scanners WHERE scanner_name = ?", New Object() {pScanner})
         If scanner_reco.RecordCount <> 1 Then
             Return New List(Of RunInfo)
         Else
             scanner_reco.MoveFirst()
-            scnnrscnrId = scanner_reco.Fields("ID").Value
+            scannerId = scanner_reco.Fields("ID").Value
         End If
 
-        ir = DBLayer.execute_Query("SELECT inventory_run_id FROM inventory_run_assignment WHERE scanner_id = ?", New Object() {scnnrscnrId})
-        If ir.RecordCount > 0 Then
-            ir.MoveFirst()
-            For i As Integer = 0 To ir.RecordCount - 1
+        assignments = DBLayer.execute_Query("SELECT inventory_run_id FROM inventory_run_assignment WHERE scanner_id = ?", New Object() {scannerId})
+        If assignments.RecordCount > 0 Then
+            assignments.MoveFirst()
+            For i As Integer = 0 To assignments.RecordCount - 1
 
-                Dim irn As ADODB.Recordset
-                irn = DBLayer.execute_Query("SELECT inventory_run_name FROM inventory_run WHERE ID = ?;", New Object() {ir.Fields("inventory_run_id").Value})
-                If irn.RecordCount = 1 Then
-                    Dim le As ADODB.Recordset
-                    le = DBLayer.execute_Query("SELECT COUNT(ID) as numberofrows FROM inventory_run_assets WHERE inventory_run_id = ?;", New Object() {ir.Fields("inventory_run_id").Value})
+                Dim runReco As ADODB.Recordset
+                runReco = DBLayer.execute_Query("SELECT inventory_run_name FROM inventory_run WHERE ID = ?;", New Object() {assignments.Fields("inventory_run_id").Value})
+                If runReco.RecordCount = 1 Then
+                    Dim countReco As ADODB.Recordset
+                    countReco = DBLayer.execute_Query("SELECT COUNT(ID) as numberofrows FROM inventory_run_assets WHERE inventory_run_id = ?;", New Object() {assignments.Fields("inventory_run_id").Value})
 
-                    le.MoveFirst()
-                    irn.MoveFirst()
+                    countReco.MoveFirst()
+                    runReco.MoveFirst()
 
                     lst.Add(New RunInfo() With {
-                                           .Id = CInt(ir.Fields("inventory_run_id").Value),
-                                           .Name = irn.Fields("inventory_run_name").Value,
-                                           .EntryCount = le.Fields("numberofrows").Value,
+                                           .Id = CInt(assignments.Fields("inventory_run_id").Value),
+                                           .Name = runReco.Fields("inventory_run_name").Value,
+                                           .EntryCount = countReco.Fields("numberofrows").Value,
                                            .Columns = columns
                                            })
                 End If
-                ir.MoveNext()
+                assignments.MoveNext()
             Next
             ret = lst
         Else
@@ -1188,23 +1185,23 @@ Public Class DataService : Implements IDataService
         Dim r As ADODB.Recordset = DBLayer.execute_Query("SELECT inventory_run_name FROM inventory_run WHERE ID = ?;", New Object() {pRunId})
 
         If r.RecordCount = 1 Then
-            Dim le As ADODB.Recordset
-            le = DBLayer.execute_Query("SELECT COUNT(ID) as numberofrows FROM inventory_run_assets WHERE inventory_run_id = ?;", New Object() {pRunId})
-            le.MoveFirst()
+            Dim countReco As ADODB.Recordset
+            countReco = DBLayer.execute_Query("SELECT COUNT(ID) as numberofrows FROM inventory_run_assets WHERE inventory_run_id = ?;", New Object() {pRunId})
+            countReco.MoveFirst()
 
             Dim columns As List(Of String) = New List(Of String)
-            Dim r3 As ADODB.Recordset = DBLayer.execute_Query("SELECT * FROM tbl_asset")
-            r3.MoveFirst()
+            Dim assetReco As ADODB.Recordset = DBLayer.execute_Query("SELECT * FROM tbl_asset")
+            assetReco.MoveFirst()
 
-            For i As Integer = 0 To r3.Fields.Count - 1
-                columns.Add(r3.Fields(i).Name())
+            For i As Integer = 0 To assetReco.Fields.Count - 1
+                columns.Add(assetReco.Fields(i).Name())
             Next
 
             r.MoveFirst()
             Dim ret As New RunInfo() With {
                 .Id = pRunId,
                 .Name = r.Fields("inventory_run_name").Value,
-                .EntryCount = le.Fields("numberofrows").Value,
+                .EntryCount = countReco.Fields("numberofrows").Value,
                 .Columns = columns
                 }
             DBLayer.close_connection()
@@ -1224,14 +1221,14 @@ Public Class DataService : Implements IDataService
         DBLayer.open_connection(connectionString)
         'einlesen des Scanners von dem dieser Inventurlauf kommt 
         Dim ir As ADODB.Recordset
-        Dim scnnrscnr As ADODB.Recordset
-        Dim scnnrscnrstr As String
+        Dim scannerReco As ADODB.Recordset
+        Dim scannerName As String
         ' When several scanners are assigned to the run, the first returned name is used.
-        scnnrscnr = DBLayer.execute_Query("SELECT scanner_name FROM scanners s INNER JOIN inventory_run_assignment i ON s.ID = i.scanner_id WHERE i.inventory_run_id = ?", New Object() {pRunId})
-        scnnrscnrstr = ""
-        If scnnrscnr.RecordCount > 0 Then
-            scnnrscnr.MoveFirst()
-            scnnrscnrstr = scnnrscnr.Fields(0).Value
+        scannerReco = DBLayer.execute_Query("SELECT scanner_name FROM scanners s INNER JOIN inventory_run_assignment i ON s.ID = i.scanner_id WHERE i.inventory_run_id = ?", New Object() {pRunId})
+        scannerName = ""
+        If scannerReco.RecordCount > 0 Then
+            scannerReco.MoveFirst()
+            scannerName = scannerReco.Fields(0).Value
         End If
         Dim ret As Hashtable
         ir = DBLayer.execute_Query("SELECT ID, asset_id FROM inventory_run_assets WHERE inventory_run_id = ? ORDER BY ID ASC", New Object() {pRunId})
@@ -1261,7 +1258,7 @@ Public Class DataService : Implements IDataService
                 ' Add throws if the asset already has a SCANNER_STATUS field; the Item assignments
                 ' below overwrite existing keys.
                 tempHashtable.Add("SCANNER_STATUS", "N")
-                tempHashtable.Item("SCANNER_NAME") = scnnrscnrstr
+                tempHashtable.Item("SCANNER_NAME") = scannerName
                 tempHashtable.Item("INVENTORY_RUN_ID") = pRunId
                 tempHashtable.Item("XNOTE") = ""
                 tempHashtable.Remove("CHECKBOX")
@@ -1295,13 +1292,13 @@ Public Class DataService : Implements IDataService
             DBLayer.open_connection(connectionString)
             'einlesen des Scanners von dem dieser Inventurlauf kommt 
             Dim ir As ADODB.Recordset
-            Dim scnnrscnr As ADODB.Recordset
-            Dim scnnrscnrstr As String
-            scnnrscnr = DBLayer.execute_Query("SELECT scanner_name FROM scanners s INNER JOIN inventory_run_assignment i ON s.ID = i.scanner_id WHERE i.inventory_run_id = ?", New Object() {pRunId})
-            scnnrscnrstr = ""
-            If scnnrscnr.RecordCount > 0 Then
-                scnnrscnr.MoveFirst()
-                scnnrscnrstr = scnnrscnr.Fields(0).Value
+            Dim scannerReco As ADODB.Recordset
+            Dim scannerName As String
+            scannerReco = DBLayer.execute_Query("SELECT scanner_name FROM scanners s INNER JOIN inventory_run_assignment i ON s.ID = i.scanner_id WHERE i.inventory_run_id = ?", New Object() {pRunId})
+            scannerName = ""
+            If scannerReco.RecordCount > 0 Then
+                scannerReco.MoveFirst()
+                scannerName = scannerReco.Fields(0).Value
             End If
 
             If Not DateFormatInitialised Then
@@ -1331,7 +1328,7 @@ Public Class DataService : Implements IDataService
 
                     tempHashtable.Add("SCANNER_STATUS", "N")
                     tempHashtable.Item("TALLETO_STATUS") = "SCN"
-                    tempHashtable.Item("SCANNER_NAME") = scnnrscnrstr
+                    tempHashtable.Item("SCANNER_NAME") = scannerName
                     ' The asset row carries the run as INVENTORY_ID, which ValidColumn keeps out
                     ' of later asset updates.
                     tempHashtable.Add("INVENTORY_ID", pRunId)
@@ -1342,9 +1339,9 @@ Public Class DataService : Implements IDataService
 
                     ' Years up to 1900 mean no date and are sent as "". A null XDATE makes CDate
                     ' throw, which ends the method at the catch.
-                    Dim mindate As Date = CDate(assetReco.Fields("XDATE").Value)
-                    If mindate.Year > 1900 Then
-                        tempHashtable.Item("XDATE") = mindate.ToString(DateFormatString)
+                    Dim assetDate As Date = CDate(assetReco.Fields("XDATE").Value)
+                    If assetDate.Year > 1900 Then
+                        tempHashtable.Item("XDATE") = assetDate.ToString(DateFormatString)
                     Else
                         tempHashtable.Item("XDATE") = ""
                     End If
@@ -1408,13 +1405,13 @@ Public Class DataService : Implements IDataService
                             equipmentHasht.Add("SCANNER_STATUS", "N")
                             equipmentHasht.Add("TYPE", "EQUIPMENT")
 
-                            equipmentHasht.Item("SCANNER_NAME") = scnnrscnrstr
+                            equipmentHasht.Item("SCANNER_NAME") = scannerName
                             equipmentHasht.Item("XNOTE") = ""
                             equipmentHasht.Item("TALLETO_STATUS") = "SCN"
 
-                            Dim mindate2 As Date = CDate(equiReco.Fields("XDATE").Value)
-                            If mindate2.Year > 1900 Then
-                                equipmentHasht.Item("XDATE") = mindate2.ToString(DateFormatString)
+                            Dim equipmentDate As Date = CDate(equiReco.Fields("XDATE").Value)
+                            If equipmentDate.Year > 1900 Then
+                                equipmentHasht.Item("XDATE") = equipmentDate.ToString(DateFormatString)
                             Else
                                 equipmentHasht.Item("XDATE") = ""
                             End If
@@ -1509,13 +1506,13 @@ Public Class DataService : Implements IDataService
             Dim Longitude As String = Nothing
             Dim alt As String = Nothing
             Dim pType As String = Nothing
-            Dim comppanycode As String = Nothing
+            Dim companyCode As String = Nothing
 
             Dim tmpSRH As ScanResultsHashtable
-            For Each ScanResultHashtable As String In pXML
+            For Each entryXml As String In pXML
                 tmpSRH = New ScanResultsHashtable
                 Dim x As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(tmpSRH.GetType())
-                Dim r As System.IO.StringReader = New System.IO.StringReader(ScanResultHashtable)
+                Dim r As System.IO.StringReader = New System.IO.StringReader(entryXml)
                 tmpSRH = CType(x.Deserialize(r), ScanResultsHashtable)
                 If tmpSRH.Key = "ASSET" Then
                     assetNo = tmpSRH.Value
@@ -1562,7 +1559,7 @@ Public Class DataService : Implements IDataService
                     pType = tmpSRH.Value
                 End If
                 If tmpSRH.Key = "COMPANYCODE" Then
-                    comppanycode = tmpSRH.Value
+                    companyCode = tmpSRH.Value
                 End If
 
                 ' VB's And does not short-circuit, so Value.Trim runs for every entry, and a null
@@ -1618,7 +1615,7 @@ Public Class DataService : Implements IDataService
                 ' The pAssetId argument is replaced by the result of this lookup on ASSET,
                 ' SUBNUMBER and COMPANYCODE. No match means an insert; with several matches the
                 ' first row is used.
-                Dim resetco = DBLayer.execute_Query("SELECT * FROM tbl_asset WHERE ASSET = ? AND SUBNUMBER = ? AND COMPANYCODE = ?;", New Object() {assetNo, subnumber, comppanycode})
+                Dim resetco = DBLayer.execute_Query("SELECT * FROM tbl_asset WHERE ASSET = ? AND SUBNUMBER = ? AND COMPANYCODE = ?;", New Object() {assetNo, subnumber, companyCode})
                 Dim assetdate As Date
                 If resetco.RecordCount >= 1 Then
                     resetco.MoveFirst()
@@ -1661,7 +1658,7 @@ Public Class DataService : Implements IDataService
                     ' The scanner date is parsed, rendered again in DateFormatString and passed
                     ' through ParseDateMssql, so the stored form follows the MSSQLDATESTRING
                     ' setting.
-                    DBLayer.execute_Query(sql, New Object() {assetNo, subnumber, descript, descript2, quty, ParseDateMssql(scannerdate.ToString(DateFormatString)), pTalletoStatus.Value.ToString, costcenter, scanner, inventory_run_id, Latitude, Longitude, alt, comppanycode}.ToArray())
+                    DBLayer.execute_Query(sql, New Object() {assetNo, subnumber, descript, descript2, quty, ParseDateMssql(scannerdate.ToString(DateFormatString)), pTalletoStatus.Value.ToString, costcenter, scanner, inventory_run_id, Latitude, Longitude, alt, companyCode})
                     Return "1"
                 End If
 
@@ -1747,7 +1744,7 @@ Public Class DataService : Implements IDataService
                 Else
                     Dim sql As String = "INSERT INTO tbl_equipment (EQUIPMENT,COMPANYCODE,ASSET,SUBNUMBER,[TEXT],XDATE,TALLETO_STATUS,LATITUDE,LONGITUDE,ALTITUDE,SCANNER_NAME) VALUES(?,?,?,?,?,?,?,?,?,?,?);"
 
-                    DBLayer.execute_Query(sql, New Object() {expandString(descript, 18), comppanycode, assetNo, subnumber, descript2, ParseDateMssql(scannerdate.ToString(DateFormatString)), SetTalletoStatus(pScannerStatus.Value.ToString), Latitude, Longitude, alt, scanner}.ToArray())
+                    DBLayer.execute_Query(sql, New Object() {expandString(descript, 18), companyCode, assetNo, subnumber, descript2, ParseDateMssql(scannerdate.ToString(DateFormatString)), SetTalletoStatus(pScannerStatus.Value.ToString), Latitude, Longitude, alt, scanner})
 
                     DBLayer.close_connection()
 
@@ -1812,10 +1809,10 @@ Public Class DataService : Implements IDataService
             Dim alt As String = Nothing
 
             Dim tmpSRH As ScanResultsHashtable
-            For Each ScanResultHashtable As String In pXML
+            For Each entryXml As String In pXML
                 tmpSRH = New ScanResultsHashtable
                 Dim x As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(tmpSRH.GetType())
-                Dim r As System.IO.StringReader = New System.IO.StringReader(ScanResultHashtable)
+                Dim r As System.IO.StringReader = New System.IO.StringReader(entryXml)
                 tmpSRH = CType(x.Deserialize(r), ScanResultsHashtable)
                 If tmpSRH.Key = "ASSET" Then
                     assetNo = tmpSRH.Value
@@ -1970,10 +1967,10 @@ Public Class DataService : Implements IDataService
             Dim room As String = Nothing
 
             Dim tmpSRH As ScanResultsHashtable
-            For Each ScanResultHashtable As String In pXML
+            For Each entryXml As String In pXML
                 tmpSRH = New ScanResultsHashtable
                 Dim x As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(tmpSRH.GetType())
-                Dim r As System.IO.StringReader = New System.IO.StringReader(ScanResultHashtable)
+                Dim r As System.IO.StringReader = New System.IO.StringReader(entryXml)
                 tmpSRH = CType(x.Deserialize(r), ScanResultsHashtable)
                 If pEquipmentId < 0 Then
 
@@ -2339,13 +2336,12 @@ Public Class DataService : Implements IDataService
             Dim tmpDateFormat As String = pDateFormat
 
             Dim returncode As String = "0"
-            Dim orgBewGrd As String = ""
             assetReco.Requery()
             If Not assetReco.EOF Then
                 If Not {"OK", "OK2"}.Contains(CStr(assetReco.Fields("TALLETO_STATUS").Value)) Then
 
-                    Dim aisostatus As String = ""
-                    Dim allOk As Boolean = False
+                    Dim assetStatus As String = ""
+                    Dim anyNotOk As Boolean = False
                     Dim firstXnote As String = ""
                     Dim firstDate As Date
 
@@ -2354,8 +2350,8 @@ Public Class DataService : Implements IDataService
 
                     If equiReco.RecordCount > 0 Then
                         equiReco.MoveFirst()
-                        Dim firstxdate_ok As Boolean = True
-                        Dim lstdates As New List(Of Date)
+                        Dim allDatesParsed As Boolean = True
+                        Dim equipmentDates As New List(Of Date)
                         Do While Not equiReco.EOF
 
                             Dim tmpdate As Date
@@ -2365,19 +2361,19 @@ Public Class DataService : Implements IDataService
                                 ' collection. firstDate then keeps its default value and is
                                 ' written as such.
                                 tmpdate = Date.ParseExact(equiReco.Fields("XDATE").Value, tmpDateFormat, DateTimeFormatInfo.InvariantInfo)
-                                lstdates.Add(tmpdate)
+                                equipmentDates.Add(tmpdate)
 
                             Catch ex As Exception
-                                firstxdate_ok = False
+                                allDatesParsed = False
                                 Exit Do
                             End Try
                             equiReco.MoveNext()
                         Loop
-                        If firstxdate_ok Then
+                        If allDatesParsed Then
                             ' The descending sort puts the latest equipment date first.
-                            lstdates.Sort(
+                            equipmentDates.Sort(
                                 Function(x As Date, y As Date) y.CompareTo(x))
-                            Dim helper = lstdates(0)
+                            Dim helper = equipmentDates(0)
                             firstDate = CDate(helper.ToString(tmpDateFormat))
                         End If
                     End If
@@ -2400,28 +2396,28 @@ Public Class DataService : Implements IDataService
                         equiReco.MoveFirst()
                         Do While Not equiReco.EOF
 
-                            Dim value1 As Object = equiReco.Fields("TALLETO_STATUS").Value
-                            ' allOk is set when an equipment status is anything other than OK or
-                            ' OK2. The asset then gets "CHK"; otherwise it gets "AOK".
-                            Select Case value1
+                            Dim equipmentStatus As Object = equiReco.Fields("TALLETO_STATUS").Value
+                            ' Any equipment status other than OK or OK2 gives the asset "CHK";
+                            ' otherwise it gets "AOK".
+                            Select Case equipmentStatus
                                 Case "OK"
 
                                 Case "OK2"
                                 Case Else
-                                    allOk = True
+                                    anyNotOk = True
                             End Select
 
                             equiReco.MoveNext()
                         Loop
 
-                        If allOk Then
-                            aisostatus = "CHK"
+                        If anyNotOk Then
+                            assetStatus = "CHK"
                         Else
-                            aisostatus = "AOK"
+                            assetStatus = "AOK"
                         End If
 
                         'ins asset schreiben
-                        DBLayer.execute_Query("UPDATE tbl_asset SET TALLETO_STATUS = ?, XDATE = ?, XNOTE = ? WHERE ASSET = ? AND SUBNUMBER = ? AND COMPANYCODE = ?", New Object() {aisostatus, firstDate, firstXnote, assetReco.Fields("ASSET").Value, assetReco.Fields("SUBNUMBER").Value, assetReco.Fields("COMPANYCODE").Value})
+                        DBLayer.execute_Query("UPDATE tbl_asset SET TALLETO_STATUS = ?, XDATE = ?, XNOTE = ? WHERE ASSET = ? AND SUBNUMBER = ? AND COMPANYCODE = ?", New Object() {assetStatus, firstDate, firstXnote, assetReco.Fields("ASSET").Value, assetReco.Fields("SUBNUMBER").Value, assetReco.Fields("COMPANYCODE").Value})
                         returncode = "1"
                     End If
                 End If
