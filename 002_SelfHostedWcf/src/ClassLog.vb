@@ -26,9 +26,9 @@ Public Class ClassLog
     Public Shared Sub LogEntry(ByVal text As String, ByVal type As LogTypes, ByVal technical As String, ByVal rsobject As String, ByVal otype As String, Optional ByVal connectionString As String = "")
 
         Try
-            Dim Bemname As String = Environment.UserName
+            Dim userName As String = Environment.UserName
             Dim Computer As String = Environment.MachineName
-            Dim ConStp As String
+            Dim insertSql As String
             Dim args As Object()
 
             ' Verbosity levels: 0 keeps nothing, 1 only alarms, 2 errors and alarms, 3 adds
@@ -43,11 +43,11 @@ Public Class ClassLog
             text = text.Replace("'", "")
             technical = technical.Replace("'", "°")
 
-            ConStp = "insert into tbl_log (sdate, styp, stext, stechnical, suser, sstation, sobject, sotype) values (?, ?, ?, ?, ?, ?, ?, ?)"
+            insertSql = "insert into tbl_log (sdate, styp, stext, stechnical, suser, sstation, sobject, sotype) values (?, ?, ?, ?, ?, ?, ?, ?)"
             ' Positional "?" parameters, so this order must match the column list above.
-            args = New Object() {Now, sLogTypes(CInt(type)), text, technical, Bemname, Computer, rsobject, otype}
+            args = New Object() {Now, sLogTypes(type), text, technical, userName, Computer, rsobject, otype}
 
-            DBLayer.execute_command(ConStp, args, False, connectionString)
+            DBLayer.execute_command(insertSql, args, False, connectionString)
 
         Catch ex As Exception
             ClassLog.LogDisplay(ex)

@@ -20,7 +20,7 @@ Public Class DBLayer
     Public Shared Function isMSSQL() As Boolean
         Dim strProvider As String
 
-        strProvider = CStr(cn.Provider)
+        strProvider = cn.Provider
         ' True only when the provider name of the shared connection contains "MSDASQL". Any other
         ' provider gives False.
         If strProvider.Contains("MSDASQL") Then Return True
@@ -432,7 +432,6 @@ Public Class DBLayer
     ''' </summary>
     Public Shared Function execute_Command2(command As String, makeLog As Boolean, ConnectionString As String) As Boolean
         Try
-            Dim s_command As String
             Dim cmd As ADODB.Command
 
             If Nz(ConnectionString, "") = "" Then
@@ -441,9 +440,8 @@ Public Class DBLayer
 
             Dim cn2 As New ADODB.Connection
             cn2.Open(ConnectionString)
-            s_command = command
             cmd = New ADODB.Command
-            cmd.CommandText = s_command
+            cmd.CommandText = command
             cmd.ActiveConnection = cn2
             cmd.Execute()
             cn2.Close()
@@ -482,7 +480,7 @@ Public Class DBLayer
         Dim dbquery As String
         Dim s_ret_value As String
         ' The single ? binds to param0, which holds the parameter name.
-        dbquery = "select pvalue from tbl_parameter where parameter = ?"   'new parameterized form
+        dbquery = "select pvalue from tbl_parameter where parameter = ?"
         s_ret_value = LookUpQueryPH(dbquery, New Object() {Parameter}, If(external, MRegistry.ExternalDatabaseString(), ""))
         Return s_ret_value
     End Function

@@ -1,6 +1,3 @@
-Imports System.ServiceModel.Web
-Imports SAP.Middleware.Connector
-
 ''' <summary>
 ''' Run summary; Columns stays Nothing until assigned, and nothing here keeps EntryCount in step
 ''' with it.

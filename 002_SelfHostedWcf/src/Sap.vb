@@ -49,8 +49,6 @@ Public Class Sap
                         Catch ex As Exception
                             Throw New Exception("Login Information Missing")
                         End Try
-                        Dim _SAPFunctions As Object = _sapconnection
-                        _SAPFunctions = Nothing
                         If _sapconnection.Logon(0, True) <> False Then
                             _connected = True
                             DBLayer.close_connection()

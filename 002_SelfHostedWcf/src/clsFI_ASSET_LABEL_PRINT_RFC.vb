@@ -19,12 +19,9 @@ Public Class clsFI_ASSET_LABEL_PRINT_RFC
 
         msapRFCC = CreateObject("SAP.Functions")
 
-        ' 5 is only a starting value; the config lookup result replaces it before SetDebugLevel
-        ' runs. A missing or empty value counts as 0.
-        Dim DbgL As Integer = 5
-        ' Read Debug Level from Config file
-        DbgL = Val(LookUpQueryPH("SELECT xvalue FROM t4s_config WHERE xkey = 'DEBUGLEVEL'", New Object() {}, ""))
-        SetDebugLevel(DbgL)
+        ' Read Debug Level from t4s_config. A missing or empty value counts as 0.
+        Dim debugLevel As Integer = Val(LookUpQueryPH("SELECT xvalue FROM t4s_config WHERE xkey = 'DEBUGLEVEL'", New Object() {}, ""))
+        SetDebugLevel(debugLevel)
 
         ' Any failure while connecting or adding the function is logged and swallowed, leaving
         ' msapRFC Nothing so isOK reports False.
@@ -59,32 +56,29 @@ Public Class clsFI_ASSET_LABEL_PRINT_RFC
     ''' </summary>
     Public Function SetPrintParams(ByVal iCOMPANYCODE As String, ByVal iASSET As String, ByVal iSUBNUMBER As String, ByVal iPDEST As String) As clsBAPI_RETURN
 
-        Dim RTable As ADODB.Recordset = New ADODB.Recordset()
-
         Try
             If IsNothing(msapRFC) Then Return Nothing
 
-            Dim Inlzurdt As Object
-            Dim worterg As Object
-            Dim Plantable As Object
-            Dim Bdatu As Object
-            Dim ExportPageSize As Int32 = 1
+            Dim companyCodeParam As Object
+            Dim assetParam As Object
+            Dim subnumberParam As Object
+            Dim printerParam As Object
 
             ' Exceptions noticed before the call are only logged as warnings; the call still goes
             ' ahead.
             If Not msapRFC.Exception.ToString = "" Then LogEntry("RFC Exception raised: " + msapRFC.Exception.ToString, LogTypes.LogTypWarning, "-")
 
-            Inlzurdt = msapRFC.Exports("I_BUKRS")
-            Inlzurdt.Value = iCOMPANYCODE
+            companyCodeParam = msapRFC.Exports("I_BUKRS")
+            companyCodeParam.Value = iCOMPANYCODE
 
-            worterg = msapRFC.Exports("I_ANLN1")
-            worterg.Value = iASSET
+            assetParam = msapRFC.Exports("I_ANLN1")
+            assetParam.Value = iASSET
 
-            Plantable = msapRFC.Exports("I_ANLN2")
-            Plantable.Value = iSUBNUMBER
+            subnumberParam = msapRFC.Exports("I_ANLN2")
+            subnumberParam.Value = iSUBNUMBER
 
-            Bdatu = msapRFC.Exports("I_PDEST")
-            Bdatu.Value = iPDEST
+            printerParam = msapRFC.Exports("I_PDEST")
+            printerParam.Value = iPDEST
 
             Dim RET
             ' The RETURN handle is taken before the call and read only after it.
@@ -95,7 +89,7 @@ Public Class clsFI_ASSET_LABEL_PRINT_RFC
 
             msapRFC.Call()
 
-            Inlzurdt = Nothing
+            companyCodeParam = Nothing
             If Not msapRFC.Exception.ToString = "" Then
                 LogEntry("RFC Exception raised: " + msapRFC.Exception.ToString, LogTypes.LogTypeError, "-")
             Else
