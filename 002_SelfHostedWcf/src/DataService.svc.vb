@@ -1246,8 +1246,7 @@ Public Class DataService : Implements IDataService
 
                 Dim tempHashtable = New Hashtable()
                 For i As Integer = 0 To r.Fields.Count - 1
-                    ' In VB a string compared "= Nothing" is also true for "", so empty values are
-                    ' stored as "".
+                    ' Empty values are stored as "".
                     If CStr(r.Fields(i).Value.ToString) = Nothing Then
                         tempHashtable.Add(r.Fields(i).Name, "")
                     Else
@@ -1562,7 +1561,7 @@ Public Class DataService : Implements IDataService
                     companyCode = tmpSRH.Value
                 End If
 
-                ' VB's And does not short-circuit, so Value.Trim runs for every entry, and a null
+                ' Value.Trim runs for every entry, and a null
                 ' Value throws and ends the call with "0". XDATE is kept out here because it is
                 ' added below after conversion. TALLETO_STATUS is derived from SCANNER_STATUS later.
                 ' Blank COSTCENTER, DESCRIPT and DESCRIPT2 values are skipped so they do not

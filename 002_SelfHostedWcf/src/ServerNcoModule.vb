@@ -389,18 +389,18 @@ Module ServerNcoModule
                     Dim txt As String
 
                     txt = row(i).GetValue.ToString
-                    Dim letz As Integer
+                    Dim lastPos As Integer
                     Dim pos As Integer
-                    letz = 0
+                    lastPos = 0
                     Do
-                        pos = InStr(letz + 1, txt, "'")
+                        pos = InStr(lastPos + 1, txt, "'")
 
                         If pos = 0 Then Exit Do
                         ' Each straight apostrophe becomes an acute accent (´). The search resumes
                         ' after the replaced position, so "a'b'c" becomes "a´b'c" and then
                         ' "a´b´c".
                         txt = Left(txt, pos - 1) & "´" & Right(txt, Len(txt) - pos - Len("'") + 1)
-                        letz = pos
+                        lastPos = pos
                     Loop
 
                     ' An all-zero date text is not a valid date for the timestamp columns, so it
