@@ -379,7 +379,7 @@ Public Class clsRFC_BAPI_FIXEDASSET_GETLIST
     '  Combine 
     '***********************************************************
 
-    Private Function xxxxxCombineRS(tabGENRALDATA As ADODB.Recordset, tabINVENTORY As ADODB.Recordset, tabTIMEDEPENDENT As ADODB.Recordset) As ADODB.Recordset
+    Private Function xxxxxCombineRS(tabGENERALDATA As ADODB.Recordset, tabINVENTORY As ADODB.Recordset, tabTIMEDEPENDENT As ADODB.Recordset) As ADODB.Recordset
         Dim count As Integer
         Dim fldName As String
         Dim fldSize As Integer
@@ -389,9 +389,9 @@ Public Class clsRFC_BAPI_FIXEDASSET_GETLIST
         ' The result columns are every general data column, then the inventory columns, then only
         ' ROOM and COSTCENTER from the time-dependent data. All are fixed-length text except the
         ' inventory DATE.
-        For count = 0 To tabGENRALDATA.Fields.Count - 1
-            fldName = tabGENRALDATA.Fields(count).Name
-            fldSize = tabGENRALDATA.Fields(count).DefinedSize
+        For count = 0 To tabGENERALDATA.Fields.Count - 1
+            fldName = tabGENERALDATA.Fields(count).Name
+            fldSize = tabGENERALDATA.Fields(count).DefinedSize
             result.Fields.Append(fldName, ADODB.DataTypeEnum.adChar, fldSize)
         Next
         For count = 0 To tabINVENTORY.Fields.Count - 1
@@ -429,13 +429,13 @@ Public Class clsRFC_BAPI_FIXEDASSET_GETLIST
 
         ' MoveFirst on an empty recordset raises an error, hence this count check and the ones
         ' before each inner scan.
-        If tabGENRALDATA.RecordCount > 0 Then
-            tabGENRALDATA.MoveFirst()
-            While Not tabGENRALDATA.EOF
+        If tabGENERALDATA.RecordCount > 0 Then
+            tabGENERALDATA.MoveFirst()
+            While Not tabGENERALDATA.EOF
                 result.AddNew()
 
-                For Each Field In tabGENRALDATA.Fields
-                    result.Fields(Field.name).Value = tabGENRALDATA.Fields(Field.name)
+                For Each Field In tabGENERALDATA.Fields
+                    result.Fields(Field.name).Value = tabGENERALDATA.Fields(Field.name)
                 Next
 
                 If tabINVENTORY.RecordCount > 0 Then
@@ -445,8 +445,8 @@ Public Class clsRFC_BAPI_FIXEDASSET_GETLIST
                     While Not tabINVENTORY.EOF
                         ' Only the first inventory row with the same ASSET and SUBNUMBER is
                         ' copied, because Exit While ends the scan.
-                        If tabINVENTORY.Fields("ASSET").Value = tabGENRALDATA.Fields("ASSET").Value _
-                            And tabINVENTORY.Fields("SUBNUMBER").Value = tabGENRALDATA.Fields("SUBNUMBER").Value Then
+                        If tabINVENTORY.Fields("ASSET").Value = tabGENERALDATA.Fields("ASSET").Value _
+                            And tabINVENTORY.Fields("SUBNUMBER").Value = tabGENERALDATA.Fields("SUBNUMBER").Value Then
                             For Each FieldInva In tabINVENTORY.Fields
                                 result.Fields(FieldInva.name).Value = tabINVENTORY.Fields(FieldInva.name)
                             Next
@@ -462,15 +462,15 @@ Public Class clsRFC_BAPI_FIXEDASSET_GETLIST
                         ' There is no early exit here, so if several time-dependent rows match,
                         ' ROOM and COSTCENTER come from the last one. A general data row with no
                         ' match leaves both fields unset.
-                        If tabTIMEDEPENDENT.Fields("ASSET").Value = tabGENRALDATA.Fields("ASSET").Value _
-                        And tabTIMEDEPENDENT.Fields("SUBNUMBER").Value = tabGENRALDATA.Fields("SUBNUMBER").Value Then
+                        If tabTIMEDEPENDENT.Fields("ASSET").Value = tabGENERALDATA.Fields("ASSET").Value _
+                        And tabTIMEDEPENDENT.Fields("SUBNUMBER").Value = tabGENERALDATA.Fields("SUBNUMBER").Value Then
                             result.Fields("ROOM").Value = tabTIMEDEPENDENT.Fields("ROOM").Value
                             result.Fields("COSTCENTER").Value = tabTIMEDEPENDENT.Fields("COSTCENTER").Value
                         End If
                         tabTIMEDEPENDENT.MoveNext()
                     End While
                 End If
-                tabGENRALDATA.MoveNext()
+                tabGENERALDATA.MoveNext()
 
             End While
         End If
