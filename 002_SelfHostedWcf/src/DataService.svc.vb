@@ -1561,9 +1561,8 @@ Public Class DataService : Implements IDataService
                     companyCode = tmpSRH.Value
                 End If
 
-                ' Value.Trim runs for every entry, and a null
-                ' Value throws and ends the call with "0". XDATE is kept out here because it is
-                ' added below after conversion. TALLETO_STATUS is derived from SCANNER_STATUS later.
+                ' Value.Trim runs for every entry, and a null Value throws and ends the call with
+                ' "0". XDATE is kept out here because it is added below after conversion. TALLETO_STATUS is derived from SCANNER_STATUS later.
                 ' Blank COSTCENTER, DESCRIPT and DESCRIPT2 values are skipped so they do not
                 ' overwrite stored text.
                 If Not {"A_ID", "XDATE", "ID", "SCANNER_STATUS", "TALLETO_STATUS", "TYPE", "INVENTORY_RUN_ID", "INVENTORY_ID"}.Contains(tmpSRH.Key) _
